@@ -1,0 +1,84 @@
+Imports Tortevex.Tsuhan.Data
+Imports System.Xml.Serialization
+Imports System.Xml.Linq
+Imports System.Windows
+
+Public Class LoginInfo
+  Private _db As Database = Nothing
+  Private _owner As Window = Nothing
+
+  Public Enum LOGIN_PERMISSION
+    NO_ACCESS = 0
+    [ReadOnly] = 1
+    ReadWrite = 2
+    Admin = 3
+  End Enum
+
+  Friend Const AUTOLOGIN_ID As Integer = 1
+
+  Friend Const ADMIN_USERNAME As String = "sysadmin"
+  Friend Const ADMIN_PASSWD As String = "YOUR_ADMIN_PASSWORD"
+
+  Private _permission As LOGIN_PERMISSION = LOGIN_PERMISSION.NO_ACCESS
+
+  Public ReadOnly Property Permission() As LOGIN_PERMISSION
+    Get
+      Return _permission
+    End Get
+  End Property
+
+  Public Sub New(ByRef db As Database, ByRef owner As Window)
+    _db = db
+    _owner = owner
+  End Sub
+
+  ''' <summary>
+  ''' Auto-login grants Admin without the dialog; otherwise the dialog's Permission is used. Before
+  ''' Auth runs, Permission is NO_ACCESS.
+  ''' </summary>
+  Public Sub Auth()
+    If IsAutoLogin() Then
+      _permission = LOGIN_PERMISSION.Admin
+    Else
+      Dim f As New Login(_db)
+      f.Owner = _owner
+      f.ShowDialog()
+      _permission = f.Permission
+    End If
+  End Sub
+
+  Private Function IsAutoLogin() As Boolean
+    Dim sql As String
+    Dim output As XElement
+
+    output = <SQL>
+               SELECT
+                 1
+               FROM [CONTROL]
+               WHERE [ID] = <%= AUTOLOGIN_ID %>
+                AND [AUTO_LOGIN] = 1
+             </SQL>
+    ' Tabs from the XML literal's indentation become spaces; line breaks stay.
+    sql = output.Value.Trim().Replace(vbTab, " ")
+
+    Using dt As DataTable = _db.Read(sql)
+      If dt.Rows.Count > 0 Then
+        Return True
+      End If
+    End Using
+
+    ' This query only reports an absent control row; the result is still False, so the login
+    ' dialog follows.
+    output = <SQL>SELECT * FROM [CONTROL] WHERE [ID] = <%= AUTOLOGIN_ID %></SQL>
+    sql = output.Value.Trim()
+
+    Using dt As DataTable = _db.Read(sql)
+      If dt.Rows.Count = 0 Then
+        MessageBoxEx.Show("コントロールマスタが存在しません。", "エラー", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+      End If
+    End Using
+
+    Return False
+  End Function
+
+End Class
