@@ -2,6 +2,7 @@ using System;
 using System.Text;
 using System.IO;
 using System.Collections;
+namespace Tortevex.Mail;
 
 public class MailParse
 {

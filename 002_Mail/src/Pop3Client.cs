@@ -5,6 +5,7 @@ using System.Net.Sockets;
 using System.Net.Security;
 using System.Security.Cryptography.X509Certificates;
 using System.Text;
+namespace Tortevex.Mail;
 
 /// <summary>
 /// A POP3 client over one TCP connection, optionally wrapped in TLS; each command records its step

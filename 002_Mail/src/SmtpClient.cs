@@ -5,6 +5,7 @@ using System.Net.Sockets;
 using System.Net.Security;
 using System.Security.Cryptography.X509Certificates;
 using System.Text;
+namespace Tortevex.Mail;
 
 /// <summary>
 /// An SMTP client: connect, EHLO, optional AUTH PLAIN or LOGIN, then MAIL/RCPT/DATA for each Send.
