@@ -98,18 +98,18 @@ public class MailTransferTests : IDisposable
     public void JapaneseMailWithAttachmentIsSentReceivedParsedAndDeleted()
     {
         byte[] data = Enumerable.Range(0, 600).Select(i => (byte)(i * 7)).ToArray();
-        File.WriteAllBytes(Path.Combine(servers.Dir, "order.bin"), data);
+        File.WriteAllBytes(Path.Combine(servers.Dir, "注文.bin"), data);
         string subject = "【通販ショップ】ご注文確認のお知らせ（注文番号：1001）";
 
-        Send(subject, servers.Dir + "\\order.bin");
+        Send(subject, servers.Dir + "\\注文.bin");
         var mp = Assert.Single(Receive("", true, out _));
 
         Assert.Equal(subject, mp.Subject);
         Assert.Equal("shop@example.com", mp.FromAddress);
         Assert.Equal("通販ショップ", mp.FromName);
         Assert.Equal(Body, mp.Body.TrimEnd('\r', '\n'));
-        Assert.Equal(attachDir + "\\order.bin;order.bin", mp.AttachFile);
-        Assert.Equal(data, File.ReadAllBytes(Path.Combine(attachDir, "order.bin")));
+        Assert.Equal(attachDir + "\\注文.bin;注文.bin", mp.AttachFile);
+        Assert.Equal(data, File.ReadAllBytes(Path.Combine(attachDir, "注文.bin")));
 
         var pc = NewPop3Client(MailServers.Password);
         pc.Login();

@@ -632,7 +632,7 @@ namespace Tortevex.Mail
             }
             Array.Clear(bAttachFileName, 0, bAttachFileName.Length);
 
-            encodeFileName = FILENAME_RFC + "*=" + JIS_CHARSET + JAPANESE_CODE + hexAttachFileName;
+            encodeFileName = FILENAME_RFC + "=" + JIS_CHARSET + JAPANESE_CODE + hexAttachFileName;
             if (encodeFileName.Length > HEADER_LINE_LENGTH)
             {
                int num = 0;
