@@ -14,6 +14,9 @@ Public Class Item
 		Exclude = 1
 		''' <summary>税 - 内税=2</summary>
 		Include = 2
+		''' <summary>Exclude under the names the order window uses.</summary>
+		Excluded = Exclude
+		_01_Exclude = Exclude
 	End Enum
 
 	''' <summary>

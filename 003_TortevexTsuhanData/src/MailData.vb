@@ -17,6 +17,11 @@ Public Class MailData
 		Incomplete = 0
 		''' <summary>登録済み</summary>
 		Complete = 1
+		''' <summary>Incomplete and Complete under the names the 仕訳 and mail windows use.</summary>
+		未仕訳 = Incomplete
+		仕訳済 = Complete
+		None = Incomplete
+		Done = Complete
 	End Enum
 
 	Private _db As Database = Nothing
@@ -55,13 +60,68 @@ Public Class MailData
 	End Sub
 
 	''' <summary>
+	''' 指定メール受信データの削除
+	''' </summary>
+	''' <param name="id">MAILDATA.ID</param>
+	Public Sub Delete(ByVal id As String)
+		Dim params() As Database.Parameter = {New Database.Parameter("@ID", Database.ParameterTypeKind.NVarchar, id)}
+		Dim sql As String = <SQL>
+								SELECT [ATTACH] FROM [MAILDATA] WHERE [ID] = @ID
+							</SQL>.Value.Trim().Replace(vbTab, " ")
+		Using dt As DataTable = Me._db.Read(sql, params)
+			For Each row As DataRow In dt.Rows
+				' ATTACH holds "path;name" pairs, so every other entry is a saved file.
+				Dim attachFiles() As String = row("ATTACH").ToString().Split(";"c)
+				For i As Integer = 0 To attachFiles.Length - 2 Step 2
+					DeleteAttachFile(attachFiles(i))
+				Next
+			Next
+		End Using
+		sql = <SQL>
+				DELETE FROM [MAILDATA] WHERE [ID] = @ID
+			</SQL>.Value.Trim().Replace(vbTab, " ")
+		Me._db.Execute(sql, params)
+	End Sub
+
+	''' <summary>
+	''' 指定日数より前に受信したメール受信データの削除
+	''' </summary>
+	''' <param name="days">残す日数</param>
+	Public Sub Delete(ByVal days As Integer)
+		Dim params() As Database.Parameter = {New Database.Parameter("@RECV_DATE", Database.ParameterTypeKind.Datetime, Date.Today.AddDays(-days))}
+		Dim sql As String = <SQL>
+								SELECT [ID] FROM [MAILDATA] WHERE [RECV_DATE] &lt; @RECV_DATE
+							</SQL>.Value.Trim().Replace(vbTab, " ")
+		Using dt As DataTable = Me._db.Read(sql, params)
+			For Each row As DataRow In dt.Rows
+				Delete(row("ID").ToString())
+			Next
+		End Using
+	End Sub
+
+	''' <summary>
+	''' 仕訳状態の更新
+	''' </summary>
+	Public Sub UpdateSiwakeFlg(ByVal id As String, ByVal flag As JrnlFlgKind)
+		Dim params() As Database.Parameter = { _
+			New Database.Parameter("@JRNL_FLG", Database.ParameterTypeKind.Smallint, CType(flag, Int16)), _
+			New Database.Parameter("@ID", Database.ParameterTypeKind.NVarchar, id)}
+		Dim sql As String = <SQL>
+								UPDATE [MAILDATA] SET [JRNL_FLG] = @JRNL_FLG WHERE [ID] = @ID
+							</SQL>.Value.Trim().Replace(vbTab, " ")
+		Me._db.Execute(sql, params)
+	End Sub
+
+	''' <summary>
 	''' 添付ファイルの削除
 	''' </summary>
 	Private Sub DeleteAttachFile(ByVal fileName As String)
 
-		' A file that fails is skipped so the rest still go. Files bypass the recycle bin.
+		' A file that fails is skipped so the rest still go. Files bypass the recycle bin. FileIO's
+		' own DeleteFile, since Mono's My.Computer.FileSystem.DeleteFile with these options deletes
+		' a directory of that name instead.
 		Try
-			My.Computer.FileSystem.DeleteFile(fileName, _
+			FileIO.FileSystem.DeleteFile(fileName, _
 							FileIO.UIOption.OnlyErrorDialogs, _
 							FileIO.RecycleOption.DeletePermanently)
 		Catch

@@ -15,6 +15,12 @@ Public Class SendTmpl
 		Excel = 3
 		Tsuhan = 4
 		SQLServer = 5
+		''' <summary>The same kinds under the names the send and order windows use.</summary>
+		DB = Access
+		Sqlce = Access
+		BEFORE_DB = Tsuhan
+		SINGLE_DB = SQLServer
+		Network = SQLServer
 	End Enum
 
 	''' <summary>
@@ -25,6 +31,12 @@ Public Class SendTmpl
 		Numeric = 2
 		DateTime = 3
 		YesNo = 4
+		''' <summary>The same types under the names the send window uses.</summary>
+		ZENHANKAKU = [String]
+		INT32Str = [String]
+		INT32 = Numeric
+		DATE_TIME = DateTime
+		[DECIMAL] = YesNo
 	End Enum
 
 #End Region

@@ -91,5 +91,9 @@ Public Class Siwake
         Excel
         Tsuhan
         SQLServer
+        ''' <summary>Tsuhan and Access under the names the 仕訳 callers use.</summary>
+        中間テーブル = Tsuhan
+        Tokui = Tsuhan
+        Database = Access
     End Enum
 End Class

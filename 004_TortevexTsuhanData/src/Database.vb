@@ -148,6 +148,9 @@ Public Class Database
 		NVarchar
 		NText
 		Uniqueidentifier
+		''' <summary>Int and NVarchar under the names the 仕訳 callers use.</summary>
+		[Integer] = Int
+		[String] = NVarchar
 	End Enum
 #End Region
 
@@ -339,8 +342,8 @@ Public Class Database
 	End Function
 
 	''' <summary>
-	''' The number and meaning of values depend on the provider: one file path for Access and
-	''' SQL Server Compact, six settings in fixed order for SQL Server.
+	''' The number and meaning of values depend on the provider: one file path for Access, file
+	''' path and password for SQL Server Compact, server, database, user and password for SQL Server.
 	''' </summary>
 	Public Function MakeConnectionString(ByVal ParamArray values() As String) As String
 

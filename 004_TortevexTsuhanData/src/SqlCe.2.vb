@@ -614,7 +614,7 @@ Public Class SqlCe
     ''' 物理サイズの縮小
     ''' </summary>
     ''' <remarks>接続時に行う</remarks>
-    Public Sub Shrink() Implements IDatabase.Shrink
+    Public Sub Shrink()
         ' The engine works on the file named in ConnectionString.
         Using engine As New SqlCeEngine(ConnectionString)
             engine.Shrink()
@@ -626,7 +626,7 @@ Public Class SqlCe
     ''' </summary>
     ''' <param name="password">追加するパスワード</param>
     ''' <remarks></remarks>
-    Public Sub AddPassword(ByVal password As String) Implements IDatabase.AddPassword
+    Public Sub AddPassword(ByVal password As String)
         Dim path As String = _dataSource
         ' The open session is released first because compacting needs the file closed; afterwards
         ' Connect must be called again.

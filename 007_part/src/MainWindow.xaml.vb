@@ -2598,8 +2598,8 @@ Class MainWindow
         Dim xml = xsql.Value.Trim.Replace(vbLf, vbCrLf)
 
         ' False means overwrite, not append. Every run replaces form_00.itrf, and any edits made
-        ' to that file in this folder are lost. If the folder does not exist, the constructor
-        ' throws, the error reaches the message box, and all the database steps are skipped.
+        ' to that file in this folder are lost. The folder is created first when it is missing.
+        System.IO.Directory.CreateDirectory(clsConst.ReportFormatInitialDirName)
         Using sw As New System.IO.StreamWriter(clsConst.ReportFormatInitialDirName + "\form_00.itrf", False, sjisEncoding)
             sw.Write(xml)
             sw.Flush()
