@@ -440,7 +440,7 @@ Friend Class Common
     ''' <summary>
     ''' フィールド名に含まれている商品No.を取得する
     ''' </summary>
-    Private Shared Function GetItemNoFromFieldName(ByRef target As Result) As Integer
+    Friend Shared Function GetItemNoFromFieldName(ByRef target As Result) As Integer
         Dim temp As New System.Text.StringBuilder
 
         temp.Length = 0

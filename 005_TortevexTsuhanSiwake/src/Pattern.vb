@@ -141,7 +141,7 @@ Friend Class Pattern
                 Dim pos As Integer = exactMatchString.IndexOf(targetLine)
                 Dim m As Match
                 For Each m In matches
-                    If m.Index <= pos AndAlso pos < m.Length Then
+                    If m.Index <= pos AndAlso pos < m.Index + m.Length Then
                         retValue = True
                         Return retValue
                     End If

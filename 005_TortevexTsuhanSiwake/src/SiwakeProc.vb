@@ -151,8 +151,8 @@ Partial Public Class SiwakeProc
     ''' </summary>
     ''' <param name="db">仕訳プロシージャー実行対象のメールテーブルへの接続オブジェクト。</param>
     Public Sub New(ByRef db As Database)
-        ' The caller keeps ownership of this connection. This class only sets and ends its
-        ' transaction and never disconnects it.
+        ' The caller keeps ownership of this connection. This class ends only a transaction it
+        ' began itself, rolls back on failure and never disconnects it.
         _db = db
     End Sub
     ''' <summary>DB・CSVのモードを表すコード</summary>
@@ -180,6 +180,7 @@ Partial Public Class SiwakeProc
     ''' <remarks></remarks>
     Public Sub Execute()
         Dim db As Database = Nothing
+        Dim isOwnTransaction As Boolean = Not _db.Transaction
 
         Try
             '仕分先がMDB[Access]場合は存在有無を確認し無ければ処理を抜ける
@@ -258,8 +259,8 @@ Partial Public Class SiwakeProc
                             '重複チェック・SQL・Parameter設定
                             Dim params() As Database.Parameter = Nothing
                             Dim sql As String = String.Empty
-                            ' An existing row with the same key values is updated rather than
-                            ' inserted, so running the same mail again overwrites its row.
+                            ' With OVERWRITE set, an existing row with the same key values is
+                            ' updated rather than inserted.
                             If IsDuplicateData(results, colKeyInfo, If(Me.IsTsuhanDb, _db, db)) = False Then
                                 sql = MakeInsertSQL(results, params, db)
                             Else
@@ -320,13 +321,13 @@ Partial Public Class SiwakeProc
                     db.Transaction = False                          'トランザクション終了（COMMIT用）
 
                 Case DBorCSVKind.中間テーブル
-                    _db.Transaction = False
+                    If isOwnTransaction Then _db.Transaction = False
 
             End Select
         Catch
             Select Case Me.DB_OR_CSV
                 Case DBorCSVKind.Access, DBorCSVKind.SQLServer
-                    db.RollBack()                                   'Rollback（失敗した場合）
+                    If db IsNot Nothing Then db.RollBack()          'Rollback（失敗した場合）
 
                 Case DBorCSVKind.中間テーブル
                     _db.RollBack()
@@ -701,7 +702,9 @@ Partial Public Class SiwakeProc
                 rst.FieldValue = CutToFieldSize(_db, rst.OtherTable, rst.DbFieldName, rst.FieldValue)
             End If
 
-            If String.IsNullOrWhiteSpace(rst.DbFieldName) Then
+            ' Empty items are skipped, so an unfilled template does not take the place of the
+            ' filled copy that follows it.
+            If String.IsNullOrWhiteSpace(rst.DbFieldName) OrElse String.IsNullOrEmpty(rst.FieldValue) Then
                 Continue For
             End If
 

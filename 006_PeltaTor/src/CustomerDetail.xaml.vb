@@ -923,7 +923,7 @@ Public Class CustomerDetail
             End Try
 
             ' 削除後に再検索
-            _listWindow.AutoSearch(sender)
+            If _listWindow IsNot Nothing Then _listWindow.AutoSearch(sender)
 
             ' 削除後に画面を閉じる
             Me.Close()

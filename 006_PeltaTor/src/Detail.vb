@@ -304,6 +304,20 @@ Friend Class Detail
     Private _taxrate As String = String.Empty
 #End Region
 
+#Region " Kbn "
+    ''' <summary>軽減区分 of a line, as CommonClass.ReducedKbnKind.</summary>
+    Public Enum ReducedKbns
+        Normal = CommonClass.ReducedKbnKind.Normal
+        Reduced = CommonClass.ReducedKbnKind.Reduced
+        Old = CommonClass.ReducedKbnKind.OldNormal
+    End Enum
+
+    ''' <summary>出荷区分 of a line: 0 not shipped; any other value shipped.</summary>
+    Public Enum ShukaKbns As Short
+        None = 0
+    End Enum
+#End Region
+
 #Region "Raise"
     ''' <summary>
     ''' IݒlύXʒm

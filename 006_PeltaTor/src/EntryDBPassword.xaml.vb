@@ -18,7 +18,7 @@ Partial Public Class EntryDBPassword
 
         ' An empty password is stored unencrypted as an empty string, clearing the saved value.
         If Not String.IsNullOrEmpty(Me.txtPassword.Password) Then
-            strPassword = modBf.bfEncrypt("ENCRYPTION_KEY_PLACEHOLDER", Me.txtPassword.Password)
+            strPassword = modBf.bfEncrypt("YOUR_DB_PASSWORD_KEY", Me.txtPassword.Password)
         End If
         CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, strPassword, "UserId")
 

@@ -656,6 +656,18 @@ Partial Public Class ImportAmazonTSV
 		Return result
 	End Function
 
+	''' <summary>CHUMON のINSERT文と、ChumonParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.AmazonChumon, sql, params)
+	End Sub
+	''' <summary>CHUMON_Z のINSERT文と、ChumonZParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonZSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON_Z", ChumonSQL.AmazonChumonZ, sql, params)
+	End Sub
+	''' <summary>CHUMON_D のINSERT文と、ChumonDParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonDSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON_D", ChumonSQL.AmazonChumonD, sql, params)
+	End Sub
 	''' <summary>
 	''' DBへのパラメータを初期化
 	''' </summary>

@@ -1279,6 +1279,22 @@ Partial Public Class ImportRakutenAPI
 
     End Sub
 
+    ''' <summary>CHUMON のINSERT文と、ChumonParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.RakutenChumon, sql, params)
+    End Sub
+    ''' <summary>CHUMON_Z のINSERT文と、ChumonZParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonZSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON_Z", ChumonSQL.RakutenChumonZ, sql, params)
+    End Sub
+    ''' <summary>CHUMON_D のINSERT文と、ChumonDParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonDSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON_D", ChumonSQL.RakutenChumonD, sql, params)
+    End Sub
+    ''' <summary>CHUMON_T のINSERT文と、ChumonTParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonTSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON_T", ChumonSQL.RakutenChumonT, sql, params)
+    End Sub
     ''' <summary>
     ''' Every slot is reset to DBNull so a value from the previous row cannot carry over when a slot
     ''' is left unset.

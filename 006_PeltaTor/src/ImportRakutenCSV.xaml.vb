@@ -1218,6 +1218,22 @@ Public Class ImportRakutenCSV
 		var1 = CutString(var1, 20)
 		var2 = CutString(var2, 20)
 	End Sub
+	''' <summary>CHUMON のINSERT文と、ChumonParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.RakutenChumon, sql, params)
+	End Sub
+	''' <summary>CHUMON_Z のINSERT文と、ChumonZParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonZSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON_Z", ChumonSQL.RakutenChumonZ, sql, params)
+	End Sub
+	''' <summary>CHUMON_D のINSERT文と、ChumonDParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonDSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON_D", ChumonSQL.RakutenChumonD, sql, params)
+	End Sub
+	''' <summary>CHUMON_T のINSERT文と、ChumonTParamIndex 順のパラメーター</summary>
+	Private Sub MakeChumonTSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+		ChumonSQL.MakeInsertSQLParams("CHUMON_T", ChumonSQL.RakutenChumonT, sql, params)
+	End Sub
 	Private Sub ClearParameters(ByRef params() As Database.Parameter)
 		For i As Integer = 0 To params.GetUpperBound(0)
 			params(i).Value = DBNull.Value

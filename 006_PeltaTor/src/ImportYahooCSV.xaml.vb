@@ -492,6 +492,18 @@ Partial Public Class ImportYahooCSV
         End If
     End Sub
 
+    ''' <summary>CHUMON のINSERT文と、ChumonParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.YahooChumon, sql, params)
+    End Sub
+    ''' <summary>CHUMON_Z のINSERT文と、ChumonZParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonZSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON_Z", ChumonSQL.YahooChumonZ, sql, params)
+    End Sub
+    ''' <summary>CHUMON_D のINSERT文と、ChumonDParamIndex 順のパラメーター</summary>
+    Private Sub MakeChumonDSQLParams(ByRef sql As String, ByRef params() As Database.Parameter)
+        ChumonSQL.MakeInsertSQLParams("CHUMON_D", ChumonSQL.YahooChumonD, sql, params)
+    End Sub
     ''' <summary>
     ''' Every parameter is set to DBNull.Value, and the array length is unchanged.
     ''' </summary>

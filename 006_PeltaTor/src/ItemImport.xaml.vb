@@ -298,6 +298,7 @@ Public Class ItemImport
 
                 '商品IDがブランクの場合は、飛ばす
                 If String.IsNullOrWhiteSpace(fields(0)) Then
+                    If nFileType = FileType.ftExcel Then startY += 1
                     Continue While
                 End If
 

@@ -380,6 +380,43 @@ Partial Public Class ItemList
     End Sub
 
     '-------------------------------------------------------------------------------
+    '　機能：「削除」クリックイベント(コンストラクタで AddHandler)
+    '　引数：sender       ボタン
+    '　　　：e            イベント発生時の引数
+    '　戻値：
+    '-------------------------------------------------------------------------------
+    Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+
+        If grdList.DataContext Is Nothing Then Return
+
+        If MessageBoxEx.Show(Me, "チェックされた商品を削除しますか？", Me.Title, MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No) <> MessageBoxResult.Yes Then
+            Return
+        End If
+
+        Dim cr As Cursor = Me.Cursor
+        Try
+            Me.Cursor = Cursors.Wait
+
+            ' Each checked row is deleted under the shop it was read from.
+            For Each row As DataRow In CType(grdList.DataContext, DataTable).Rows
+                If CBool(row.Item(ListColumnName.ISCHECKED)) Then
+                    _db.Execute("DELETE FROM [ITEM] WHERE [SHOP_ID] = @SHOP_ID AND [ITEM_ID] = @ITEM_ID",
+                                {New Database.Parameter("@SHOP_ID", Database.ParameterTypeKind.NVarchar, row.Item(ListColumnName.SHOPID).ToString),
+                                 New Database.Parameter("@ITEM_ID", Database.ParameterTypeKind.NVarchar, row.Item(ListColumnName.ITEMID).ToString)})
+                End If
+            Next
+
+            btnSearch_Click(sender, Nothing)
+
+        Catch ex As Exception
+            MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+        Finally
+            Me.Cursor = cr
+        End Try
+
+    End Sub
+
+    '-------------------------------------------------------------------------------
     '　機能：コントロールイベント(キー入力による検索)
     '　引数：sender       ボタン
     '　戻値：

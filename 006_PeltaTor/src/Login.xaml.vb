@@ -92,8 +92,8 @@ Public Class Login
         Dim sqlName As Xml.Linq.XName = xmlns.GetName("SQL")
 
         'ログインチェック
-        If String.Compare(txtUserName.Text, "sysadmin") = 0 Then
-            If String.Compare(txtPasswd.Password, "ADMIN_PASSWORD_PLACEHOLDER") = 0 Then
+        If String.Compare(txtUserName.Text, LoginInfo.ADMIN_USERNAME) = 0 Then
+            If String.Compare(txtPasswd.Password, LoginInfo.ADMIN_PASSWD) = 0 Then
                 ' システム用のログインでパスワードが一致した場合
                 _permission = LoginInfo.LOGIN_PERMISSION.Admin
                 Return True

@@ -72,11 +72,11 @@ Partial Public Class MailRecv
             ' プロセスメッセージポップアップ
             popProcess.IsOpen = True
             ' DoEvents lets the popup render before the blocking network calls start.
-            DoEvents()
+            Common.DoEvents()
 
             ' 受信用定義
             '   pop3 timeout 取得
-            pc.Timeout = EmptyToZeroI(GetSettingValue(Setting.REGKEY.RegReplyMailTO, pc.Timeout.ToString))
+            pc.Timeout = EmptyToZeroI(GetSettingValue(Setting.REGKEY.RegTimeOut, pc.Timeout.ToString))
             pc.IsTrace = False
 
             'コマンドラインオプション(-rl)がある場合は受信ログ出力
@@ -182,7 +182,7 @@ Partial Public Class MailRecv
                         pc.Uidl()
 
                         ' uidl 取得分割
-                        uidlList = pc.UidlString.Split(vbCrLf, StringSplitOptions.RemoveEmptyEntries)
+                        uidlList = pc.UidlString.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
 
                         ' 取得件数分
                         For i As Integer = 1 To pc.MailCount
@@ -246,7 +246,7 @@ Partial Public Class MailRecv
                             ' uses. The columns set here must match those Display builds,
                             ' including FROM and TO, which exist only in memory.
                             _data.Rows.InsertAt(drow, 0)
-                            DoEvents()
+                            Common.DoEvents()
 
 ' Skipped messages also land here, so the expiry rules below apply to every message on the server,
 ' not only the ones fetched in this pass.
@@ -452,7 +452,7 @@ NEXT_MSG_NO:
     ''' <param name="msg">メッセージ</param>
     Private Sub DisplayProcessMesssage(ByVal msg As String)
         lblProcess.Content = msg
-        DoEvents()
+        Common.DoEvents()
     End Sub
 
     ''' <summary>
@@ -506,7 +506,7 @@ NEXT_MSG_NO:
                 Dim dr As DataRow = dt.Rows(0)
 
                 ' UIDL配列作成
-                Dim prevUidlList() As String = NullToEmpty(dr("UIDL").ToString).Split(vbCrLf, StringSplitOptions.RemoveEmptyEntries)
+                Dim prevUidlList() As String = NullToEmpty(dr("UIDL").ToString).Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
 
                 ' UIDLリスト配列が割り当てられていればハッシュテーブル作成
                 If IsArray(prevUidlList) AndAlso 0 < prevUidlList.Length Then
@@ -543,6 +543,107 @@ NEXT_MSG_NO:
                 pc.PrevUidlString = sb2.ToString
             End If
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' メールデータ登録
+    ''' </summary>
+    ''' <param name="id">MAILDATA.ID</param>
+    ''' <param name="mp">解析済みのメール</param>
+    Private Sub InsertMailData(ByVal id As String, ByRef mp As MailParse)
+        ' MailParse gives the date as yyyy/MM/dd HH:mm:ss. When it has none, the mail counts as
+        ' received now, as MailParse itself does for a mail without a Received header.
+        Dim recvDate As Date
+        If Not Date.TryParse(mp.Date, recvDate) Then
+            recvDate = Date.Now
+        End If
+
+        Dim sb As XElement = <SQL>
+									INSERT INTO [MAILDATA] (
+										[ID]
+										,[MESS_ID]
+										,[RECV_DATE]
+										,[FROM_NAME]
+										,[TO_NAME]
+										,[SUBJECT]
+										,[BODY]
+										,[ATTACH]
+										,[JRNL_FLG]
+									) VALUES (
+										@ID
+										,@MESS_ID
+										,@RECV_DATE
+										,@FROM_NAME
+										,@TO_NAME
+										,@SUBJECT
+										,@BODY
+										,@ATTACH
+										,@JRNL_FLG
+									)
+								</SQL>
+        Dim sql As String = sb.Value.Trim.Replace(Chr(&H9), " ")
+        ' FROM_NAME and TO_NAME hold the whole header, name and address, which Display parses
+        ' again. ATTACH holds the FilePath;File pairs of the files MailParse saved.
+        Dim params() As Database.Parameter = {
+            New Database.Parameter("@ID", Database.ParameterTypeKind.NVarchar, id),
+            New Database.Parameter("@MESS_ID", Database.ParameterTypeKind.NVarchar, NullToEmpty(mp.MessageId)),
+            New Database.Parameter("@RECV_DATE", Database.ParameterTypeKind.Datetime, recvDate),
+            New Database.Parameter("@FROM_NAME", Database.ParameterTypeKind.NText, NullToEmpty(mp.From)),
+            New Database.Parameter("@TO_NAME", Database.ParameterTypeKind.NText, NullToEmpty(mp.To)),
+            New Database.Parameter("@SUBJECT", Database.ParameterTypeKind.NText, NullToEmpty(mp.Subject)),
+            New Database.Parameter("@BODY", Database.ParameterTypeKind.NText, NullToEmpty(mp.Body)),
+            New Database.Parameter("@ATTACH", Database.ParameterTypeKind.NText, NullToEmpty(mp.AttachFile)),
+            New Database.Parameter("@JRNL_FLG", Database.ParameterTypeKind.Smallint, CType(MailData.JrnlFlgKind.None, Int16))}
+
+        _db.Execute(sql, params)
+    End Sub
+
+    ''' <summary>
+    ''' UIDLリスト更新
+    ''' </summary>
+    ''' <param name="pc">Pop3Clientオブジェクト(参照渡し)</param>
+    ''' <param name="recvDtHash">前回のUIDLリストハッシュテーブル</param>
+    Private Sub UpdateUidl(ByRef pc As Pop3Client, ByRef recvDtHash As Hashtable)
+        ' Every UIDL now on the server is stored as "uidl<TAB>receive date", the form
+        ' SetPrevUidlList reads. A UIDL from an earlier run keeps its first receive date, so the
+        ' EXPIRE_DAY age counts from then; a new one gets the current time. UIDLs no longer on the
+        ' server drop out.
+        Dim now As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
+        Dim sb2 As Text.StringBuilder = New Text.StringBuilder()
+
+        For Each uidl As String In pc.UidlString.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
+            If recvDtHash.ContainsKey(uidl) Then
+                sb2.AppendFormat("{0}{1}{2}{3}", uidl, Chr(&H9), CType(recvDtHash(uidl), String), vbCrLf)
+            Else
+                sb2.AppendFormat("{0}{1}{2}{3}", uidl, Chr(&H9), now, vbCrLf)
+            End If
+        Next
+
+        Dim params() As Database.Parameter = {
+            New Database.Parameter("@POP3_SERVER", Database.ParameterTypeKind.NVarchar, pc.Server),
+            New Database.Parameter("@LOGIN_NAME", Database.ParameterTypeKind.NVarchar, pc.User),
+            New Database.Parameter("@UIDL", Database.ParameterTypeKind.NText, sb2.ToString)}
+
+        ' One row per server and login
+        Dim sb As XElement = <SQL>
+									DELETE FROM [UIDL]
+									WHERE [POP3_SERVER] = @POP3_SERVER
+									 AND [LOGIN_NAME] = @LOGIN_NAME
+								</SQL>
+        _db.Execute(sb.Value.Trim.Replace(Chr(&H9), " "), params)
+
+        sb = <SQL>
+				INSERT INTO [UIDL] (
+					[POP3_SERVER]
+					,[LOGIN_NAME]
+					,[UIDL]
+				) VALUES (
+					@POP3_SERVER
+					,@LOGIN_NAME
+					,@UIDL
+				)
+			</SQL>
+        _db.Execute(sb.Value.Trim.Replace(Chr(&H9), " "), params)
     End Sub
 
 #End Region
@@ -808,7 +909,7 @@ NEXT_MSG_NO:
 
             ' プロセスメッセージポップアップ
             popProcess.IsOpen = True
-            DoEvents()
+            Common.DoEvents()
 
             ' 処理実行
             Dim sp As SiwakeProc = Nothing
@@ -834,7 +935,7 @@ NEXT_MSG_NO:
                 For Each dr As DataRow In dt.Rows
                     ' プロセスメッセージ表示
                     Call DisplayProcessMesssage(NullToEmpty(dr("FMT_NAME").ToString) & " 仕訳中．．．")
-                    DoEvents()
+                    Common.DoEvents()
 
                     sp = New SiwakeProc(_db)
                     ' ----- 共通設定 -----

@@ -1121,7 +1121,7 @@ CheckIfPhraseExit:
 		If _account.POP_BEFORE_SMTP <> 0 Then Pop3Login()
 
 		Dim sc As New SmtpClient()
-		sc.Timeout = StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Setting.REGKEY.RegSmtpTimeout, sc.Timeout.ToString))
+		sc.Timeout = StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Setting.REGKEY.RegTimeOut, sc.Timeout.ToString))
 		sc.IsTrace = False
 
 		If CommonClass.IsExistCommandlineOption("-sl") Then

@@ -343,15 +343,7 @@ Public Class MessageBoxEx
         Return Show(owner, messageBoxText, String.Empty, MessageBoxButton.OK, MessageBoxImage.None, GetDefaultResult(MessageBoxButton.OK))
     End Function
 
-    Public Shared Shadows Function Show(ByRef owner As Window, ByVal messageBoxText As String, ByVal caption As String) As MessageBoxResult
-        Return Show(owner, messageBoxText, caption, MessageBoxButton.OK, MessageBoxImage.None, GetDefaultResult(MessageBoxButton.OK))
-    End Function
-
-    Public Shared Shadows Function Show(ByRef owner As Window, ByVal messageBoxText As String, ByVal caption As String, ByVal button As MessageBoxButton) As MessageBoxResult
-        Return Show(owner, messageBoxText, caption, button, MessageBoxImage.None, GetDefaultResult(button))
-    End Function
-
-    Public Shared Shadows Function Show(ByRef owner As Window, ByVal messageBoxText As String, ByVal caption As String, ByVal button As MessageBoxButton, ByVal icon As MessageBoxImage) As MessageBoxResult
+    Public Shared Shadows Function Show(ByRef owner As Window, ByVal messageBoxText As String, ByVal caption As String, Optional ByVal button As MessageBoxButton = MessageBoxButton.OK, Optional ByVal icon As MessageBoxImage = MessageBoxImage.None) As MessageBoxResult
         Return Show(owner, messageBoxText, caption, button, icon, GetDefaultResult(button))
     End Function
 

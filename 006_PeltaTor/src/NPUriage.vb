@@ -628,7 +628,7 @@ Friend Class NPUriage
         rtn = String.Empty
         For i = 1 To Len(value)
             '半角に変換
-            s = StrConv(Mid(value, i, 1), VbStrConv.Narrow)
+            s = StrConv(Strings.Mid(value, i, 1), VbStrConv.Narrow)
             If IsNumeric(s) Then
                 rtn = rtn & s
             End If
@@ -658,11 +658,11 @@ Friend Class NPUriage
         End If
         ' The text is split at the first "/" only. Everything after it is treated as the year.
         Dim _month As String = Left(expired, _pos - 1)
-        Dim _year As String = Mid(expired, _pos + 1)
+        Dim _year As String = Strings.Mid(expired, _pos + 1)
         ' A four-character year keeps only its last two characters, so MM/YYYY becomes MM/YY.
         ' Years of any other length are kept unchanged.
         If Len(_year) = 4 Then
-            _year = Mid(_year, 3)
+            _year = Strings.Mid(_year, 3)
         End If
         changeExpiredMonth = _month & EXPIRE_SEPARATOR & _year
     End Function

@@ -48,3 +48,16 @@ Public Structure RECT
     Bottom = abottom
   End Sub
 End Structure
+
+''' <summary>
+''' Win32 WINDOWPLACEMENT; public fields so XmlSerializer writes and reads it (winplace.dat).
+''' </summary>
+<Serializable, StructLayout(LayoutKind.Sequential)> _
+Public Structure WINDOWPLACEMENT
+  Public length As Integer
+  Public flags As Integer
+  Public showCmd As Integer
+  Public ptMinPosition As POINT
+  Public ptMaxPosition As POINT
+  Public rcNormalPosition As RECT
+End Structure

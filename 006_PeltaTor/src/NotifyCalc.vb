@@ -1,3 +1,5 @@
+Friend Delegate Sub CalcHandler()
+
 ''' <summary>
 ''' 再計算依頼のNotify用シングルトンクラス
 ''' </summary>

@@ -1,3 +1,5 @@
+Friend Delegate Sub DirtyHandler()
+
 ''' <summary>
 ''' ダーティー状態変更のNotify用シングルトンクラス
 ''' </summary>

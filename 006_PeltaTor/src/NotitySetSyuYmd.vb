@@ -1,3 +1,5 @@
+Friend Delegate Sub SetSyuYmdHandler()
+
 Friend Class NotitySetSyuYmd
     ''' <summary>
     ''' Only one handler is held; assigning replaces the previous one, and SetSyuYmd does nothing

@@ -179,7 +179,7 @@ Partial Public Class OrderDetail
                 detail.Suryo = 1
                 detail.Kingaku = item.Price
                 Select Case item.TaxDiv
-                    Case Data.Item.TaxDivKind._01_Exclude
+                    Case Tortevex.Tsuhan.Data.Item.TaxDivKind._01_Exclude
                         detail.ZeiKbn = ZEIKBN_EXCLUDE
                     Case Else
                         detail.ZeiKbn = ZEIKBN_INCLUDE

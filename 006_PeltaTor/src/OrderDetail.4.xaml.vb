@@ -367,7 +367,7 @@ Partial Public Class OrderDetail
                     ' Any exception from the destination lookup leaves the delivery name empty
                     ' instead of stopping the load.
                     Try
-                        r("送付先名") = _soufuInfo.Item(EmptyToZeroI(row("ITEM_DESTNO").ToString())).Simei
+                        r("送付先名") = _soufuInfo(EmptyToZeroI(row("ITEM_DESTNO").ToString())).Simei
                     Catch
                         r("送付先名") = String.Empty
                     End Try
@@ -385,12 +385,12 @@ Partial Public Class OrderDetail
                 Next
 
                 ' バインドデータ作成
-                Dim d As OrderDetail.Detail = Nothing
+                Dim d As Detail = Nothing
                 ' The bound list is rebuilt from every row in detailData.
                 data.Details.Clear()
 
                 For Each row As DataRow In detailData.Rows
-                    d = New OrderDetail.Detail()
+                    d = New Detail()
                     d.SoufuNo = EmptyToZeroI(row("送付先").ToString())
                     d.ItemId = NullToEmpty(row("商品ID").ToString())
                     d.ItemMei = NullToEmpty(row("商品名").ToString())

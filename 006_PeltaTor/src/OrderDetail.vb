@@ -19,6 +19,8 @@ Partial Public Class OrderDetail
     Private _shop As Shop
     Private _zeiInfo As ZeiInfo
 
+    ' The markup compiler declares these named elements from OrderDetail.xaml.
+#If False Then
     Friend WithEvents txtID As TextBox
     Friend WithEvents cboSource As ComboBox
     Friend WithEvents txtUkeno As TextBox
@@ -42,6 +44,7 @@ Partial Public Class OrderDetail
     Friend WithEvents txtTax As TextBox
     Friend WithEvents txtShipping As TextBox
     Friend WithEvents txtHandling As TextBox
+#End If
 
 #Region "詳細部計算処理"
     ''' <summary>

@@ -55,6 +55,8 @@ Partial Public Class OrderDetail
     Private _loginInfo As LoginInfo = Nothing
     Private _soufuInfo() As SoufuInfo = Nothing
 
+    ' The markup compiler declares these named elements from OrderDetail.xaml.
+#If False Then
     Friend WithEvents lblCustNo As System.Windows.Controls.Label
     Friend WithEvents cboJump As System.Windows.Controls.ComboBox
     Friend WithEvents cboShop_id As System.Windows.Controls.ComboBox
@@ -86,6 +88,7 @@ Partial Public Class OrderDetail
     Friend WithEvents lblZeiRate1Kin As System.Windows.Controls.Label
     Friend WithEvents lblZeiRate1Zei As System.Windows.Controls.Label
     Friend WithEvents lblZeiRate2 As System.Windows.Controls.Label
+#End If
 
     ''' <summary>
     ''' Shared, so the last closed detail window's placement is what later instances see.

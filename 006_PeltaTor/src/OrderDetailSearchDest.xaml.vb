@@ -260,7 +260,7 @@ Public Partial Class OrderDetailSearchDest
     End Sub
 
     Private Sub MakeCustomerData()
-        _customerData = New Data.DataTable
+        _customerData = New DataTable
         _customerData.Columns.Add(CustomerDataColumn.COMPANY, GetType(String))
         _customerData.Columns.Add(CustomerDataColumn.DIVISION, GetType(String))
         _customerData.Columns.Add(CustomerDataColumn.SIMEI, GetType(String))

@@ -1245,7 +1245,7 @@ RETRY:          dlg = New EntryDBPassword()
                     Select Case template.DB_OR_CSV
                         ' Database sources count as unsent when the template's data query returns
                         ' any row.
-                        Case SendTmpl.DBorCSVKind.Sqlce, SendTmpl.DBorCSVKind.SqlServer, SendTmpl.DBorCSVKind.Network
+                        Case SendTmpl.DBorCSVKind.Sqlce, SendTmpl.DBorCSVKind.BEFORE_DB, SendTmpl.DBorCSVKind.Network
                             ConnectDB(template, dbUser)
                             Try
                                 Using dt1 As DataTable = dbUser.Read(mailSend.MakeGetDataSQL())
@@ -1353,9 +1353,9 @@ RETRY:          dlg = New EntryDBPassword()
                 dbUser = New Database(2)
                 dbUser.ConnectionString = dbUser.MakeConnectionString(_template.SEND_DATA)
                 dbUser.Connect()
-            Case SendTmpl.DBorCSVKind.SqlServer
-                ' SqlServer sources share the main connection, which CloseDB therefore leaves
-                ' open.
+            Case SendTmpl.DBorCSVKind.BEFORE_DB
+                ' The program's own DB (BEFORE_DB) shares the main connection, which CloseDB
+                ' therefore leaves open.
                 dbUser = _db
             Case SendTmpl.DBorCSVKind.Network
                 Dim strServerName As String = String.Empty
@@ -1380,7 +1380,7 @@ RETRY:          dlg = New EntryDBPassword()
     Private Sub CloseDB(ByRef _template As SendTmpl, ByRef dbUser As Database)
         ' The shared main connection must stay open, so only separately opened databases are
         ' disconnected.
-        If _template.DB_OR_CSV <> SendTmpl.DBorCSVKind.SqlServer Then
+        If _template.DB_OR_CSV <> SendTmpl.DBorCSVKind.BEFORE_DB Then
             dbUser.Disconnect()
         End If
     End Sub

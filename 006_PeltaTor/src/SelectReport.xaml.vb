@@ -14,10 +14,35 @@ Class SelectReport
     Private m_reportList As List(Of Tortevex.Tsuhan.Data.Report) = Nothing
     Private selectedReportNo As String = Nothing
     Private m_printOption As PrintOption = Nothing
+    Private _db As Tortevex.Tsuhan.Data.Database = Nothing
+    Private _loginInfo As LoginInfo = Nothing
+
+    ''' <summary>
+    ''' The report chosen when the window opens (REPORT_NAME); empty leaves the first one chosen.
+    ''' </summary>
+    Public Property ReportName As String = String.Empty
+
+    ''' <summary>
+    ''' Lists the enabled reports in their order (REPORT.ORD).
+    ''' </summary>
+    Public Sub New(ByRef db As Tortevex.Tsuhan.Data.Database, ByRef logInfo As LoginInfo)
+        InitializeComponent()
+        _db = db
+        _loginInfo = logInfo
+        m_printOption = New PrintOption
+
+        Dim reports As New List(Of Tortevex.Tsuhan.Data.Report)
+        Using dt As DataTable = _db.Read("SELECT [REPORT_NO] FROM [REPORT] WHERE [ENABLED] = 1 ORDER BY [ORD]")
+            For Each dr As DataRow In dt.Rows
+                reports.Add(New Tortevex.Tsuhan.Data.Report(_db, CType(StringLib.EmptyToZeroS(dr("REPORT_NO").ToString), Tortevex.Tsuhan.Data.Report.ReportNo)))
+            Next
+        End Using
+        Setter_Report_List(reports)
+    End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As RoutedEventArgs) Handles btnCancel.Click
         selectedReportNo = Nothing
-        PrintOption = Nothing
+        SelectedPrintOption = Nothing
 
         DialogResult = False
     End Sub
@@ -39,17 +64,19 @@ Class SelectReport
     End Sub
 
     ''' <summary>
-    ''' IsSetteingPrint writes into m_printOption, so PrintOption must be assigned before the user
+    ''' IsSetteingPrint writes into m_printOption, so SelectedPrintOption must be assigned before the user
     ''' confirms. The option fields are written even when the default box is ticked; only after that
-    ''' is PrintOption cleared.
+    ''' is SelectedPrintOption cleared.
     ''' </summary>
     Private Sub btnPrintDecision_Click(sender As Object, e As RoutedEventArgs) Handles btnDecide.Click
 
         If IsSetteingPrint() Then
-            PrintOption = New PrintOption(PrintOption)
+            SelectedPrintOption = New PrintOption(SelectedPrintOption)
         Else
-            PrintOption = Nothing
+            SelectedPrintOption = Nothing
         End If
+
+        ShowSelectPrint()
 
         DialogResult = True
 
@@ -83,6 +110,11 @@ Class SelectReport
         ' Selects the first row, so Setter_Report_List must be given a non-empty list before the
         ' window loads.
         btnFirst_Click(sender, e)
+
+        Dim named As Tortevex.Tsuhan.Data.Report = m_reportList.Find(Function(r) r.Report_name = ReportName)
+        If named IsNot Nothing Then dgReportList.SelectedItem = named
+        dtpFrom.SelectedDate = Today
+        dtpTo.SelectedDate = Today
 
     End Sub
 
@@ -123,7 +155,8 @@ Class SelectReport
 
     '*------------------------------------------------*
     '* 設定：印字オプション
-    Public Property PrintOption As PrintOption
+    ' (named so beside the nested class PrintOption, which VB will not let a property share)
+    Public Property SelectedPrintOption As PrintOption
 
         Set(ByVal value As PrintOption)
 
@@ -148,6 +181,44 @@ Class SelectReport
             dgReportList.Items.Add(row)
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' Opens the orders (or customers) of the chosen report for printing, with this dialog's options;
+    ''' the sales and item lists take the period.
+    ''' </summary>
+    Private Sub ShowSelectPrint()
+        Dim rep As Tortevex.Tsuhan.Data.Report = m_reportList(dgReportList.SelectedIndex)
+        Dim opt As PrintOption = SelectedPrintOption
+        If String.Compare(rep.Other_tbl_name, "CUSTOMER", True) = 0 Then
+            opt.SQL = "SELECT * FROM [CUSTOMER] ORDER BY [顧客NO]"
+        Else
+            opt.SQL = <SQL>
+SELECT
+	[CHUMON].*
+	,[CHUMON_Z].[SOUF_TRANSFER]
+	,[CHUMON_Z].[SOUF_NO]
+	,[CHUMON_Z].[SOUF_COMPANY]
+	,[CHUMON_Z].[SOUF_SIMEI]
+	,[CHUMON].[出荷予定日] AS SYUYMD
+	,(SELECT TOP 1 [ITEM_ID] FROM [CHUMON_D] WHERE [CHUMON_D].[ID] = [CHUMON].[ID] ORDER BY [CHUMON_D].[ITEM_NO]) AS [商品ID1]
+FROM [CHUMON]
+	LEFT OUTER JOIN [CHUMON_Z]
+		ON [CHUMON_Z].[ID] = [CHUMON].[ID]
+ORDER BY
+	[CHUMON].[ID]
+	,[CHUMON_Z].[SOUF_NO]</SQL>.Value.Trim.Replace(vbTab, " ")
+        End If
+        opt._itemlist.FromDate = dtpFrom.SelectedDate
+        opt._itemlist.ToDate = dtpTo.SelectedDate
+        opt._uriageList.FromDate = dtpFrom.SelectedDate
+        opt._uriageList.ToDate = dtpTo.SelectedDate
+
+        Dim win As New SelectPrint(_db, _loginInfo)
+        win.Owner = Me
+        win.SetterReport(rep)
+        win.SetterPrintOption(opt)
+        win.ShowDialog()
     End Sub
 
     ''' <summary>

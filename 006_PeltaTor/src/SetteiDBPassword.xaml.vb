@@ -89,7 +89,7 @@ Public Class SetteiDBPassword
 			Dim pwd As String = String.Empty
 			' An empty password is stored as an empty string rather than encrypted.
 			If Not String.IsNullOrEmpty(txtPassword.Password) Then
-				pwd = modBf.bfEncrypt("BF_KEY_PLACEHOLDER", txtPassword.Password)
+				pwd = modBf.bfEncrypt("YOUR_DB_PASSWORD_KEY", txtPassword.Password)
 			End If
 			CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, pwd, "UserId")
 

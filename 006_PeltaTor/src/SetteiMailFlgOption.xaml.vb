@@ -178,8 +178,8 @@ Public Class SetteiMailFlgOption
     Private Function GetComboBoxText(ByRef cbo As System.Windows.Controls.ComboBox) As String
         Dim result As String = String.Empty
         If cbo.SelectedItem IsNot Nothing Then
-            ' SelectedValue is the item's ShopId because the XAML sets SelectedValuePath, not the
-            ' ShopRyaku text that is displayed.
+            ' SelectedValue is the item's ID because the XAML sets SelectedValuePath, not the
+            ' Name (SHOP_RYAKU) that is displayed.
             result = StringLib.NullToEmpty(DirectCast(cbo.SelectedValue, String))
         Else
             ' With no selected item, the typed text of the combo box is used as the shop id.

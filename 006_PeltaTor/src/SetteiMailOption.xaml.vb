@@ -16,13 +16,13 @@ Public Class SetteiMailOption
         Dim tempPop3Client As New Pop3Client()
         ' The stored timeout is in milliseconds and the screen shows seconds. When nothing is
         ' stored, the Pop3Client default is used. Example: 30000 stored shows as 30.
-        Me.txtTimeout.Text = (Common.StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegKeyTimeoutML, tempPop3Client.Timeout.ToString())) / 1000).ToString()
+        Me.txtTimeout.Text = (Common.StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Setting.REGKEY.RegTimeOut, tempPop3Client.Timeout.ToString())) / 1000).ToString()
         ' Any nonzero stored value checks the box, not only 1.
-        Me.chkNotAttach.IsChecked = (Common.StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoAttach, "0")) <> 0)
+        Me.chkNotAttach.IsChecked = (Common.StringLib.EmptyToZeroI(CommonClass.GetSettingValue(Setting.REGKEY.RegNoAttach, "0")) <> 0)
         ' WaitMailCount and WaitTime share the RegNoSelect key under different value names, and
         ' both default to "0".
-        Me.txtWaitMailCount.Text = CommonClass.GetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoSelect, "0", "WaitMailCount")
-        Me.txtWaitTime.Text = CommonClass.GetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoSelect, "0", "WaitTime")
+        Me.txtWaitMailCount.Text = CommonClass.GetSettingValue(Setting.REGKEY.RegNoSelect, "0", "WaitMailCount")
+        Me.txtWaitTime.Text = CommonClass.GetSettingValue(Setting.REGKEY.RegNoSelect, "0", "WaitTime")
     End Sub
 
 #Region "イベント"
@@ -37,10 +37,10 @@ Public Class SetteiMailOption
 
             ' Seconds entered are saved as milliseconds. Example: 30 becomes 30000. An empty box
             ' saves 0.
-            CommonClass.SetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegKeyTimeoutML, (Common.StringLib.EmptyToZeroI(Me.txtTimeout.Text) * 1000).ToString())
-            CommonClass.SetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoAttach, If(Me.chkNotAttach.IsChecked = True, "1", "0"))
-            CommonClass.SetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoSelect, (Common.StringLib.EmptyToZeroI(Me.txtWaitMailCount.Text)).ToString(), "WaitMailCount")
-            CommonClass.SetSettingValue(Tortevex.Tsuhan.Common.Setting.REGKEY.RegNoSelect, (Common.StringLib.EmptyToZeroI(Me.txtWaitTime.Text)).ToString(), "WaitTime")
+            CommonClass.SetSettingValue(Setting.REGKEY.RegTimeOut, (Common.StringLib.EmptyToZeroI(Me.txtTimeout.Text) * 1000).ToString())
+            CommonClass.SetSettingValue(Setting.REGKEY.RegNoAttach, If(Me.chkNotAttach.IsChecked = True, "1", "0"))
+            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, (Common.StringLib.EmptyToZeroI(Me.txtWaitMailCount.Text)).ToString(), "WaitMailCount")
+            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, (Common.StringLib.EmptyToZeroI(Me.txtWaitTime.Text)).ToString(), "WaitTime")
         Catch ex As Exception
             MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
             ' On an error the dialog stays open. Values written before the failing call remain

@@ -1075,6 +1075,100 @@ Partial Public Class SetteiSendTmplDetail
     End Sub
 
     ''' <summary>
+    ''' 画面の内容をテンプレートに登録する。新しいテンプレートは有効とし、並び順は最後にする。
+    ''' </summary>
+    Private Sub UpdateData()
+        Dim values As New List(Of Database.Parameter)
+        Dim add As Action(Of String, Database.ParameterTypeKind, Object) =
+            Sub(name, type, value) values.Add(New Database.Parameter("@" & name, type, value))
+        Dim str As Database.ParameterTypeKind = Database.ParameterTypeKind.NVarchar
+        Dim int As Database.ParameterTypeKind = Database.ParameterTypeKind.Int
+
+        ' DB_OR_CSV の値は DisplayData と同じ(1 データベース, 2 CSV, 3 エクセル, 4 つはん, 5 SQLServer)
+        Select Case SelectedInput()
+            Case InputKind.Access
+                add("DB_OR_CSV", int, 1)
+                add("SEND_DATA", str, txtMDBPath.Text)
+                add("SEND_TABLE", str, CStr(cboMDBTable.SelectedValue))
+                add("CSV_TOUT", int, 0)
+            Case InputKind.CSV
+                add("DB_OR_CSV", int, 2)
+                add("SEND_DATA", str, txtCsvPath.Text)
+                add("SEND_TABLE", str, String.Empty)
+                add("CSV_TOUT", int, If(chkCsvExistHeader.IsChecked = True, 1, 0))
+            Case InputKind.Excel
+                add("DB_OR_CSV", int, 3)
+                add("SEND_DATA", str, txtExcelPath.Text)
+                add("SEND_TABLE", str, CStr(cboExcelTable.SelectedValue))
+                add("CSV_TOUT", int, If(chkExcelExistHeader.IsChecked = True, 1, 0))
+            Case InputKind.Tsuhan
+                add("DB_OR_CSV", int, 4)
+                add("SEND_DATA", str, String.Empty)
+                add("SEND_TABLE", str, CStr(cboTsuhanTable.SelectedValue))
+                add("CSV_TOUT", int, 0)
+            Case InputKind.SQLServer
+                add("DB_OR_CSV", int, 5)
+                add("SEND_DATA", str, txtSQLServerName.Text & COMP_DB_NAME_SEPARATOR & txtSQLDbName.Text)
+                add("SEND_TABLE", str, CStr(cboSQLTable.SelectedValue))
+                add("CSV_TOUT", int, 0)
+        End Select
+        add("USER", str, txtSQLUserName.Text)
+        add("PASS", str, txtSQLPasswd.Password)
+        add("EXCEL_AUTO", int, If(optInputExcel.IsChecked = True AndAlso chkExcelAuto.IsChecked = True, 1, 0))
+        add("START_ROW", int, If(String.IsNullOrEmpty(txtExcelStart.Text), DBNull.Value, CObj(StringLib.EmptyToZeroI(txtExcelStart.Text))))
+        add("END_ROW", int, If(String.IsNullOrEmpty(txtExcelEnd.Text), DBNull.Value, CObj(StringLib.EmptyToZeroI(txtExcelEnd.Text))))
+
+        add("TO_ITEM", str, CStr(cboTo_item.SelectedValue))
+        add("TO_DISTINCT", int, If(chkTo_distinct.IsChecked = True, 1, 0))
+        add("EXTR_ITEM", str, CStr(cboExtrItem.SelectedValue))
+        add("EXTR_TYPE", int, StringLib.EmptyToZeroI(CStr(cboExtrType.SelectedValue)))
+        add("EXTR_DATA", str, txtExtrData.Text)
+        add("EXTR_OPE", str, CStr(cboExtrOpe.SelectedValue))
+        add("EXTR_ITEM2", str, CStr(cboExtrItem2.SelectedValue))
+        add("EXTR_TYPE2", int, StringLib.EmptyToZeroI(CStr(cboExtrType2.SelectedValue)))
+        add("EXTR_DATA2", str, txtExtrData2.Text)
+        add("EXTR_OPE2", str, CStr(cboExtrOpe2.SelectedValue))
+        add("EXTR_ITEM3", str, CStr(cboExtrItem3.SelectedValue))
+        add("EXTR_TYPE3", int, StringLib.EmptyToZeroI(CStr(cboExtrType3.SelectedValue)))
+        add("EXTR_DATA3", str, txtExtrData3.Text)
+        add("EXTR_OPE3", str, CStr(cboExtrOpe3.SelectedValue))
+        add("SENT_FLD", str, CStr(cboSentFld.SelectedValue))
+        add("SENT_TYPE", int, StringLib.EmptyToZeroI(CStr(cboSentType.SelectedValue)))
+        add("SENT_VALUE", str, txtSentValue.Text)
+
+        add("SUBJECT", str, txtSubject.Text)
+        add("HTML_MAIL", int, If(chkHtml_mail.IsChecked = True, 1, 0))
+        add("BODY", Database.ParameterTypeKind.NText, txtBody.Text)
+        add("ATTACH_FILE", str, txtAttachFile.Text)
+        add("ACCOUNT_ID", str, CStr(cboAccount.SelectedValue))
+        add("CC_ADDRESS", str, txtCc.Text)
+        add("BCC_ADDRESS", str, txtBcc.Text)
+        add("REPLY_ADDRESS", str, txtReply.Text)
+        add("NOTSENT", int, If(chkNotSent.IsChecked = True, 1, 0))
+
+        Dim names As New List(Of String)
+        For Each p As Database.Parameter In values
+            names.Add(p.Name.Substring(1))
+        Next
+        add("TEMPLATE_ID", str, _templateId)
+
+        Dim sql As String
+        Using dt As DataTable = _db.Read("SELECT [TEMPLATE_ID] FROM [SENDTMPL] WHERE [TEMPLATE_ID] = @TEMPLATE_ID", {values.Last()})
+            If 0 < dt.Rows.Count Then
+                sql = "UPDATE [SENDTMPL] SET " & String.Join(", ", names.Select(Function(n) "[" & n & "] = @" & n)) & " WHERE [TEMPLATE_ID] = @TEMPLATE_ID"
+            Else
+                Using dtOrd As DataTable = _db.Read("SELECT MAX([ORD]) FROM [SENDTMPL]")
+                    add("ORD", int, StringLib.EmptyToZeroI(dtOrd.Rows(0).Item(0).ToString()) + 1)
+                End Using
+                add("ENABLED", int, 1)
+                names.AddRange({"TEMPLATE_ID", "ORD", "ENABLED"})
+                sql = "INSERT INTO [SENDTMPL]([" & String.Join("], [", names) & "]) VALUES(@" & String.Join(", @", names) & ")"
+            End If
+        End Using
+        _db.Execute(sql, values.ToArray())
+    End Sub
+
+    ''' <summary>
     ''' 登録前入力チェック
     ''' </summary>
     ''' <returns></returns>

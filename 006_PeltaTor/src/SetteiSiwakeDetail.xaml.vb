@@ -1263,6 +1263,102 @@ Public Partial Class SetteiSiwakeDetail
         End Try
     End Sub
 
+    ''' <summary>
+    ''' 画面の内容を仕訳設定(SIWAKE)と項目(FIELD)に登録する。新しい仕訳設定は有効とする。
+    ''' </summary>
+    Private Sub UpdateData()
+        Dim values As New List(Of Database.Parameter)
+        Dim add As Action(Of String, Database.ParameterTypeKind, Object) =
+            Sub(name, type, value) values.Add(New Database.Parameter("@" & name, type, value))
+        Dim str As Database.ParameterTypeKind = Database.ParameterTypeKind.NVarchar
+        Dim int As Database.ParameterTypeKind = Database.ParameterTypeKind.Int
+
+        ' DB_OR_CSV の値は DisplayData と同じ(1 Access, 2 CSV, 3 Excel, 4 通販データベース, 5 SQL Server)
+        Select Case SelectedOutput()
+            Case OutputKind.Access
+                add("DB_OR_CSV", int, 1)
+                add("DB_PATH", str, txtMDBPath.Text)
+                add("TBL_NAME", str, CType(cboMDBTable.SelectedValue, String))
+                add("OVERWRITE", int, If(chkMDBDuplicate.IsChecked = True, 1, 0))
+            Case OutputKind.CSV
+                add("DB_OR_CSV", int, 2)
+                add("CSV_PATH", str, txtCsvPath.Text)
+                add("CSV_TOUT", int, If(chkCsvInsertHeader.IsChecked = True, 1, 0))
+                add("CSV_APPEND", int, If(chkCsvAppend.IsChecked = True, 1, 0))
+            Case OutputKind.Excel
+                add("DB_OR_CSV", int, 3)
+                add("DB_PATH", str, txtExcelPath.Text)
+                ' シート名は入力もできる
+                add("TBL_NAME", str, If(CType(cboExcelTable.SelectedValue, String), cboExcelTable.Text))
+                add("CSV_TOUT", int, If(chkExcelInsertHeader.IsChecked = True, 1, 0))
+                add("CSV_APPEND", int, If(chkExcelAppend.IsChecked = True, 1, 0))
+            Case OutputKind.Tsuhan
+                add("DB_OR_CSV", int, 4)
+                add("TBL_NAME", str, CType(cboTsuhanTable.SelectedValue, String))
+                add("OVERWRITE", int, If(chkTsuhanDuplicate.IsChecked = True, 1, 0))
+            Case OutputKind.SQLServer
+                add("DB_OR_CSV", int, 5)
+                add("DB_PATH", str, txtSQLServerName.Text & COMP_DB_NAME_SEPARATOR & txtSQLDbName.Text)
+                add("TBL_NAME", str, CType(cboSQLTable.SelectedValue, String))
+                add("USER", str, txtSQLUserName.Text)
+                add("PASS", str, txtSQLPasswd.Password)
+        End Select
+
+        ' 仕訳形式は DisplayData と同じ(0 区切り文字, 10 自由形式, 11 本文, 特殊形式はそのTag)
+        If optSplitExtra.IsChecked = True Then
+            add("SIWAKE_TYPE", int, StringLib.EmptyToZeroI(cboSplitExtra.SelectedValue.ToString()))
+        Else
+            add("SIWAKE_TYPE", int, If(optSplitFreeline.IsChecked = True, 10, If(optSplitBody.IsChecked = True, 11, 0)))
+        End If
+        add("SPLIT_CHAR", str, txtSplitChar.Text)
+        add("SPLITC_CRLF", int, If(chkExistLF.IsChecked = True, 1, 0))
+        add("KART_ITEM", Database.ParameterTypeKind.NText, txtPattern.Text)
+        add("COND_FROM", str, txtFromCond.Text)
+        add("OPE_FROM", str, CType(cboFromOpe.SelectedValue, String))
+        add("COND_TO", str, txtToCond.Text)
+        add("OPE_TO", str, CType(cboToOpe.SelectedValue, String))
+        add("COND_SUBJECT", str, txtSubjectCond.Text)
+        add("OPE_SUBJECT", str, CType(cboSubjectOpe.SelectedValue, String))
+
+        ' 有効フラグを残すため、既存の設定は削除せず更新する
+        Dim isExist As Boolean
+        Using dt As DataTable = _db.Read("SELECT [FMT_NAME] FROM [SIWAKE] WHERE [FMT_NAME] = @FMT_NAME",
+                                         {New Database.Parameter("@FMT_NAME", str, _fmtName)})
+            isExist = 0 < dt.Rows.Count
+        End Using
+        If Not isExist Then add("ENABLED", int, 1)
+        Dim names As New List(Of String)
+        For Each p As Database.Parameter In values
+            names.Add(p.Name.Substring(1))
+        Next
+        add("FMT_NAME", str, _fmtName)
+        If isExist Then
+            _db.Execute("UPDATE [SIWAKE] SET " & String.Join(", ", names.Select(Function(n) "[" & n & "] = @" & n)) & " WHERE [FMT_NAME] = @FMT_NAME", values.ToArray())
+        Else
+            names.Add("FMT_NAME")
+            _db.Execute("INSERT INTO [SIWAKE]([" & String.Join("], [", names) & "]) VALUES(@" & String.Join(", @", names) & ")", values.ToArray())
+        End If
+
+        ' 項目は入れ替える。メール項目名称の無い行(空行)は登録しない
+        Dim fmt As New Database.Parameter("@FMT_NAME", str, _fmtName)
+        _db.Execute("DELETE FROM [FIELD] WHERE [FMT_NAME] = @FMT_NAME", {fmt})
+        Dim ord As Integer = 0
+        For Each item As SetteiSiwakeDetailField In data.Fields
+            If String.IsNullOrEmpty(item.ItemName) Then Continue For
+            ord += 1
+            _db.Execute("INSERT INTO [FIELD]([FMT_NAME], [ORD], [ITEM_NAME], [DB_ITEM_NAME], [ITEM_TYPE], [MULTILINE], [OTHER_TABLE], [SECTION]) " &
+                        "VALUES(@FMT_NAME, @ORD, @ITEM_NAME, @DB_ITEM_NAME, @ITEM_TYPE, @MULTILINE, @OTHER_TABLE, @SECTION)", {
+                        fmt,
+                        New Database.Parameter("@ORD", int, ord),
+                        New Database.Parameter("@ITEM_NAME", str, item.ItemName),
+                        New Database.Parameter("@DB_ITEM_NAME", str, item.DbItemName),
+                        New Database.Parameter("@ITEM_TYPE", int, If(item.ItemType.HasValue, CObj(CInt(item.ItemType.Value)), DBNull.Value)),
+                        New Database.Parameter("@MULTILINE", int, If(item.Multiline, 1, 0)),
+                        New Database.Parameter("@OTHER_TABLE", str, item.OtherTable),
+                        New Database.Parameter("@SECTION", str, If(String.IsNullOrEmpty(item.Section), FIELD_SECTION_NOTHING, item.Section))})
+        Next
+    End Sub
+
 #End Region
 
 #Region "確定前チェック"

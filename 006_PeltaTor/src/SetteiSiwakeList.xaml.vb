@@ -170,7 +170,7 @@ Partial Public Class SetteiSiwakeList
 	Private Sub btnEdit_Click(sender As Object, e As RoutedEventArgs) Handles btnEdit.Click
 
 		'選択行取得
-		Dim selectedRowView As Data.DataRowView = CType(grdList.SelectedItem, Data.DataRowView)
+		Dim selectedRowView As System.Data.DataRowView = CType(grdList.SelectedItem, System.Data.DataRowView)
 
 		'選択されていない場合は終了
 		If (selectedRowView Is Nothing) Then Exit Sub
@@ -205,7 +205,7 @@ Partial Public Class SetteiSiwakeList
 		Dim SQL As XNamespace = ""
 
 		'選択行取得
-		Dim selectedRowView As Data.DataRowView = CType(grdList.SelectedItem, Data.DataRowView)
+		Dim selectedRowView As System.Data.DataRowView = CType(grdList.SelectedItem, System.Data.DataRowView)
 
 		'選択されていない場合は終了
 		If (selectedRowView Is Nothing) Then Exit Sub
@@ -251,7 +251,7 @@ Partial Public Class SetteiSiwakeList
 	Private Sub Row_DoubleClick(sender As Object, e As Input.MouseEventArgs)
 
 		'選択行取得
-		Dim selectedRowView As Data.DataRowView = CType(grdList.SelectedItem, Data.DataRowView)
+		Dim selectedRowView As System.Data.DataRowView = CType(grdList.SelectedItem, System.Data.DataRowView)
 
 		'選択されていない場合は終了
 		If (selectedRowView Is Nothing) Then Exit Sub
@@ -293,7 +293,7 @@ Partial Public Class SetteiSiwakeList
 	Private Sub btnDelete_Click(sender As Object, e As RoutedEventArgs) Handles btnDelete.Click
 
 		'選択行取得
-		Dim selectedRowView As Data.DataRowView = CType(grdList.SelectedItem, Data.DataRowView)
+		Dim selectedRowView As System.Data.DataRowView = CType(grdList.SelectedItem, System.Data.DataRowView)
 
 		'選択されていない場合は終了
 		If (selectedRowView Is Nothing) Then Exit Sub
@@ -349,7 +349,7 @@ Partial Public Class SetteiSiwakeList
 	Private Sub btnCopy_Click(sender As Object, e As RoutedEventArgs) Handles btnCopy.Click
 
     '選択行取得
-    Dim selectedRowView As Data.DataRowView = CType(grdList.SelectedItem, Data.DataRowView)
+    Dim selectedRowView As System.Data.DataRowView = CType(grdList.SelectedItem, System.Data.DataRowView)
 
     '選択されていない場合は終了
     If (selectedRowView Is Nothing) Then Exit Sub

@@ -87,7 +87,7 @@ Partial Public Class rptLabel12_Mikomi
         XmlDoc = New XDocument( _
             New XElement(nsSQL, _
                          "" & vbLf & "" & _
-                         "SELECT [CUSTOMER].*, [WK_CUSTOMER].*" & vbLf & "" & _
+                         "SELECT [CUSTOMER].*, [CUSTOMER].[顧客会社名] AS [COMPANY], [WK_CUSTOMER].*" & vbLf & "" & _
                          "FROM [WK_CUSTOMER]" & vbLf & "" & vbTab & "" & _
                          "INNER JOIN [CUSTOMER]" & vbLf & "" & vbTab & "" & _
                          "ON [CUSTOMER].[顧客NO] = [WK_CUSTOMER].[CUSTOMER_NO]" & vbLf & "" & _

@@ -18,7 +18,7 @@ Partial Public Class rptTELDARASeikyu
     'JANコード　先方での設定された2バイトコード
 
     '医療費金額　5万円以上の場合　1文字立てる
-    Const INSI_LEVEL As Long = 50000
+    ' INSI_LEVEL (50000) is declared once, in rptTELDARASeikyu.vb.
 
     ''' <summary>
     ''' バーコードの設定

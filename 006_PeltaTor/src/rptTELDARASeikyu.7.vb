@@ -9,7 +9,7 @@ Partial Public Class rptTELDARASeikyu
     ''' pass totals each billing group and stores the totals on the group's rows. The second pass
     ''' writes one work-table row per ten items, each carrying its group's totals.
     ''' </summary>
-    Private Function MakeWorkTable() As Boolean
+    Friend Function MakeWorkTable() As Boolean
         Dim FirstID As Byte
         Dim RowChumon As DataRow
         Dim WkChumon As DataTable

@@ -47,7 +47,7 @@ Partial Public Class rptTELDARASeikyu
     Private mintTeldaraShopId As Integer
     Private mintCfgFontSize As Integer
     Private mbytNoshiDisp As Byte
-    Private mbytNoCSDisp As Byte
+    Friend mbytNoCSDisp As Byte
     ''' <summary>
     ''' Bare file name with no directory, so the folder it is read from depends on where the caller
     ''' resolves it.

@@ -34,7 +34,7 @@ Class Common
     End Function
 
     Public Function MakeHttpWebRequest(ByVal url As String, ByVal contentLength As Integer) As Net.HttpWebRequest
-        Dim wreq As Net.HttpWebRequest = DirectCast(Net.WebRequest.Create(url), Net.HttpWebRequest)
+        Dim wreq As Net.HttpWebRequest = DirectCast(Net.WebRequest.Create(Constant.ChangeBaseUrl(url)), Net.HttpWebRequest)
 
         wreq.Method = "POST"
         wreq.Timeout = Timeout

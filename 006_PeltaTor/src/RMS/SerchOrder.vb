@@ -8,8 +8,8 @@ Namespace RMS
         Public Property FromDate As Date = Date.MinValue
         Public Property ToDate As Date = Date.MaxValue
         Public Property EndPoint As String = "https://api.rms.rakuten.co.jp/es/2.0/order/searchOrder/"
-        Public Property OutputRequestFunc As [Delegate] = Nothing
-        Public Property OutputResponseFunc As [Delegate] = Nothing
+        Public Property OutputRequestFunc As [Delegate] = Nothing Implements ICommon.OutputRequestFunc
+        Public Property OutputResponseFunc As [Delegate] = Nothing Implements ICommon.OutputResponseFunc
 
         Public Sub New(ByRef com As Common)
             _common = com

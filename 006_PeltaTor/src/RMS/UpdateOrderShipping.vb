@@ -23,8 +23,8 @@ Namespace RMS
         ''' </summary>
         Public Property DeliveryInfo As New Dictionary(Of Integer, DeliveryInfoClass)
 
-        Public Property OutputRequestFunc As [Delegate] = Nothing
-        Public Property OutputResponseFunc As [Delegate] = Nothing
+        Public Property OutputRequestFunc As [Delegate] = Nothing Implements ICommon.OutputRequestFunc
+        Public Property OutputResponseFunc As [Delegate] = Nothing Implements ICommon.OutputResponseFunc
 
         Public Sub New(ByRef com As Common)
             _common = com

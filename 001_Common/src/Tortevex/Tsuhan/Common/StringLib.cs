@@ -7,7 +7,9 @@ namespace Tortevex.Tsuhan.Common
 {
     /// <summary>
     /// 文字列ライブラリ
+    /// A VB module to VB callers: files that import Tortevex.Tsuhan.Common call its members bare.
     /// </summary>
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
     public static class StringLib
     {
         /// <summary>

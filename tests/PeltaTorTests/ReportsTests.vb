@@ -1,0 +1,74 @@
+Imports System.IO
+Imports PeltaTor
+Imports Tortevex.Tsuhan.Common
+Imports Xunit
+
+''' <summary>
+''' The report format file (帳票レイアウト, *.itrf): RptFmtParser reads it into rows, RptFmtMaker
+''' (ReportFormat.vb) writes the rows back in the same form.
+''' </summary>
+Public Class ReportsTests
+
+    <Fact>
+    Public Sub FormatFileReadsAndWritesBack()
+        Dim text As String =
+            "<name=納品書A4>" & vbCrLf & vbCrLf &
+            "<section=PageHeader>" & vbCrLf &
+            vbTab & "<field=lblTitle>" & vbCrLf &
+            vbTab & vbTab & "<title>表題</title>" & vbCrLf &
+            vbTab & vbTab & "<text>納　品　書</text>" & vbCrLf &
+            vbTab & vbTab & "<visible>1</visible>" & vbCrLf &
+            vbTab & vbTab & "<fontname>ＭＳ 明朝</fontname>" & vbCrLf &
+            vbTab & vbTab & "<fontsize>14</fontsize>" & vbCrLf &
+            vbTab & vbTab & "<width>2.5</width>" & vbCrLf &
+            vbTab & vbTab & "<left>1.25</left>" & vbCrLf &
+            vbTab & vbTab & "<top>1.5</top>" & vbCrLf &
+            vbTab & "</field>" & vbCrLf &
+            "</section>" & vbCrLf &
+            "<section=Detail>" & vbCrLf &
+            vbTab & "<field=lblMemo>" & vbCrLf &
+            vbTab & vbTab & "<visible>0</visible>" & vbCrLf &
+            vbTab & vbTab & "<fontsize>9</fontsize>" & vbCrLf &
+            vbTab & vbTab & "<left>0</left>" & vbCrLf &
+            vbTab & vbTab & "<top>3.75</top>" & vbCrLf &
+            vbTab & "</field>" & vbCrLf &
+            "</section>" & vbCrLf
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itrf")
+        File.WriteAllText(path, text, New ShiftJis().Encoding)
+        Try
+            Dim parser As New RptFmtParser
+            parser.fileName = path
+            Dim rows() As RptFmtRow = Nothing
+            Assert.Equal(1, parser.Parse(rows))
+            Assert.Equal("納品書A4", parser.formatName)
+
+            Assert.Equal({"PageHeader", "lblTitle", "表題", "納　品　書", "ＭＳ 明朝"},
+                         {rows(0).Section, rows(0).Name, rows(0).Title, rows(0).Text, rows(0).FontName})
+            Assert.Equal(14, rows(0).FontSize)
+            Assert.Equal(2.5F, rows(0).Width)
+            Assert.Equal(1.25F, rows(0).Left)
+            Assert.Equal(1.5F, rows(0).Top)
+            Assert.True(rows(0).Visible)
+            Assert.Equal({"Detail", "lblMemo"}, {rows(1).Section, rows(1).Name})
+            Assert.False(rows(1).Visible)
+            Assert.Equal(3.75F, rows(1).Top)
+
+            Dim written As String = Nothing
+            Call New RptFmtMaker().Make(parser.formatName, rows, written)
+            Assert.Equal(text, written)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MissingFormatFileGivesNoRows()
+        Dim parser As New RptFmtParser
+        Dim rows() As RptFmtRow = Nothing
+        Assert.Equal(-1, parser.Parse(rows))
+        parser.fileName = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itrf")
+        Assert.Equal(-1, parser.Parse(rows))
+        Assert.Equal(String.Empty, parser.formatName)
+    End Sub
+
+End Class
