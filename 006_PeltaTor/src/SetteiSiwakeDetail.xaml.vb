@@ -814,7 +814,7 @@ Public Partial Class SetteiSiwakeDetail
                         Call GetColumnNames()
 
                         ' Split types are 0 for split character, 10 for 自由形式 and 11 for 本文. Any
-                        ' other value is taken as the Tag of a 特殊形式 item ("1" to "9") and selected
+                        ' other value is taken as the Tag of a 特殊形式 item ("1" to "9", "12") and selected
                         ' through SelectedValuePath="Tag".
                         Select Case StringLib.EmptyToZeroI(.Item("SIWAKE_TYPE").ToString())
                             Case 0
@@ -1001,7 +1001,7 @@ Public Partial Class SetteiSiwakeDetail
             If optSplitChar.IsChecked = True Then
                 siwake.SIWAKE_TYPE = 0
             ElseIf optSplitExtra.IsChecked = True Then
-                ' The 特殊形式 item's Tag string ("1" to "9") becomes SIWAKE_TYPE, the same code
+                ' The 特殊形式 item's Tag string ("1" to "9", "12") becomes SIWAKE_TYPE, the same code
                 ' DisplayData reads back.
                 siwake.SIWAKE_TYPE = StringLib.EmptyToZeroB(cboSplitExtra.SelectedValue.ToString())
             ElseIf optSplitFreeline.IsChecked = True Then
