@@ -323,7 +323,7 @@ Public Class ShipmentPlanList
                         sql.Length = 0
                         sql.Append("UPDATE [CHUMON_D] SET")
                         sql.Append(" ITEM_SYUKKA = 1")
-                        sql.AppendFormat(",[ITEM_SYUDATE] = '{0}'", _db.Escape(det.SyuDate.Value.ToString("yyyy/MM/dd")))
+                        sql.Append(If(det.SyuDate Is Nothing, ",[ITEM_SYUDATE] = NULL", String.Format(",[ITEM_SYUDATE] = '{0}'", _db.Escape(det.SyuDate.Value.ToString("yyyy/MM/dd")))))
                         sql.AppendFormat(" WHERE [ID] = {0}", det.ID)
                         sql.AppendFormat(" AND [ITEM_DESTNO] = {0}", det.SoufuNo)
                         .Execute(sql.ToString())
