@@ -1441,6 +1441,24 @@ RETRY:          dlg = New EntryDBPassword()
 
     End Sub
 
+    Private Sub mnuPrintKiwami_Click(sender As Object, e As RoutedEventArgs) Handles mnuPrintKiwami.Click
+        Dim dlg As New PrintKiwami(_db, _loginInfo)
+        dlg.Owner = Me
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub mnuSettingReport_Click(sender As Object, e As RoutedEventArgs) Handles mnuSettingReport.Click
+        Dim dlg As New SettingReport(_db)
+        dlg.Owner = Me
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub mnuSetteiReportFormat_Click(sender As Object, e As RoutedEventArgs) Handles mnuSetteiReportFormat.Click
+        Dim dlg As New SetteiReportFormat
+        dlg.Owner = Me
+        dlg.ShowDialog()
+    End Sub
+
     Private Sub mnuSetteiTransfer_Click(sender As Object, e As RoutedEventArgs) Handles mnuSetteiTransfer.Click
         Dim dlg As New SetteiTransfer(_db)
         dlg.Owner = Me
