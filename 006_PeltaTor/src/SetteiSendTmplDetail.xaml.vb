@@ -975,7 +975,7 @@ Partial Public Class SetteiSendTmplDetail
                         cboExtrType.SelectedIndex = StringLib.EmptyToZeroI(dr("EXTR_TYPE").ToString) - 1
                         txtExtrData.Text = StringLib.NullToEmpty(dr("EXTR_DATA").ToString)
                         ' The operator is matched against the OpeItems strings, such as "=" or
-                        ' "<>".
+                        ' "!".
                         cboExtrOpe.SelectedValue = StringLib.NullToEmpty(dr("EXTR_OPE").ToString)
                     End If
 

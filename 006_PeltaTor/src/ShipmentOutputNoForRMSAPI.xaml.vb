@@ -145,7 +145,7 @@ Partial Public Class ShipmentOutputNoForRMSAPI
                 shopList.Add(New ShopData(StringLib.NullToEmpty(row("SHOP_ID").ToString), StringLib.NullToEmpty(row("SHOP_NAME").ToString)))
             Next
         End Using
-        ' Each item must expose ShopName and ShopId, because the XAML binds DisplayMemberPath and
+        ' Each item must expose Name and ID, because the XAML binds DisplayMemberPath and
         ' SelectedValuePath to those names.
         Me.cboShop_id.ItemsSource = shopList
 

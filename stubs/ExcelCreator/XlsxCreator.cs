@@ -193,7 +193,7 @@ namespace AdvanceSoftware.ExcelCreator.Xlsx
             set { _cell.Value = value ?? string.Empty; }
         }
 
-        /// <summary>Text as String, numbers, dates and times as Double, TRUE/FALSE as Boolean, a blank cell as Nothing.</summary>
+        /// <summary>Text as String, numbers, dates and times as Double, TRUE/FALSE as Boolean, a blank cell as an empty string (callers take CStr(.Value).Length).</summary>
         public object Value
         {
             get
@@ -201,7 +201,7 @@ namespace AdvanceSoftware.ExcelCreator.Xlsx
                 XLCellValue v = _cell.Value;
                 switch (v.Type)
                 {
-                    case XLDataType.Blank: return null;
+                    case XLDataType.Blank: return string.Empty;
                     case XLDataType.Boolean: return v.GetBoolean();
                     case XLDataType.Number: return v.GetNumber();
                     case XLDataType.DateTime: return v.GetDateTime().ToOADate();

@@ -33,11 +33,15 @@ namespace System.Data.SqlServerCe
 
         internal static void RegisterFunctions()
         {
-            if (_registered) return;
-            SqliteFunction.RegisterFunction(typeof(GetDate));
-            SqliteFunction.RegisterFunction(typeof(NewId));
-            SqliteFunction.RegisterFunction(typeof(ConvertTo));
-            _registered = true;
+            // Tests open connections on several threads; SQLite's function list is shared and not thread-safe.
+            lock (typeof(SqlCeDialect))
+            {
+                if (_registered) return;
+                SqliteFunction.RegisterFunction(typeof(GetDate));
+                SqliteFunction.RegisterFunction(typeof(NewId));
+                SqliteFunction.RegisterFunction(typeof(ConvertTo));
+                _registered = true;
+            }
         }
 
         [SqliteFunction(Name = "GETDATE", Arguments = 0, FuncType = FunctionType.Scalar)]
