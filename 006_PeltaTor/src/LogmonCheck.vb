@@ -44,7 +44,7 @@ Class LogmonCheck
       output = <SQL>
 SELECT
 	*
-FROM [LOGMAN]
+FROM [LOGMON]
 WHERE [CMP_NAME] = '<%= _db.Escape(cmpName) %>'
 								</SQL>
       sql = output.Value.Trim()

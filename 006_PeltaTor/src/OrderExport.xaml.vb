@@ -633,6 +633,11 @@ Public Class OrderExport
 						End Using
 				End Select
 			End Using
+
+			' 出力した注文は「未抽出のみ」の対象から外れる
+			For Each row As DataRow In dt.Rows
+				_db.Execute("UPDATE [CHUMON] SET [出力区分] = 1 WHERE [ID] = @ID", {New Database.Parameter("@ID", Database.ParameterTypeKind.Int, StringLib.EmptyToZeroI(row("ID").ToString))})
+			Next
 		End Using
 	End Sub
 

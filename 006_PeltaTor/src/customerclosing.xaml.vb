@@ -80,7 +80,7 @@ Public Class CustomerClosing
             MessageBoxEx.Show(Me, "終了しました。", Me.Title, MessageBoxButton.OK, MessageBoxImage.Information)
         Catch ex As Exception
             _db.RollBack()
-            MessageBoxEx.Show(Me, ex.Message & ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+            MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
         Finally
             Cursor = cur
         End Try

@@ -121,6 +121,7 @@ namespace System.Data.SqlServerCe
                 else if (ddl && w == "IDENTITY") Identity(t, i);
             }
             Top(t);
+            if (first == "SELECT") OrderByOutputNames(t);
             if (first == "ALTER") return AlterAdd(t);
             return string.Concat(t);
         }
@@ -190,6 +191,31 @@ namespace System.Data.SqlServerCe
                     else if (t[end] == ";" && depth == 0) break;
                 }
                 t.Insert(end, " LIMIT " + count + " ");
+            }
+        }
+
+        // ORDER BY [X] names the select list's column [T].[X], as SQL Server resolves it; SQLite would
+        // find [X] ambiguous when the joined tables share the name.
+        private static void OrderByOutputNames(List<string> t)
+        {
+            int from = -1, order = -1, depth = 0;
+            for (int i = 0; i < t.Count; i++)
+            {
+                if (t[i] == "(") depth++;
+                else if (t[i] == ")") depth--;
+                else if (depth == 0 && from < 0 && Word(t, i) == "FROM") from = i;
+                else if (depth == 0 && Word(t, i) == "ORDER" && Word(t, Next(t, i)) == "BY") order = i;
+            }
+            if (from < 0 || order < 0) return;
+            for (int i = order; i < t.Count; i++)
+            {
+                if (!t[i].StartsWith("[") || t[Prev(t, i)] == "." || Next(t, i) < t.Count && t[Next(t, i)] == ".") continue;
+                for (int j = 1; j < from; j++)
+                {
+                    if (t[j] != "." || !string.Equals(t[j + 1], t[i], StringComparison.OrdinalIgnoreCase)) continue;
+                    t[i] = t[j - 1] + "." + t[i];
+                    break;
+                }
             }
         }
 

@@ -67,4 +67,23 @@ Public Class SchemaTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' What the windows read from a new database: the customer card's DM issue dates (CustomerDetail),
+    ''' the NP後払い file's card details (SelectPrint) and a new order's marketplace address (OrderDetail).
+    ''' </summary>
+    <Fact>
+    Public Sub NewDatabaseHoldsWhatTheWindowsRead()
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            Dim customer As DataTable = db.Read("SELECT [CUSTOMER].* FROM [CUSTOMER]")
+            For i As Integer = 1 To 5
+                Assert.True(customer.Columns.Contains("DM発行日" & i))
+            Next
+            Assert.True(db.Read("SELECT [CHUMON].* FROM [CHUMON]").Columns.Contains("クレジット情報"))
+            Assert.Equal(0, db.Read("SELECT [メールアドレス] FROM [メールアドレス] WHERE [受注番号] = ''").Rows.Count)
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
 End Class

@@ -9,7 +9,7 @@ using System.Threading;
 /// Debian's aiosmtpd (SMTP, Maildir handler) and dovecot (POP3, passwd-file user) on 127.0.0.1 and
 /// free ports, sharing one Maildir in a temp dir; stopped and removed on Dispose.
 /// </summary>
-sealed class MailServers : IDisposable
+public sealed class MailServers : IDisposable
 {
     public const string User = "taro";
     public const string Password = "himitsu";

@@ -1,15 +1,15 @@
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Text
 Imports Tortevex.Mail
 Imports Tortevex.Tsuhan.Data
 Imports Tortevex.Tsuhan.Siwake
 Imports Xunit
 
 ''' <summary>
-''' The mail jobs of MailRecv and MailSend through the parts that run without WPF: the message text
-''' SmtpClient sends (MailMessage.MailData) and MailParse reads back after a POP3 RETR, the MAILDATA
-''' row, SiwakeProc, and the template, account and send-box file of MailSend. The transfer over SMTP
-''' and POP3 itself is tested against real servers in tests/MailTests.
+''' The mail jobs of MailRecv and MailSend through the parts that run without WPF: an order mail sent
+''' with SmtpClient and received with Pop3Client and MailParse from the servers of tests/MailTests,
+''' the MAILDATA row, SiwakeProc, and the template, account and send-box file of MailSend.
 ''' </summary>
 Public Class MailJobTests
     Implements IDisposable
@@ -34,11 +34,41 @@ Public Class MailJobTests
             .Subject = "【通販ショップ】ご注文",
             .Body = "氏名=山田太郎" & vbCrLf & "住所=東京都千代田区" & vbCrLf}
         mail.AttachRfcFormat = True
+        mail.MakeMailData()
 
-        ' RecvMail parses the RETR reply without its status line.
         Dim mp As New MailParse With {.AttachPath = _dir}
-        mp.ParseMail = mail.MailData & vbCrLf & "." & vbCrLf
-        mp.Parse()
+        Using servers As New MailServers()
+            ' MailSend.SendMail's steps for the send-box mail.
+            Dim sc As New SmtpClient With {.Server = "127.0.0.1", .Port = servers.SmtpPort, .User = "", .Pass = "", .OverSsl = False}
+            sc.Login()
+            sc.Reset()
+            sc.Encode = mail.Encode
+            sc.Send(mail)
+            sc.Logout()
+
+            ' MailRecv.RecvMail's steps for one account with no UIDL stored yet: TOP gives the
+            ' charset, RETR the mail, each reply parsed without its status line.
+            Dim pc As New Pop3Client With {.Server = "127.0.0.1", .Port = servers.Pop3Port, .User = MailServers.User,
+                .Password = MailServers.Password, .OverSsl = False, .UidlCheck = True, .PrevUidlString = String.Empty}
+            Assert.Equal(0, pc.Login())
+            pc.Stat()
+            pc.Uidl()
+            Assert.Equal(1, pc.MailCount)
+            Assert.False(pc.IsReaded(1))
+            pc.Top(1)
+            mp.ParseMail = pc.ResponseMsg.Substring(pc.ResponseMsg.IndexOf(vbCrLf) + 2)
+            mp.Parse()
+            Dim enc As Encoding
+            Try
+                enc = Encoding.GetEncoding(mp.Charset)
+            Catch
+                enc = Encoding.GetEncoding(932)
+            End Try
+            pc.Retrieve(1, enc)
+            mp.ParseMail = pc.ResponseMsg.Substring(pc.ResponseMsg.IndexOf(vbCrLf) + 2)
+            mp.Parse()
+            pc.Logout()
+        End Using
 
         ' The row MailRecv.InsertMailData writes from the parse.
         Dim id As String = _db.Read("SELECT NEWID()").Rows(0)(0).ToString()

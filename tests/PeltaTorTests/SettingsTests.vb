@@ -77,4 +77,25 @@ Public Class SettingsTests
         Assert.Equal(zeros, mdlLicenseEncrypt.bfLsDecrypt(zeros, "4EF997456198DD78"))
     End Sub
 
+    ''' <summary>
+    ''' A network install's start reads CALMON (no key: HaveLicense False) and this computer's LOGMON
+    ''' row, which DelLogInfo removes on exit.
+    ''' </summary>
+    <Fact>
+    Public Sub NetworkLicenceCheckReadsCalmonAndLogmon()
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            Dim checker As New LogmonCheck(db)
+            Assert.False(checker.HaveLicense)
+            Assert.False(checker.IsExist)
+            db.Execute("INSERT INTO [LOGMON]([CMP_NAME], [UPDDATE]) VALUES(@CMP_NAME, GETDATE())",
+                       {New Database.Parameter("@CMP_NAME", Database.ParameterTypeKind.NVarchar, Tortevex.Tsuhan.Common.Common.GetComputerName())})
+            Assert.True(checker.IsExist)
+            checker.DelLogInfo()
+            Assert.False(checker.IsExist)
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
 End Class

@@ -22,10 +22,16 @@ CREATE TABLE [ACCOUNT](
 	[SMTP_AUTH] INT,
 	[SMTP_OVER_SSL] INT,
 	[SMTP_PASSWD] NVARCHAR(255),
-	[SMTP_PORT] NVARCHAR(255),
+	[SMTP_PORT] INT,
 	[SMTP_SERVER] NVARCHAR(255),
 	[SMTP_USER] NVARCHAR(255),
 	[UIDL_CHECK] INT
+)
+GO
+
+-- Connection licences of a network install (LogmonCheck): only the first column of the first row is read.
+CREATE TABLE [CALMON](
+	[CAL_KEY] NVARCHAR(255)
 )
 GO
 
@@ -35,6 +41,7 @@ CREATE TABLE [CHUMON](
 	[SHOP_ID] NVARCHAR(255),
 	[TEL1] NVARCHAR(255),
 	[キャンセル日] NVARCHAR(19),
+	[クレジット情報] NVARCHAR(4000),
 	[クーポン利用] MONEY DEFAULT 0,
 	[クーポン利用１０％] MONEY DEFAULT 0,
 	[クーポン利用８％] MONEY DEFAULT 0,
@@ -181,11 +188,11 @@ CREATE TABLE [CONTROL](
 GO
 
 CREATE TABLE [CUSENTRY](
-	[DMKBN1] NVARCHAR(255),
-	[DMKBN2] NVARCHAR(255),
-	[DMKBN3] NVARCHAR(255),
-	[DMKBN4] NVARCHAR(255),
-	[DMKBN5] NVARCHAR(255),
+	[DMKBN1] INT,
+	[DMKBN2] INT,
+	[DMKBN3] INT,
+	[DMKBN4] INT,
+	[DMKBN5] INT,
 	[SHOP_ID] NVARCHAR(255) NOT NULL PRIMARY KEY
 )
 GO
@@ -196,6 +203,11 @@ CREATE TABLE [CUSTOMER](
 	[DM区分3] INT,
 	[DM区分4] INT,
 	[DM区分5] INT,
+	[DM発行日1] DATETIME,
+	[DM発行日2] DATETIME,
+	[DM発行日3] DATETIME,
+	[DM発行日4] DATETIME,
+	[DM発行日5] DATETIME,
 	[DM送信許可] INT,
 	[DM送信許可日] NVARCHAR(19),
 	[DM送信許可更新日] NVARCHAR(19),
@@ -211,7 +223,7 @@ CREATE TABLE [CUSTOMER](
 	[住所] NVARCHAR(255),
 	[作成日] DATETIME,
 	[備考] NVARCHAR(4000),
-	[地区コード] NVARCHAR(255),
+	[地区コード] INT,
 	[地区名] NVARCHAR(255),
 	[年度1] INT,
 	[年度2] INT,
@@ -875,6 +887,14 @@ CREATE TABLE [ZAIKO](
 	[SOU_CD] NVARCHAR(255),
 	[TANAYMD] DATETIME,
 	[UPDDATE] DATETIME
+)
+GO
+
+-- E-mail addresses by marketplace order number, read when a new order is shown (OrderDetail GetMailAddress);
+-- a sorting rule writing to the internal database can fill it.
+CREATE TABLE [メールアドレス](
+	[受注番号] NVARCHAR(255),
+	[メールアドレス] NVARCHAR(255)
 )
 GO
 
