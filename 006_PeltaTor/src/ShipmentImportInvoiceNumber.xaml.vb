@@ -570,9 +570,11 @@ Public Class ShipmentImportInvoiceNumber
                                     Case Confirm4Pattern.ResultKind.AllYes
                                         allYes = True
                                     Case Confirm4Pattern.ResultKind.Cancel
-                                        ' Leaves at once, so the later steps in this method do not
-                                        ' run: the settings are not saved, the count is not shown,
-                                        ' and the order detail window is not refreshed.
+                                        ' Undoes the rows written so far and leaves at once, so the
+                                        ' later steps in this method do not run: the settings are not
+                                        ' saved, the count is not shown, and the order detail window
+                                        ' is not refreshed.
+                                        _db.RollBack()
                                         Exit Sub
                                     Case Confirm4Pattern.ResultKind.No
                                         isCheck = False
