@@ -343,11 +343,11 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
                     contactRecord.EMail4 = StringLib.NullToEmpty(row("EMail4").ToString())
                     contactRecord.EMail5 = StringLib.NullToEmpty(row("EMail5").ToString())
                     contactRecord.Birthday = StringLib.NullToEmpty(row("生年月日").ToString())
-                    ' Only exactly "男" or "女" is mapped. Any other value is written as an empty
-                    ' gender.
-                    If 0 = String.Compare(StringLib.NullToEmpty(row("性別").ToString()), "男") Then
+                    ' "男"/"女", or "男性"/"女性" as CustomerDetail stores them, is mapped. Any other
+                    ' value is written as an empty gender.
+                    If StringLib.NullToEmpty(row("性別").ToString()).StartsWith("男") Then
                         contactRecord.Gender = "Male"
-                    ElseIf 0 = String.Compare(StringLib.NullToEmpty(row("性別").ToString()), "女") Then
+                    ElseIf StringLib.NullToEmpty(row("性別").ToString()).StartsWith("女") Then
                         contactRecord.Gender = "Female"
                     Else
                         contactRecord.Gender = ""
