@@ -216,6 +216,7 @@ public class Pop3Client
         {
             er = pcErrorRequest.CONNECT;
             // The original connection error is dropped; only the host name is kept in the message.
+            tcpClient = null;
             throw (new Exception("Cannot connect to target host " + server));
         }
 

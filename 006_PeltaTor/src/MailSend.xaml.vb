@@ -847,7 +847,8 @@ CheckIfPhraseExit:
 
 				Case SendTmpl.DBorCSVKind.EXCEL
 					If Not IsNumeric(fieldName) Then ' name
-						fldno = CommonClass.ChangeExcelColString2Numeric(fieldName)
+						fldno = Array.IndexOf(csvHeader, fieldName)
+						If fldno < 0 Then fldno = CommonClass.ChangeExcelColString2Numeric(fieldName)
 
 					Else ' number
 						If Integer.TryParse(fieldName, fldno) Then

@@ -26,7 +26,7 @@ Partial Public Class OrderDetail
             Exit Sub
         End If
 
-        Me.lblCustNo.Content = odsc.ResultData.CustNo
+        Me.lblCustNo.Content = odsc.ResultData.No
         Me.txtCompany.Text = odsc.ResultData.Company
         Me.txtDivision.Text = odsc.ResultData.Division
         Me.txtSimei.Text = odsc.ResultData.Simei

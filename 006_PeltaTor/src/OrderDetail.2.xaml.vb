@@ -282,8 +282,13 @@ Partial Public Class OrderDetail
             ' *送付情報を詰める
             RemoveSoufuInfo(iSelIx)
             ' *明細を再計算
+            ' The shown tab's lines are read again under their new number, so CalcList counts them.
+            DisplaySoufuDetail(tabSoufu.SelectedIndex)
             CalcList()
-            _prevInfo.ZTel.Remove(iSelIx)
+            For ix As Integer = iSelIx To tabSoufu.Items.Count - 1
+                _prevInfo.ZTel(ix) = _prevInfo.ZTel(ix + 1)
+            Next
+            _prevInfo.ZTel.Remove(tabSoufu.Items.Count)
 
         ElseIf String.Compare(btn.Name, "btnCopyTab", True) = 0 Then
             e.Handled = True

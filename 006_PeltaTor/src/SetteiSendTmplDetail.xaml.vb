@@ -1080,7 +1080,7 @@ Partial Public Class SetteiSendTmplDetail
     Private Sub UpdateData()
         Dim values As New List(Of Database.Parameter)
         Dim add As Action(Of String, Database.ParameterTypeKind, Object) =
-            Sub(name, type, value) values.Add(New Database.Parameter("@" & name, type, value))
+            Sub(name, type, value) values.Add(New Database.Parameter("@" & name, type, If(value, DBNull.Value)))
         Dim str As Database.ParameterTypeKind = Database.ParameterTypeKind.NVarchar
         Dim int As Database.ParameterTypeKind = Database.ParameterTypeKind.Int
 

@@ -60,7 +60,7 @@ public sealed class MailServers : IDisposable
         Directory.Delete(Dir, true);
     }
 
-    static int FreePort()
+    internal static int FreePort()
     {
         var l = new TcpListener(IPAddress.Loopback, 0);
         l.Start();

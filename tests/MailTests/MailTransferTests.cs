@@ -130,6 +130,15 @@ public class MailTransferTests : IDisposable
     }
 
     [Fact]
+    public void LogoutAfterLoginToClosedPortDoesNotThrow()
+    {
+        var pc = NewPop3Client(MailServers.Password);
+        pc.Port = MailServers.FreePort();
+        Assert.Throws<Exception>(() => pc.Login());
+        pc.Logout();
+    }
+
+    [Fact]
     public void SecondReceiveSkipsByUidlWhatTheFirstTook()
     {
         Send("一通目", null);
