@@ -344,6 +344,10 @@ Partial Public Class OrderList
         Dim l_ConnectString As String = CommonClass.GetSettingValue(Setting.REGKEY.RegNoSelect, String.Empty, "ConnectString")
 
         If String.IsNullOrWhiteSpace(l_ConnectString) Then
+            ' A first start finds no file: it is made from Schema\tsuhan.sql, with an empty password.
+            If Not IO.File.Exists(CommonClass.DataFilePath()) Then
+                NewDataFile.Create(CommonClass.DataFilePath()).Disconnect()
+            End If
             Dim dlg As EntryDBPassword = Nothing
             ' The loop repeats only on a password mismatch. Each attempt rereads GetDBPassword
             ' after the EntryDBPassword dialog.
