@@ -80,8 +80,8 @@ Public Module ChumonSQL
         Dim marks As New List(Of String)
         ReDim params(columns.GetUpperBound(0))
         For i As Integer = 0 To columns.GetUpperBound(0)
-            Dim paramType As Database.ParameterTypeKind = Database.ParameterTypeKind.NVarchar
-            NumericColumns.TryGetValue(columns(i), paramType)
+            Dim paramType As Database.ParameterTypeKind
+            If Not NumericColumns.TryGetValue(columns(i), paramType) Then paramType = Database.ParameterTypeKind.NVarchar
             names.Add("[" & columns(i) & "]")
             marks.Add("@P" & i.ToString())
             params(i) = New Database.Parameter(marks(i), paramType)

@@ -509,6 +509,8 @@ Partial Public Class ImportAmazonTSV
 					If isNyuKesi Then
 						chumonSp(ChumonParamIndex.NyuDate).Value = StringLib.NullToEmpty(chumonRow(ChumonColumnIndex.NyuDate).ToString())	' 入金日
 						chumonSp(ChumonParamIndex.NyuGaku).Value = StringLib.NullToEmpty(chumonRow(ChumonColumnIndex.NyuGaku).ToString())	' 入金額
+					Else
+						chumonSp(ChumonParamIndex.NyuGaku).Value = 0	' 入金額
 					End If
 					_db.Execute(insertChumonSql, chumonSp)
 

@@ -623,12 +623,12 @@ Partial Public Class ImportRakutenAPI
                                             If StringLib.EmptyToZeroD(orderModel.requestPrice) <> -9999 Then
                                                 ' requestPrice is used as given unless it is -9999.
                                                 ' Only then is SeiGaku rebuilt from goodsPrice +
-                                                ' goodsTax + Shipping + Handling + UsePoint −
+                                                ' goodsTax + Shipping + Handling − UsePoint −
                                                 ' Coupon, using the values already set on this row.
                                                 rowData(ChumonColumnIndex.SeiGaku) = StringLib.EmptyToZeroD(orderModel.requestPrice)
                                             Else
                                                 rowData(ChumonColumnIndex.SeiGaku) = StringLib.EmptyToZeroD(orderModel.goodsPrice) + StringLib.EmptyToZeroD(orderModel.goodsTax) + _
-                                                                                StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.Shipping).ToString) + StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.Handling).ToString) + _
+                                                                                StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.Shipping).ToString) + StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.Handling).ToString) - _
                                                                                 StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.UsePoint).ToString) - StringLib.EmptyToZeroD(rowData(ChumonColumnIndex.Coupon).ToString)
                                             End If
                                             ' The header tax is always stored as zero. Per-rate

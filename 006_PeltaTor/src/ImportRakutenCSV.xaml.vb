@@ -631,8 +631,7 @@ Public Class ImportRakutenCSV
 								If _zeiInfo.ReducedStartDate <= Date.Parse(AdjustOrderDate(orders(csvIndex.orderdate))) Then
 									If -1 < csvIndex.ZeiRate10 Then
 										' The CSV rate is a fraction and is stored here as a
-										' percentage, e.g. 0.1 becomes 10. The per-line TaxRate
-										' keeps the fraction.
+										' percentage, e.g. 0.1 becomes 10, as is the per-line TaxRate.
 										detailRow(ChumonTColumnIndex.ZeiRate1) = EmptyToZeroD(orders(csvIndex.ZeiRate10)) * 100
 									Else
 										detailRow(ChumonTColumnIndex.ZeiRate1) = 0D
@@ -817,7 +816,7 @@ Public Class ImportRakutenCSV
 							detailRow(ChumonDColumnIndex.ItemTax) = 2 'ShohinTax.INCLUDE
 
 							If -1 < csvIndex.ZeiRate Then
-								detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.ZeiRate))
+								detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.ZeiRate)) * 100
 							End If
 							' 1 marks a reduced-rate line; see ConvertRedcuedKbn.
 							detailRow(ChumonDColumnIndex.ReducedKbn) = ConvertRedcuedKbn(orders, csvIndex.ZeiRate, csvIndex)
@@ -852,7 +851,7 @@ Public Class ImportRakutenCSV
 								detailRow(ChumonDColumnIndex.ItemPrice) = EmptyToZeroD(detailRow(ChumonDColumnIndex.ItemTanka).ToString) * EmptyToZeroD(detailRow(ChumonDColumnIndex.ItemQty).ToString)
 								detailRow(ChumonDColumnIndex.ItemTax) = 2	'ShohinTax.INCLUDE
 								If -1 < csvIndex.Wrapping1ZeiRate Then
-									detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.Wrapping1ZeiRate))
+									detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.Wrapping1ZeiRate)) * 100
 								End If
 								detailRow(ChumonDColumnIndex.ReducedKbn) = ConvertRedcuedKbn(orders, csvIndex.Wrapping1ZeiRate, csvIndex)
 								detailRow(ChumonDColumnIndex.WrappingFlg) = 1
@@ -881,7 +880,7 @@ Public Class ImportRakutenCSV
 								detailRow(ChumonDColumnIndex.ItemPrice) = EmptyToZeroD(detailRow(ChumonDColumnIndex.ItemTanka).ToString) * EmptyToZeroD(detailRow(ChumonDColumnIndex.ItemQty).ToString)
 								detailRow(ChumonDColumnIndex.ItemTax) = 2	'ShohinTax.INCLUDE
 								If -1 < csvIndex.Wrapping2ZeiRate Then
-									detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.Wrapping2ZeiRate))
+									detailRow(ChumonDColumnIndex.TaxRate) = EmptyToZeroD(orders(csvIndex.Wrapping2ZeiRate)) * 100
 								End If
 								detailRow(ChumonDColumnIndex.ReducedKbn) = ConvertRedcuedKbn(orders, csvIndex.Wrapping2ZeiRate, csvIndex)
 								detailRow(ChumonDColumnIndex.WrappingFlg) = 2

@@ -486,43 +486,43 @@ Partial Public Class ShipmentOutputNoForRMSAPI
         ElseIf 0 <= StringLib.IndexOfText(transferName, "山陽自動車") Then
             ret = Me._transferList("1014")
             '日本トラック
-        ElseIf 0 <= StringLib.CompareText(transferName, "日本トラック") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "日本トラック") Then
             ret = Me._transferList("1015")
             'エコ配
         ElseIf 0 <= StringLib.IndexOfText(transferName, "エコ配") Then
             ret = Me._transferList("1016")
             'EMS
-        ElseIf 0 <= StringLib.CompareText(transferName, "EMS") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "EMS") Then
             ret = Me._transferList("1017")
             'DHL
-        ElseIf 0 <= StringLib.CompareText(transferName, "DHL") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "DHL") Then
             ret = Me._transferList("1018")
             'FedEx
-        ElseIf 0 <= StringLib.CompareText(transferName, "FedEx") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "FedEx") Then
             ret = Me._transferList("1019")
             'UPS
-        ElseIf 0 <= StringLib.CompareText(transferName, "UPS") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "UPS") Then
             ret = Me._transferList("1020")
             '日本通運
         ElseIf 0 <= StringLib.IndexOfText(transferName, "日通") OrElse 0 <= StringLib.IndexOfText(transferName, "日本通運") Then
             ret = Me._transferList("1021")
             'TNT
-        ElseIf 0 <= StringLib.CompareText(transferName, "TNT") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "TNT") Then
             ret = Me._transferList("1022")
             'OCS
-        ElseIf 0 <= StringLib.CompareText(transferName, "OCS") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "OCS") Then
             ret = Me._transferList("1023")
             'USPS
-        ElseIf 0 <= StringLib.CompareText(transferName, "USPS") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "USPS") Then
             ret = Me._transferList("1024")
             'SFエクスプレス
-        ElseIf 0 <= StringLib.CompareText(transferName, "SFエクスプレス") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "SFエクスプレス") Then
             ret = Me._transferList("1025")
             'Aramex
-        ElseIf 0 <= StringLib.CompareText(transferName, "Aramex") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "Aramex") Then
             ret = Me._transferList("1026")
             'SGHグローバル・ジャパン
-        ElseIf 0 <= StringLib.CompareText(transferName, "SGHグローバル・ジャパン") Then
+        ElseIf 0 = StringLib.CompareText(transferName, "SGHグローバル・ジャパン") Then
             ret = Me._transferList("1027")
         Else
             ' Any carrier name not matched above is sent as 1000 (その他).

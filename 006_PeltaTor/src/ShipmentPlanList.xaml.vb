@@ -301,12 +301,14 @@ Public Class ShipmentPlanList
                         If det.SyuDate IsNot Nothing Then
                             sql.AppendFormat(" [出荷日] = '{0}'", _db.Escape(det.SyuDate.Value.ToString("yyyy/MM/dd")))
                             sql.AppendFormat(",[請求日] = '{0}'", _db.Escape(det.SyuDate.Value.ToString("yyyy/MM/dd")))
+                            If det.IsMailSet Then sql.Append(",[出荷案内送信] = 1")
+                            sql.Append(",[出荷区分] = 1")
                         Else
                             sql.Append(" [出荷日] = NULL")
                             sql.Append(",[請求日] = NULL")
+                            sql.Append(",[出荷案内送信] = 0")
+                            sql.Append(",[出荷区分] = 0")
                         End If
-                        If det.IsMailSet Then sql.Append(",[出荷案内送信] = 1")
-                        sql.Append(",[出荷区分] = 1")
                         sql.AppendFormat(" WHERE [ID] = {0}", det.ID)
                         .Execute(sql.ToString())
 
@@ -322,7 +324,7 @@ Public Class ShipmentPlanList
 
                         sql.Length = 0
                         sql.Append("UPDATE [CHUMON_D] SET")
-                        sql.Append(" ITEM_SYUKKA = 1")
+                        sql.Append(If(det.SyuDate Is Nothing, " ITEM_SYUKKA = 0", " ITEM_SYUKKA = 1"))
                         sql.Append(If(det.SyuDate Is Nothing, ",[ITEM_SYUDATE] = NULL", String.Format(",[ITEM_SYUDATE] = '{0}'", _db.Escape(det.SyuDate.Value.ToString("yyyy/MM/dd")))))
                         sql.AppendFormat(" WHERE [ID] = {0}", det.ID)
                         sql.AppendFormat(" AND [ITEM_DESTNO] = {0}", det.SoufuNo)

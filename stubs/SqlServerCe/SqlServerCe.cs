@@ -138,17 +138,38 @@ namespace System.Data.SqlServerCe
 
     public class SqlCeParameter
     {
+        private static readonly Dictionary<SqlDbType, Type> Types = new Dictionary<SqlDbType, Type> {
+            { SqlDbType.Bit, typeof(bool) }, { SqlDbType.TinyInt, typeof(byte) }, { SqlDbType.SmallInt, typeof(short) },
+            { SqlDbType.Int, typeof(int) }, { SqlDbType.BigInt, typeof(long) }, { SqlDbType.Decimal, typeof(decimal) },
+            { SqlDbType.Money, typeof(decimal) }, { SqlDbType.Float, typeof(double) }, { SqlDbType.Real, typeof(float) },
+            { SqlDbType.DateTime, typeof(DateTime) }, { SqlDbType.NChar, typeof(string) }, { SqlDbType.NVarChar, typeof(string) },
+            { SqlDbType.NText, typeof(string) }, { SqlDbType.UniqueIdentifier, typeof(Guid) } };
+        private SqlDbType _type;
+        private bool _declared;
+
         public string ParameterName { get; set; }
-        public SqlDbType SqlDbType { get; set; }
+        public SqlDbType SqlDbType { get { return _type; } set { _type = value; _declared = true; } }
         public object Value { get; set; }
 
         // The value as SQLite keeps it: dates as 'yyyy-MM-dd HH:mm:ss' text like GETDATE(), guids as text.
+        // As SQL Server Compact does, a value is first converted to the declared type, and Nothing is refused.
         internal object StoredValue()
         {
             object value = Value;
-            if (value == null || value is DBNull) return DBNull.Value;
-            if ((SqlDbType == SqlDbType.DateTime || SqlDbType == SqlDbType.SmallDateTime) && value is string)
-                value = DateTime.Parse((string)value, CultureInfo.InvariantCulture);
+            if (value == null) throw new SqlCeException("The parameter value is not set; use DBNull for NULL. [ Parameter name = " + ParameterName + " ]");
+            if (value is DBNull) return DBNull.Value;
+            Type type;
+            if (_declared && Types.TryGetValue(_type, out type) && value.GetType() != type)
+            {
+                try
+                {
+                    value = type == typeof(Guid) ? new Guid(Convert.ToString(value)) : Convert.ChangeType(value, type, CultureInfo.InvariantCulture);
+                }
+                catch (Exception e) when (e is FormatException || e is InvalidCastException || e is OverflowException)
+                {
+                    throw new InvalidCastException("Failed to convert parameter value from a " + Value.GetType().Name + " to a " + type.Name + ".", e);
+                }
+            }
             if (value is DateTime) return SqlCeDialect.DateText((DateTime)value);
             if (value is Guid) return value.ToString();
             if (value is bool) return (bool)value ? 1 : 0;
@@ -167,7 +188,7 @@ namespace System.Data.SqlServerCe
 
         public SqlCeParameter AddWithValue(string parameterName, object value)
         {
-            var parameter = new SqlCeParameter { ParameterName = parameterName, SqlDbType = SqlDbType.NVarChar, Value = value };
+            var parameter = new SqlCeParameter { ParameterName = parameterName, Value = value };
             Add(parameter);
             return parameter;
         }

@@ -57,6 +57,26 @@ Public Class ImportsTests
     End Sub
 
     <Fact>
+    Public Sub ChumonTextColumnsAreDeclaredNVarchar()
+        Dim sql As String = Nothing
+        Dim params() As Database.Parameter = Nothing
+        ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.YahooChumon, sql, params)
+        Dim simei As Integer = Array.IndexOf(ChumonSQL.YahooChumon, "氏名")
+        Assert.Equal(Database.ParameterTypeKind.NVarchar, params(simei).Type)
+        Assert.Equal(Database.ParameterTypeKind.Money, params(Array.IndexOf(ChumonSQL.YahooChumon, "請求額")).Type)
+
+        ' A name in a Tinyint parameter cannot be converted, so the insert fails as on SQL Server Compact.
+        params(simei).Type = Database.ParameterTypeKind.Tinyint
+        params(simei).Value = "山田 太郎"
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            Assert.Throws(Of InvalidCastException)(Function() db.Execute(sql, params))
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AmazonOrderReportBecomesOrders()
         Dim report As String = WriteFile("order-id" & vbTab & "purchase-date" & vbTab & "buyer-name" & vbTab & "sku" & vbTab & "quantity-purchased" & vbTab & "item-price" & vbTab & "recipient-name" & vbCrLf &
                                          "A-1" & vbTab & "2024-05-01T10:00:00+09:00" & vbTab & "山田 太郎" & vbTab & "A-01" & vbTab & "1" & vbTab & "1100" & vbTab & "山田 花子" & vbCrLf &
@@ -79,7 +99,7 @@ Public Class ImportsTests
                 Dim o As String() = lineRows(0)
                 Dim id As Integer = Insert(db, "CHUMON", ChumonSQL.AmazonChumon, "ショップID", "S1", "電子決済受付No", orderNo,
                                            "受注日", o(idx.purchase_date).Substring(0, 10).Replace("-", "/"), "氏名", o(idx.buyer_name),
-                                           "請求額", lineRows.Sum(Function(r) StringLib.EmptyToZeroD(r(idx.item_price))))
+                                           "請求額", lineRows.Sum(Function(r) StringLib.EmptyToZeroD(r(idx.item_price))), "入金額", 0)
                 Insert(db, "CHUMON_Z", ChumonSQL.AmazonChumonZ, "ID", id, "SOUF_NO", 1, "SOUF_SIMEI", o(idx.recipient_name))
                 For no As Integer = 1 To lineRows.Count
                     Dim d As String() = lineRows(no - 1)
@@ -91,6 +111,10 @@ Public Class ImportsTests
             Next
 
             AssertOrders(db, "A-1", "山田 太郎", 3300D, "山田 花子", "A-01", "B-02")
+            ' With 入金消込 off the importer writes 入金額 0 and leaves 入金日 NULL.
+            Dim nyukin As DataRow = db.Read("SELECT [入金日], [入金額] FROM [CHUMON] WHERE [電子決済受付No] = 'A-1'").Rows(0)
+            Assert.True(IsDBNull(nyukin(0)))
+            Assert.Equal(0D, CDec(nyukin(1)))
         Finally
             db.Disconnect()
         End Try
@@ -122,7 +146,7 @@ Public Class ImportsTests
                     Dim tanka As Decimal = StringLib.EmptyToZeroD(d(idx.item_tanka))
                     Dim qty As Decimal = StringLib.EmptyToZeroD(d(idx.item_qty))
                     Insert(db, "CHUMON_D", ChumonSQL.RakutenChumonD, "ID", id, "ITEM_NO", no, "ITEM_ID", d(idx.item_no), "ITEM_TANKA", tanka,
-                           "ITEM_QTY", qty, "ITEM_PRICE", tanka * qty, "ITEM_TAX", 2, "ITEM_DESTNO", 1, "REDUCEDKBN", 0, "TAXRATE", 0.1D)
+                           "ITEM_QTY", qty, "ITEM_PRICE", tanka * qty, "ITEM_TAX", 2, "ITEM_DESTNO", 1, "REDUCEDKBN", 0, "TAXRATE", 10)
                 Next
                 Insert(db, "CHUMON_T", ChumonSQL.RakutenChumonT, "ID", id, "ZEIRATE1", 10, "ZEIRATE1KIN", StringLib.EmptyToZeroD(o(idx.seigaku)),
                        "ZEIRATE2", 8, "ZEIRATE2KIN", 0, "ZEIRATE3", 0, "ZEIRATE3KIN", 0)
