@@ -34,6 +34,7 @@ Partial Public Class SelectPrint
                 Case 97
                     Dim b2 As New OutputB2V6(_db)
                     b2.SetterReport(dbRep)
+                    b2.IsNoOutputDeliverDate = printOption.IsNoOutputDeliverDate
                     b2.Output(outputList)
                 Case 96
                     Dim ehiden As New OutputEHiden2(_db)

@@ -99,7 +99,7 @@ Partial Public Class rptTELDARASeikyu
         InsertSQL1 = InsertSQL1 + "[商品ID9],[商品名9],[注文数量9],[小計9],[備考9],[のし9],"
         InsertSQL1 = InsertSQL1 + "[商品ID10],[商品名10],[注文数量10],[小計10],[備考10],[のし10],"
         InsertSQL1 = InsertSQL1 + "[商品代金],[消費税],[送料],[決済手数料],[請求額],"
-        InsertSQL1 = InsertSQL1 + "[支払方法],[返信(出荷)],"
+        InsertSQL1 = InsertSQL1 + "[支払方法],[返信（出荷）],"
         InsertSQL1 = InsertSQL1 + "[ショップ郵便番号],[ショップ住所],[ショップ名],"
         InsertSQL1 = InsertSQL1 + "[ショップ電話番号],[出荷日],[ID_STRING],[電話番号],[CNT],[ショップID],[ポイント利用],[宅配業者],[消費税率]"
         '-----------------------------------

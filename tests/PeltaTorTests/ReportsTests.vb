@@ -1,6 +1,7 @@
 Imports System.IO
 Imports PeltaTor
 Imports Tortevex.Tsuhan.Common
+Imports Tortevex.Tsuhan.Data
 Imports Xunit
 
 ''' <summary>
@@ -69,6 +70,35 @@ Public Class ReportsTests
         parser.fileName = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itrf")
         Assert.Equal(-1, parser.Parse(rows))
         Assert.Equal(String.Empty, parser.formatName)
+    End Sub
+
+    <Fact>
+    Public Sub CancelBillingOffersEveryFieldItReads()
+        ' rptTELDARASeikyu reads Fld_txt1 to 5; Report reads a text only under its label, which SettingPrint shows.
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            Dim rep As New Report(db, Report.ReportNo.CNSSEIKYU_NO)
+            Assert.DoesNotContain(String.Empty, {rep.Fld_lbl1, rep.Fld_lbl2, rep.Fld_lbl3, rep.Fld_lbl4, rep.Fld_lbl5})
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImportedOrderHasEmptyBillingName()
+        ' rptYubinFurikae reads 請求先氏名 through ReportLib.FieldValueString, which throws on DBNull.
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            Dim sql As String = Nothing
+            Dim params() As Database.Parameter = Nothing
+            ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.AmazonChumon, sql, params)
+            params(Array.IndexOf(ChumonSQL.AmazonChumon, "電子決済受付No")).Value = "A-1"
+            params(Array.IndexOf(ChumonSQL.AmazonChumon, "氏名")).Value = "山田 太郎"
+            db.Execute(sql, params)
+            Assert.Equal(String.Empty, db.Read("SELECT [請求先氏名] FROM [CHUMON]").Rows(0)(0))
+        Finally
+            db.Disconnect()
+        End Try
     End Sub
 
 End Class

@@ -90,11 +90,11 @@ CREATE TABLE [CHUMON](
 	[登録日時] NVARCHAR(19),
 	[督促] NVARCHAR(4000),
 	[督促送信] INT DEFAULT 0,
-	[請求先会社名] NVARCHAR(255),
-	[請求先住所] NVARCHAR(255),
-	[請求先所属] NVARCHAR(255),
+	[請求先会社名] NVARCHAR(255) DEFAULT '',
+	[請求先住所] NVARCHAR(255) DEFAULT '',
+	[請求先所属] NVARCHAR(255) DEFAULT '',
 	[請求先検索用電話番号] NVARCHAR(255),
-	[請求先氏名] NVARCHAR(255),
+	[請求先氏名] NVARCHAR(255) DEFAULT '',
 	[請求先氏名カナ] NVARCHAR(255),
 	[請求先郵便番号] NVARCHAR(255),
 	[請求先電話番号] NVARCHAR(255),
@@ -208,7 +208,7 @@ CREATE TABLE [CUSTOMER](
 	[DM発行日3] DATETIME,
 	[DM発行日4] DATETIME,
 	[DM発行日5] DATETIME,
-	[DM送信許可] INT,
+	[DM送信許可] INT DEFAULT 0,
 	[DM送信許可日] NVARCHAR(19),
 	[DM送信許可更新日] NVARCHAR(19),
 	[EMAIL] NVARCHAR(255),
@@ -858,7 +858,7 @@ CREATE TABLE [WK_SEIKYU_TELDARA](
 	[軽減区分7] INT,
 	[軽減区分8] INT,
 	[軽減区分9] INT,
-	[返信(出荷)] NVARCHAR(255),
+	[返信（出荷）] NVARCHAR(255),
 	[送料] MONEY,
 	[郵便番号] NVARCHAR(255),
 	[電話番号] NVARCHAR(255)
@@ -934,10 +934,10 @@ GO
 -- The reports the program prints or writes (PreviewForm, SelectPrint, Report.ReportNo). MENU_NO 22 lists
 -- a report in the shipping-slip menu (SelectSyukaReport); OTHER_TBL_NAME CUSTOMER picks customers
 -- instead of orders (SelectPrint); DATE_FIELD names the order date column shown in SelectPrint.
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(0, '納品書', 1, 1, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL5]) VALUES(0, '納品書', 1, 1, '出荷予定日', '出荷予定日', 0, NULL, 22, '口座情報')
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(1, 'ラベル郵便振替', 1, 2, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1], [FLD_LBL2], [FLD_LBL5]) VALUES(1, 'ラベル郵便振替', 1, 2, '出荷予定日', '出荷予定日', 0, NULL, 22, '口座番号', '加入者名', '通信欄')
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(4, '注文一覧表', 1, 3, '受注日', '受注日', 0, NULL, 0)
@@ -967,7 +967,7 @@ GO
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(35, '商品リスト', 1, 11, '受注日', '受注日', 0, NULL, 0)
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(38, 'キャンゼル請求', 1, 12, '請求日', '請求日', 0, NULL, 0)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1], [FLD_LBL2], [FLD_LBL3], [FLD_LBL4], [FLD_LBL5]) VALUES(38, 'キャンゼル請求', 1, 12, '請求日', '請求日', 0, NULL, 0, '地区名 口座番号 郵政許可', '加入者名', '振込先', '機関コード 利用事業所コード 支払期限日数', 'コメント')
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(44, '日次売上表', 1, 13, '出荷日', '出荷日', 0, NULL, 0)
@@ -979,16 +979,16 @@ GO
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(46, '月売上表', 1, 15, '出荷日', '出荷日', 0, NULL, 0)
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(54, 'ピッキングリスト 出荷', 1, 16, '出荷日', '出荷日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1]) VALUES(54, 'ピッキングリスト 出荷', 1, 16, '出荷日', '出荷日', 0, NULL, 22, 'タイトル')
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(55, 'ピッキングリスト 出荷予定', 1, 17, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1]) VALUES(55, 'ピッキングリスト 出荷予定', 1, 17, '出荷予定日', '出荷予定日', 0, NULL, 22, 'タイトル')
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(56, '納品書(ｲﾝﾎﾞｲｽ対応版)', 1, 18, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL5]) VALUES(56, '納品書(ｲﾝﾎﾞｲｽ対応版)', 1, 18, '出荷予定日', '出荷予定日', 0, NULL, 22, '口座情報')
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(57, 'キャンゼル請求(ｲﾝﾎﾞｲｽ対応版)', 1, 19, '請求日', '請求日', 0, NULL, 0)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1], [FLD_LBL2], [FLD_LBL3], [FLD_LBL4], [FLD_LBL5]) VALUES(57, 'キャンゼル請求(ｲﾝﾎﾞｲｽ対応版)', 1, 19, '請求日', '請求日', 0, NULL, 0, '地区名 口座番号 郵政許可', '加入者名', '振込先', '機関コード 利用事業所コード 支払期限日数', 'コメント')
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(93, 'NP後払い売上', 1, 20, '出荷日', '出荷日', 0, NULL, 0)
@@ -997,16 +997,25 @@ GO
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(94, 'NP後払い出荷', 1, 21, '出荷日', '出荷日', 0, NULL, 0)
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(96, 'e-飛伝Ⅱ', 1, 22, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1], [FLD_LBL2], [FLD_LBL3], [FLD_LBL4], [FLD_LBL5]) VALUES(96, 'e-飛伝Ⅱ', 1, 22, '出荷予定日', '出荷予定日', 0, NULL, 22, 'ご依頼主名', 'ご依頼主郵便番号', 'ご依頼主電話番号', '時間帯6区分(入力で使用)', 'ご依頼主住所')
 GO
 
-INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(97, 'B2', 1, 23, '出荷予定日', '出荷予定日', 0, NULL, 22)
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO], [FLD_LBL1], [FLD_LBL2], [FLD_LBL3], [FLD_LBL4], [FLD_LBL5]) VALUES(97, 'B2', 1, 23, '出荷予定日', '出荷予定日', 0, NULL, 22, 'ご依頼主名', 'ご依頼主郵便番号', 'ご依頼主電話番号', '請求先コード(カンマ区切り)', 'ご依頼主住所')
+GO
+
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(98, 'AB売上', 1, 27, '出荷日', '出荷日', 0, NULL, 0)
+GO
+
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(99, 'AB出荷', 1, 28, '出荷日', '出荷日', 0, NULL, 0)
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(101, 'Amazon出荷一覧', 1, 24, '出荷日', '出荷日', 0, NULL, 0)
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(102, 'ゆうパックプリントR', 1, 25, '出荷予定日', '出荷予定日', 0, NULL, 22)
+GO
+
+INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(103, '顧客DM', 1, 29, NULL, NULL, 0, 'CUSTOMER', 0)
 GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(104, 'e-飛伝Ⅲ', 1, 26, '出荷予定日', '出荷予定日', 0, NULL, 22)
