@@ -110,9 +110,10 @@ Public Class MailJobTests
 
     <Fact>
     Public Sub TemplateOfAnOrderGivesTheSendBoxMailToTheOrdersAddress()
-        ' A template on the orders (4: つはん) and its account, as the settings windows write them.
-        _db.Execute("INSERT INTO [SENDTMPL] ([TEMPLATE_ID], [ENABLED], [DB_OR_CSV], [SEND_TABLE], [TO_ITEM], [SUBJECT], [BODY], [ACCOUNT_ID], [CC_ADDRESS], [BCC_ADDRESS], [REPLY_ADDRESS], [HTML_MAIL]) " &
-                    "VALUES ('注文受付', 1, 4, 'CHUMON', 'メールアドレス', 'ご注文ありがとうございます', '本文', 'shop', '', '', '', 0)")
+        ' The new data file's template on the orders (4: つはん), with the account the user picks for it.
+        _db.Execute("UPDATE [SENDTMPL] SET [ACCOUNT_ID] = @A WHERE [TEMPLATE_ID] = @T", {
+            New Database.Parameter("@A", Database.ParameterTypeKind.NVarchar, "shop"),
+            New Database.Parameter("@T", Database.ParameterTypeKind.NVarchar, "注文受付")})
         _db.Execute("INSERT INTO [ACCOUNT] ([ACCOUNT_ID], [ENABLED], [MODE], [SENDMAIL_ID], [SIMEI], [SMTP_SERVER], [SMTP_PORT]) VALUES ('shop', 1, 0, 'shop@example.com', '通販ショップ', '127.0.0.1', 25)")
         _db.Execute("INSERT INTO [CHUMON] ([氏名], [メールアドレス]) VALUES ('山田太郎', 'taro@example.com')")
 
@@ -147,6 +148,19 @@ Public Class MailJobTests
         mp.Parse()
         Assert.Equal({"taro@example.com", "shop@example.com", "通販ショップ", "ご注文ありがとうございます"},
                      {mail.ToAddress, mp.FromAddress, mp.FromName, mp.Subject})
+    End Sub
+
+    <Fact>
+    Public Sub NewDataFileHoldsTheFourFixedSendsOnChumon()
+        ' OrderList's four send menus open MailSend with these names; GetTemplate must find each.
+        For Each id As String In {"注文受付", "出荷案内", "入金確認", "督促"}
+            Dim template As New SendTmpl(_db, id)
+            Assert.Equal(id, template.TEMPLATE_ID)
+            Assert.Equal(SendTmpl.DBorCSVKind.BEFORE_DB, template.DB_OR_CSV)
+            ' Recipient, flag and extraction columns: the SELECT fails on a name CHUMON lacks.
+            Dim columns = {template.TO_ITEM, template.SENT_FLD, template.EXTR_ITEM, template.EXTR_ITEM2}.Where(Function(c) c <> "")
+            _db.Read("SELECT [" & String.Join("], [", columns) & "] FROM [" & template.SEND_TABLE & "]")
+        Next
     End Sub
 
     Private Sub AddField(ord As Integer, itemName As String, dbItemName As String)

@@ -1020,3 +1020,58 @@ GO
 
 INSERT INTO [REPORT]([REPORT_NO], [REPORT_NAME], [ENABLED], [ORD], [DATE_LABEL], [DATE_FIELD], [LBL_RPT], [OTHER_TBL_NAME], [MENU_NO]) VALUES(104, 'e-飛伝Ⅲ', 1, 26, '出荷予定日', '出荷予定日', 0, NULL, 22)
 GO
+
+-- The four fixed mail sends of OrderList (注文受付, 出荷案内, 入金確認, 督促) on the orders (DB_OR_CSV 4,
+-- MailSend's BEFORE_DB). EXTR_TYPE/SENT_TYPE 1 text, 2 number; EXTR_OPE '=' equal, '!' not equal (MakeWhere).
+-- Each picks the orders not yet sent and sets its flag column to 1 once sent. ACCOUNT_ID is chosen by the
+-- user in 送信テンプレート設定.
+INSERT INTO [SENDTMPL]([TEMPLATE_ID], [ENABLED], [ORD], [DB_OR_CSV], [SEND_TABLE], [TO_ITEM], [EXTR_ITEM], [EXTR_OPE], [EXTR_DATA], [EXTR_TYPE], [SENT_FLD], [SENT_TYPE], [SENT_VALUE], [SUBJECT], [BODY], [NOTSENT], [ACCOUNT_ID]) VALUES('注文受付', 1, 1, 4, 'CHUMON', 'メールアドレス', '注文受付送信', '=', '0', 2, '注文受付送信', 2, '1', 'ご注文ありがとうございます', '<@氏名@> 様
+
+このたびはご注文いただき、誠にありがとうございます。
+以下の内容でご注文を承りました。
+
+ご注文番号：<@ID@>
+<!LOOP 送付先>
+■お届け先：<@送付先.SOUF_SIMEI@> 様
+<!LOOP 商品>
+・<@商品.ITEM_MEI@>　数量 <@商品.ITEM_QTY|#,##0@>
+
+<!END_LOOP 商品>
+<!END_LOOP 送付先>
+ご請求額：<@請求額|#,##0@>円
+
+<@ショップ名@>', 0, '')
+GO
+
+INSERT INTO [SENDTMPL]([TEMPLATE_ID], [ENABLED], [ORD], [DB_OR_CSV], [SEND_TABLE], [TO_ITEM], [EXTR_ITEM], [EXTR_OPE], [EXTR_DATA], [EXTR_TYPE], [EXTR_ITEM2], [EXTR_OPE2], [EXTR_DATA2], [EXTR_TYPE2], [SENT_FLD], [SENT_TYPE], [SENT_VALUE], [SUBJECT], [BODY], [NOTSENT], [ACCOUNT_ID]) VALUES('出荷案内', 1, 2, 4, 'CHUMON', 'メールアドレス', '出荷区分', '=', '1', 2, '出荷案内送信', '=', '0', 2, '出荷案内送信', 2, '1', '商品を発送いたしました', '<@氏名@> 様
+
+ご注文番号：<@ID@> の商品を <@出荷日@> に発送いたしました。
+<!LOOP 送付先>
+■お届け先：<@送付先.SOUF_SIMEI@> 様
+配送業者：<@送付先.SOUF_TRANSFER@>　お問合せ番号：<@送付先.SOUF_TRANSFERNO@>
+<!LOOP 商品>
+・<@商品.ITEM_MEI@>　数量 <@商品.ITEM_QTY|#,##0@>
+
+<!END_LOOP 商品>
+<!END_LOOP 送付先>
+商品の到着まで今しばらくお待ちください。
+
+<@ショップ名@>', 0, '')
+GO
+
+INSERT INTO [SENDTMPL]([TEMPLATE_ID], [ENABLED], [ORD], [DB_OR_CSV], [SEND_TABLE], [TO_ITEM], [EXTR_ITEM], [EXTR_OPE], [EXTR_DATA], [EXTR_TYPE], [EXTR_ITEM2], [EXTR_OPE2], [EXTR_DATA2], [EXTR_TYPE2], [SENT_FLD], [SENT_TYPE], [SENT_VALUE], [SUBJECT], [BODY], [NOTSENT], [ACCOUNT_ID]) VALUES('入金確認', 1, 3, 4, 'CHUMON', 'メールアドレス', '入金日', '!', '', 1, '入金確認送信', '=', '0', 2, '入金確認送信', 2, '1', 'ご入金を確認いたしました', '<@氏名@> 様
+
+ご注文番号：<@ID@> のご入金 <@入金額|#,##0@>円 を <@入金日@> に確認いたしました。
+誠にありがとうございます。
+
+<@ショップ名@>', 0, '')
+GO
+
+INSERT INTO [SENDTMPL]([TEMPLATE_ID], [ENABLED], [ORD], [DB_OR_CSV], [SEND_TABLE], [TO_ITEM], [EXTR_ITEM], [EXTR_OPE], [EXTR_DATA], [EXTR_TYPE], [EXTR_ITEM2], [EXTR_OPE2], [EXTR_DATA2], [EXTR_TYPE2], [SENT_FLD], [SENT_TYPE], [SENT_VALUE], [SUBJECT], [BODY], [NOTSENT], [ACCOUNT_ID]) VALUES('督促', 1, 4, 4, 'CHUMON', 'メールアドレス', '入金額', '=', '0', 2, '督促送信', '=', '0', 2, '督促送信', 2, '1', 'ご入金のお願い', '<@氏名@> 様
+
+ご注文番号：<@ID@>（<@受注日@> ご注文）のご入金が確認できておりません。
+ご請求額 <@請求額|#,##0@>円 のお支払いをお願いいたします。
+行き違いでお支払い済みの場合はご容赦ください。
+
+<@ショップ名@>', 0, '')
+GO
