@@ -537,4 +537,15 @@ Friend Class CommonClass
     End If
   End Sub
 
+  ''' <summary>
+  ''' 設定画面の登録SQL。values(名前は "@列名")の列で、isExist なら keyName の列が同じ行を更新し、無ければ追加する。
+  ''' </summary>
+  Friend Shared Function MakeUpsertSQL(ByVal tableName As String, ByVal keyName As String, ByVal values As List(Of Database.Parameter), ByVal isExist As Boolean) As String
+    Dim names As List(Of String) = values.Select(Function(p) p.Name.Substring(1)).ToList()
+    If isExist Then
+      Return "UPDATE [" & tableName & "] SET " & String.Join(", ", names.Where(Function(n) n <> keyName).Select(Function(n) "[" & n & "] = @" & n)) & " WHERE [" & keyName & "] = @" & keyName
+    End If
+    Return "INSERT INTO [" & tableName & "]([" & String.Join("], [", names) & "]) VALUES(@" & String.Join(", @", names) & ")"
+  End Function
+
 End Class

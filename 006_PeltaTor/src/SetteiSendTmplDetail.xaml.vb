@@ -1146,26 +1146,19 @@ Partial Public Class SetteiSendTmplDetail
         add("REPLY_ADDRESS", str, txtReply.Text)
         add("NOTSENT", int, If(chkNotSent.IsChecked = True, 1, 0))
 
-        Dim names As New List(Of String)
-        For Each p As Database.Parameter In values
-            names.Add(p.Name.Substring(1))
-        Next
         add("TEMPLATE_ID", str, _templateId)
 
-        Dim sql As String
+        Dim isExist As Boolean
         Using dt As DataTable = _db.Read("SELECT [TEMPLATE_ID] FROM [SENDTMPL] WHERE [TEMPLATE_ID] = @TEMPLATE_ID", {values.Last()})
-            If 0 < dt.Rows.Count Then
-                sql = "UPDATE [SENDTMPL] SET " & String.Join(", ", names.Select(Function(n) "[" & n & "] = @" & n)) & " WHERE [TEMPLATE_ID] = @TEMPLATE_ID"
-            Else
-                Using dtOrd As DataTable = _db.Read("SELECT MAX([ORD]) FROM [SENDTMPL]")
-                    add("ORD", int, StringLib.EmptyToZeroI(dtOrd.Rows(0).Item(0).ToString()) + 1)
-                End Using
-                add("ENABLED", int, 1)
-                names.AddRange({"TEMPLATE_ID", "ORD", "ENABLED"})
-                sql = "INSERT INTO [SENDTMPL]([" & String.Join("], [", names) & "]) VALUES(@" & String.Join(", @", names) & ")"
-            End If
+            isExist = 0 < dt.Rows.Count
         End Using
-        _db.Execute(sql, values.ToArray())
+        If Not isExist Then
+            Using dtOrd As DataTable = _db.Read("SELECT MAX([ORD]) FROM [SENDTMPL]")
+                add("ORD", int, StringLib.EmptyToZeroI(dtOrd.Rows(0).Item(0).ToString()) + 1)
+            End Using
+            add("ENABLED", int, 1)
+        End If
+        _db.Execute(CommonClass.MakeUpsertSQL("SENDTMPL", "TEMPLATE_ID", values, isExist), values.ToArray())
     End Sub
 
     ''' <summary>

@@ -1327,21 +1327,12 @@ Public Partial Class SetteiSiwakeDetail
             isExist = 0 < dt.Rows.Count
         End Using
         If Not isExist Then add("ENABLED", int, 1)
-        Dim names As New List(Of String)
-        For Each p As Database.Parameter In values
-            names.Add(p.Name.Substring(1))
-        Next
         add("FMT_NAME", str, _fmtName)
-        If isExist Then
-            _db.Execute("UPDATE [SIWAKE] SET " & String.Join(", ", names.Select(Function(n) "[" & n & "] = @" & n)) & " WHERE [FMT_NAME] = @FMT_NAME", values.ToArray())
-        Else
-            names.Add("FMT_NAME")
-            _db.Execute("INSERT INTO [SIWAKE]([" & String.Join("], [", names) & "]) VALUES(@" & String.Join(", @", names) & ")", values.ToArray())
-        End If
+        _db.Execute(CommonClass.MakeUpsertSQL("SIWAKE", "FMT_NAME", values, isExist), values.ToArray())
 
         ' 項目は入れ替える。メール項目名称の無い行(空行)は登録しない
         Dim fmt As New Database.Parameter("@FMT_NAME", str, _fmtName)
-        _db.Execute("DELETE FROM [FIELD] WHERE [FMT_NAME] = @FMT_NAME", {fmt})
+        Call New Tortevex.Tsuhan.Data.Field(_db).DeleteByFmtName(_fmtName)
         Dim ord As Integer = 0
         For Each item As SetteiSiwakeDetailField In data.Fields
             If String.IsNullOrEmpty(item.ItemName) Then Continue For
