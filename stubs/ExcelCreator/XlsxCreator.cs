@@ -185,11 +185,7 @@ namespace AdvanceSoftware.ExcelCreator.Xlsx
         /// <summary>The cell as text: a number (and a date, as its serial number) in invariant form, empty for a blank cell.</summary>
         public string Str
         {
-            get
-            {
-                object v = Value;
-                return v == null ? string.Empty : Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture);
-            }
+            get { return Convert.ToString(Value, System.Globalization.CultureInfo.InvariantCulture); }
             set { _cell.Value = value ?? string.Empty; }
         }
 
@@ -221,19 +217,19 @@ namespace AdvanceSoftware.ExcelCreator.Xlsx
 
         public int Long
         {
-            get { return Convert.ToInt32(Value ?? 0); }
+            get { return Convert.ToInt32(Value); }
             set { _cell.Value = value; }
         }
 
         public long Int64
         {
-            get { return Convert.ToInt64(Value ?? 0L); }
+            get { return Convert.ToInt64(Value); }
             set { _cell.Value = value; }
         }
 
         public double Double
         {
-            get { return Convert.ToDouble(Value ?? 0d); }
+            get { return Convert.ToDouble(Value); }
             set { _cell.Value = value; }
         }
     }

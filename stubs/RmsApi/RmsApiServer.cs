@@ -154,8 +154,10 @@ namespace RmsApi
             DateTimeOffset to = ParseDate((string)request["endDatetime"]);
             List<JToken> found = orders
                 .Where(o => progress.Count == 0 || progress.Contains(ToInt(o["orderProgress"])))
-                .Where(o => from <= ParseDate((string)o["orderDatetime"]) && ParseDate((string)o["orderDatetime"]) <= to)
-                .OrderBy(o => ParseDate((string)o["orderDatetime"]))
+                .Select(o => new { o, at = ParseDate((string)o["orderDatetime"]) })
+                .Where(x => from <= x.at && x.at <= to)
+                .OrderBy(x => x.at)
+                .Select(x => x.o)
                 .ToList();
 
             JToken page = request["PaginationRequestModel"] ?? new JObject();

@@ -99,6 +99,13 @@ namespace System.Data.SqlServerCe
             return connection;
         }
 
+        // Keeps with the file the password the connection string names, the one OpenFile checks.
+        internal static void StorePassword(SqliteConnection connection, string connectionString)
+        {
+            Run(connection, "CREATE TABLE IF NOT EXISTS [SQLCE_PASSWORD]([PASSWORD] NTEXT); DELETE FROM [SQLCE_PASSWORD]; INSERT INTO [SQLCE_PASSWORD]([PASSWORD]) VALUES(@value)",
+                Setting(connectionString, "Password"));
+        }
+
         internal static void Run(SqliteConnection connection, string sql, string value)
         {
             using (var command = connection.CreateCommand())
@@ -359,9 +366,9 @@ namespace System.Data.SqlServerCe
                 for (int i = 0; i < count; i++)
                 {
                     string name = reader.GetName(i);
-                    if (dataTable.Columns.Contains(name) && i < dataTable.Columns.Count && dataTable.Columns[i].ColumnName == name)
+                    if (i < dataTable.Columns.Count && dataTable.Columns[i].ColumnName == name)
                     {
-                        columns[i] = dataTable.Columns[name];
+                        columns[i] = dataTable.Columns[i];
                         continue;
                     }
                     string unique = name;
@@ -414,8 +421,7 @@ namespace System.Data.SqlServerCe
             using (var connection = new SqliteConnection("Data Source=" + path))
             {
                 connection.Open();
-                SqlCeConnection.Run(connection, "CREATE TABLE [SQLCE_PASSWORD]([PASSWORD] NTEXT); INSERT INTO [SQLCE_PASSWORD]([PASSWORD]) VALUES(@value)",
-                    SqlCeConnection.Setting(_connectionString, "Password"));
+                SqlCeConnection.StorePassword(connection, _connectionString);
             }
         }
 
@@ -441,8 +447,7 @@ namespace System.Data.SqlServerCe
                     connection.ConnectionString = "Data Source=" + dest;
                     connection.Open();
                 }
-                SqlCeConnection.Run(connection, "CREATE TABLE IF NOT EXISTS [SQLCE_PASSWORD]([PASSWORD] NTEXT); DELETE FROM [SQLCE_PASSWORD]; INSERT INTO [SQLCE_PASSWORD]([PASSWORD]) VALUES(@value)",
-                    SqlCeConnection.Setting(destConnectionString, "Password"));
+                SqlCeConnection.StorePassword(connection, destConnectionString);
                 SqlCeConnection.Run(connection, "VACUUM", null);
             }
         }

@@ -22,12 +22,10 @@ namespace GrapeCity.ActiveReports.Viewer.Wpf
 
         public event EventHandler LoadCompleted;
 
-        private SectionDocument _document;
         public float Zoom { get; set; }
 
         public void LoadDocument(SectionDocument document)
         {
-            _document = document;
             var handler = LoadCompleted;
             if (handler != null) handler(this, EventArgs.Empty);
         }

@@ -1,5 +1,5 @@
 // Stand-in for System.Windows.Interactivity of the Blend SDK, which is not served: Behavior<T>, the Interaction
-// attached collections (Behaviors, Triggers), EventTrigger and InvokeCommandAction, as the PeltaTor behaviors and XAML
+// attached Triggers collection, EventTrigger and InvokeCommandAction, as the PeltaTor behaviors and XAML
 // use them. The parts are Freezables so that bindings inside them (Command="{Binding ...}") see the element's DataContext.
 using System.Collections.Specialized;
 using System.Reflection;
@@ -56,14 +56,6 @@ namespace System.Windows.Interactivity
         }
     }
 
-    public sealed class BehaviorCollection : AttachableCollection<Behavior>
-    {
-        protected override Freezable CreateInstanceCore()
-        {
-            return new BehaviorCollection();
-        }
-    }
-
     public sealed class TriggerCollection : AttachableCollection<TriggerBase>
     {
         protected override Freezable CreateInstanceCore()
@@ -80,26 +72,12 @@ namespace System.Windows.Interactivity
         }
     }
 
-    /// <summary>Attached properties holding an element's behaviors and triggers; the collections are made on first use.</summary>
+    /// <summary>The attached property holding an element's triggers; the collection is made on first use.</summary>
     public static class Interaction
     {
-        // Registered under other names so that XAML always goes through GetBehaviors/GetTriggers, which create the collection.
-        private static readonly DependencyProperty BehaviorsProperty = DependencyProperty.RegisterAttached(
-            "ShadowBehaviors", typeof(BehaviorCollection), typeof(Interaction), new PropertyMetadata(null, OnCollectionChanged));
-
+        // Registered under another name so that XAML always goes through GetTriggers, which creates the collection.
         private static readonly DependencyProperty TriggersProperty = DependencyProperty.RegisterAttached(
             "ShadowTriggers", typeof(TriggerCollection), typeof(Interaction), new PropertyMetadata(null, OnCollectionChanged));
-
-        public static BehaviorCollection GetBehaviors(DependencyObject obj)
-        {
-            var behaviors = (BehaviorCollection)obj.GetValue(BehaviorsProperty);
-            if (behaviors == null)
-            {
-                behaviors = new BehaviorCollection();
-                obj.SetValue(BehaviorsProperty, behaviors);
-            }
-            return behaviors;
-        }
 
         public static TriggerCollection GetTriggers(DependencyObject obj)
         {
