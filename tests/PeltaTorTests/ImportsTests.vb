@@ -293,7 +293,7 @@ Public Class ImportsTests
     ''' Builds the INSERT the importers build for table (ChumonSQL), sets the named columns as the importers
     ''' set their parameters, runs it and, for CHUMON, returns the new ID (the importers' GetNewId).
     ''' </summary>
-    Private Shared Function Insert(db As Database, table As String, columns As String(), ParamArray values() As Object) As Integer
+    Friend Shared Function Insert(db As Database, table As String, columns As String(), ParamArray values() As Object) As Integer
         Dim sql As String = Nothing
         Dim params() As Database.Parameter = Nothing
         ChumonSQL.MakeInsertSQLParams(table, columns, sql, params)

@@ -89,12 +89,7 @@ Public Class ReportsTests
         ' rptYubinFurikae reads 請求先氏名 through ReportLib.FieldValueString, which throws on DBNull.
         Dim db As Database = TestDatabase.CreateDatabase()
         Try
-            Dim sql As String = Nothing
-            Dim params() As Database.Parameter = Nothing
-            ChumonSQL.MakeInsertSQLParams("CHUMON", ChumonSQL.AmazonChumon, sql, params)
-            params(Array.IndexOf(ChumonSQL.AmazonChumon, "電子決済受付No")).Value = "A-1"
-            params(Array.IndexOf(ChumonSQL.AmazonChumon, "氏名")).Value = "山田 太郎"
-            db.Execute(sql, params)
+            ImportsTests.Insert(db, "CHUMON", ChumonSQL.AmazonChumon, "電子決済受付No", "A-1", "氏名", "山田 太郎")
             Assert.Equal(String.Empty, db.Read("SELECT [請求先氏名] FROM [CHUMON]").Rows(0)(0))
         Finally
             db.Disconnect()
