@@ -29,16 +29,15 @@ namespace Tortevex.Tsuhan.Common
             double dblLoad = Math.Pow(10, digits);
             if (decimal.Compare(value, 0) > 0)
             {
-                // The work is done in double, so a decimal that double cannot hold exactly may
-                // land on the other side of the half; new decimal(double) also limits the result's
-                // significant digits.
-                return new decimal((Math.Floor(Convert.ToDouble(value) * dblLoad + (double)0.5)) / dblLoad);
+                // The work is done in decimal, so a value exactly on the half is compared exactly
+                // and rounds up.
+                return decimal.Floor(value * (decimal)dblLoad + 0.5m) / (decimal)dblLoad;
             }
             else
             {
                 // Zero and negatives subtract 0.5 then take the ceiling, so halves round away from
                 // zero: -1.5 becomes -2, and 1.5 on the other branch becomes 2.
-                return new decimal((Math.Ceiling(Convert.ToDouble(value) * dblLoad - (double)0.5)) / dblLoad);
+                return decimal.Ceiling(value * (decimal)dblLoad - 0.5m) / (decimal)dblLoad;
             }
         }
 
@@ -65,11 +64,11 @@ namespace Tortevex.Tsuhan.Common
             {
                 // Rounding up here means away from zero: 1.21 at digits 1 gives 1.3, and -1.21 at
                 // line 200 gives -1.3.
-                return new decimal(Math.Ceiling(Convert.ToDouble(value) * dblLoad) / dblLoad);
+                return decimal.Ceiling(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
             else
             {
-                return new decimal(Math.Floor(Convert.ToDouble(value) * dblLoad) / dblLoad);
+                return decimal.Floor(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
         }
 
@@ -96,11 +95,11 @@ namespace Tortevex.Tsuhan.Common
             {
                 // Rounding off means toward zero: 1.29 at digits 1 gives 1.2, and -1.29 at line
                 // 229 gives -1.2.
-                return new decimal(Math.Floor(Convert.ToDouble(value) * dblLoad) / dblLoad);
+                return decimal.Floor(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
             else
             {
-                return new decimal(Math.Ceiling(Convert.ToDouble(value) * dblLoad) / dblLoad);
+                return decimal.Ceiling(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
         }
 
