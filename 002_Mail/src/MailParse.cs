@@ -860,7 +860,10 @@ public class MailParse
 				}
 
 			} else if ( encodetype.ToUpper().CompareTo( HEADER_ENCODING_QUOTED_PRINTABLE ) == 0 ) {
+				string bodyCharset = mailCharset;
+				mailCharset = encsettype;
 				Decode_QuotedPrintable( ref encoded2 );
+				mailCharset = bodyCharset;
 				wordsArr	= Encoding.GetEncoding( encsettype ).GetBytes( encoded2 );
 			} else {
 				// 特に認識できないものであるため、拡張タイプは無視する
@@ -1179,6 +1182,10 @@ public class MailParse
 				} else if ( partContentType.ToLower().IndexOf( MAIL_CONTENT_TYPE_NAME ) != -1 ) {
 					partFileName = partContentType.Substring(partContentType.ToLower().IndexOf( MAIL_CONTENT_TYPE_NAME ) + MAIL_CONTENT_TYPE_NAME.Length);
 				}
+				int paramEnd = partFileName.StartsWith("\"") ? partFileName.IndexOf('"', 1) + 1 : partFileName.IndexOf(';');
+				if ( paramEnd > 0 ) {
+					partFileName = partFileName.Substring(0, paramEnd).Trim();
+				}
 
 				// 発見できなかった場合は、仕切りなおし
 				if ( partFileName.Length == 0 ) {
@@ -1269,7 +1276,8 @@ public class MailParse
 		mailHeader = headerWork;
 
 		if ( attachFile.Length != 0 ) {
-			attachFile = attachFile.Substring(1);
+			if ( attachFile.StartsWith( ATTACH_SEPARATOR_STRING ) )
+				attachFile = attachFile.Substring(1);
 		} else {
 			attachFile = string.Empty;
 		}
@@ -1388,14 +1396,16 @@ public class MailParse
 			return;
 
 		string work	= null;
+		string charsetName = null;
 		int startIndex = row.ToLower().IndexOf( keyword );
 		
 		// filename== だったとき
 		if ( row.IndexOf( keyword + QUOTEDPRINTABLE_KEYWORD ) != -1 ) {
-			work = row.Substring( keyword.Length + 1 );
+			work = row.Substring( startIndex + keyword.Length + 1 );
 			startIndex = work.IndexOf("'");
 			if ( startIndex == -1 )
 				return;
+			charsetName = work.Substring( 0, startIndex );
 
 			startIndex = work.IndexOf("'", startIndex + 1 );
 			if ( startIndex == -1 )
@@ -1431,6 +1441,7 @@ public class MailParse
 					startIndex = work.IndexOf("'");
 					if ( startIndex == -1 )
 						break;
+					charsetName = work.Substring( 0, startIndex );
 
 					startIndex = work.IndexOf("'", startIndex + 1 );
 					if ( startIndex == -1 )
@@ -1450,6 +1461,13 @@ public class MailParse
 			}
 
 			headerPartList.Clear();
+		}
+
+		if ( charsetName != null ) {
+			try {
+				fileName = Encoding.GetEncoding( charsetName ).GetString( Encoding.GetEncoding( "iso-8859-1" ).GetBytes( fileName ) );
+			} catch {
+			}
 		}
 	}
 
