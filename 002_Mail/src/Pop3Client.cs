@@ -215,50 +215,60 @@ public class Pop3Client
         catch
         {
             er = pcErrorRequest.CONNECT;
+            tcpClient.Close();
             // The original connection error is dropped; only the host name is kept in the message.
             tcpClient = null;
             throw (new Exception("Cannot connect to target host " + server));
         }
 
-        //ストリームの設定
-        netStream = tcpClient.GetStream();
-
-        if (netStream == null)
+        try
         {
-            er = pcErrorRequest.CONNECT;
-            throw (new Exception("Cannot open socket"));
-        }
+            //ストリームの設定
+            netStream = tcpClient.GetStream();
 
-        if (over_ssl)
+            if (netStream == null)
+            {
+                er = pcErrorRequest.CONNECT;
+                throw (new Exception("Cannot open socket"));
+            }
+
+            if (over_ssl)
+            {
+                sslStream = new SslStream(netStream, false,
+                                          new RemoteCertificateValidationCallback(ValidateRemoteCertificate));
+                // Authentication goes through ValidateRemoteCertificate, so any certificate policy
+                // error fails the handshake.
+                sslStream.AuthenticateAsClient(server);
+            }
+
+            string recv = null;
+
+            //挨拶文を読む
+            recv = ReadFromNetStream(false);
+            CheckForError(recv);
+            responseMsg = recv;
+
+            // USERを送信
+            er = pcErrorRequest.LOGIN;
+            // From here on ErrorRequest is LOGIN, so a USER or PASS rejection is reported as a login
+            // failure; the greeting check above still reports CONNECT.
+            WriteToNetStream(POP3_REQUEST_USER + user);
+            recv = ReadFromNetStream(false);
+            CheckForError(recv);
+            responseMsg += recv;
+
+            // PASSを送信
+            WriteToNetStream(POP3_REQUEST_PASS + password);
+            recv = ReadFromNetStream(false);
+            CheckForError(recv);
+            responseMsg += recv;
+        }
+        catch
         {
-            sslStream = new SslStream(netStream, false,
-                                      new RemoteCertificateValidationCallback(ValidateRemoteCertificate));
-            // Authentication goes through ValidateRemoteCertificate, so any certificate policy
-            // error fails the handshake.
-            sslStream.AuthenticateAsClient(server);
+            tcpClient.Close();
+            tcpClient = null;
+            throw;
         }
-
-        string recv = null;
-
-        //挨拶文を読む
-        recv = ReadFromNetStream(false);
-        CheckForError(recv);
-        responseMsg = recv;
-
-        // USERを送信
-        er = pcErrorRequest.LOGIN;
-        // From here on ErrorRequest is LOGIN, so a USER or PASS rejection is reported as a login
-        // failure; the greeting check above still reports CONNECT.
-        WriteToNetStream(POP3_REQUEST_USER + user);
-        recv = ReadFromNetStream(false);
-        CheckForError(recv);
-        responseMsg += recv;
-
-        // PASSを送信
-        WriteToNetStream(POP3_REQUEST_PASS + password);
-        recv = ReadFromNetStream(false);
-        CheckForError(recv);
-        responseMsg += recv;
 
         // This is reached only after every step above passed, since CheckForError throws on any
         // reply not starting with "+OK".
@@ -473,7 +483,7 @@ public class Pop3Client
         {
             er = pcErrorRequest.UIDL;
             WriteToNetStream("UIDL " + mailIndex.ToString());
-            this.responseMsg = ReadFromNetStream(true);
+            this.responseMsg = ReadFromNetStream(false);
             CheckForError(this.responseMsg);
             er = pcErrorRequest.NO_REQUEST;
         }
@@ -507,7 +517,7 @@ public class Pop3Client
         {
             er = pcErrorRequest.LIST;
             WriteToNetStream("LIST " + mailIndex.ToString());
-            this.responseMsg = ReadFromNetStream(true);
+            this.responseMsg = ReadFromNetStream(false);
             CheckForError(this.responseMsg);
             er = pcErrorRequest.NO_REQUEST;
         }
@@ -523,11 +533,11 @@ public class Pop3Client
 
     private string ReadFromNetStream(bool isMultiline, Encoding enc)
     {
-        // Waits without limit until the first bytes arrive; ReceiveTimeout does not apply while
-        // polling DataAvailable.
-        while (!netStream.DataAvailable)
+        int waited = 0;
+        while (!over_ssl && !netStream.DataAvailable && waited < timeout)
         {
             System.Threading.Thread.Sleep(300);
+            waited += 300;
         }
 
         StringBuilder temp = new StringBuilder();
@@ -536,6 +546,7 @@ public class Pop3Client
         byte[] ReadData = new byte[1048576];
         string inputSingle = string.Empty;
         int DataAvailableFalseCount = 0;
+        Decoder decoder = enc.GetDecoder();
 
         for (; ; )
         {
@@ -570,9 +581,12 @@ public class Pop3Client
                 memStream.Capacity = 0;
                 memStream.Write(ReadData, 0, readSize);
                 memStream.Close();
-                // Each chunk is decoded on its own, so a multi-byte character split across two
-                // reads can come out garbled.
-                inputSingle = enc.GetString(memStream.ToArray()); // 受信データのバイト配列から1行の文字列を取得
+                // One decoder is kept across reads, so a multi-byte character split across two
+                // reads is completed by the next chunk.
+                byte[] chunk = memStream.ToArray();
+                char[] chars = new char[enc.GetMaxCharCount(chunk.Length + 1)];
+                int charCount = decoder.GetChars(chunk, 0, chunk.Length, chars, 0);
+                inputSingle = new string(chars, 0, charCount); // 受信データのバイト配列から1行の文字列を取得
             }
             temp.Append(inputSingle);             // 出力するデータを蓄積
 
@@ -717,9 +731,8 @@ public class Pop3Client
 
             string uidlTempTarget = uidlTempList[mailIndex - 1];
 
-            // The identifier plus CRLF is looked for anywhere in the previous list, so it also
-            // matches when it is the end of a longer identifier.
-            if (prevUidlString.IndexOf(uidlTempTarget + CRLF_STRING) > -1)
+            // The identifier is looked for as a whole CRLF-delimited line in the previous list.
+            if ((CRLF_STRING + prevUidlString).IndexOf(CRLF_STRING + uidlTempTarget + CRLF_STRING) > -1)
                 ret = true;
         }
         return ret;

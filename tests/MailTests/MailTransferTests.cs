@@ -126,7 +126,7 @@ public class MailTransferTests : IDisposable
         Assert.StartsWith("-ERR", ex.Message);
         Assert.Equal(pcErrorRequest.LOGIN, pc.ErrorRequest);
         pc.Logout();
-        Assert.Equal(pcErrorRequest.NO_REQUEST, pc.ErrorRequest);
+        Assert.Equal(pcErrorRequest.LOGIN, pc.ErrorRequest);
     }
 
     [Fact]
@@ -148,5 +148,16 @@ public class MailTransferTests : IDisposable
         Send("二通目", null);
         Assert.Equal("二通目", Assert.Single(Receive(uidl, false, out uidl)).Subject);
         Assert.Empty(Receive(uidl, false, out _));
+    }
+
+    [Fact]
+    public void LongJapaneseMailComesBackWhole()
+    {
+        // Delivered straight into the Maildir, since MailMessage writes ISO-2022-JP only.
+        string body = string.Join("\r\n", Enumerable.Repeat(Body, 20000));
+        File.WriteAllText(Path.Combine(servers.Dir, "Maildir", "new", "long.eml"), "From: shop@example.com\r\nTo: "
+            + MailServers.User + "@example.com\r\nSubject: long\r\nMIME-Version: 1.0\r\nContent-Type: text/plain; charset=UTF-8\r\n"
+            + "Content-Transfer-Encoding: 8bit\r\n\r\n" + body + "\r\n", new UTF8Encoding(false));
+        Assert.Equal(body, Assert.Single(Receive("", false, out _)).Body.TrimEnd('\r', '\n'));
     }
 }
