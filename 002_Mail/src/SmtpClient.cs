@@ -317,9 +317,11 @@ public class SmtpClient
     #region サーバーからの受信メソッド	
     private string ReadFromNetStream()
     {
-        while (!netStream.DataAvailable)
+        int waited = 0;
+        while (!over_ssl && !netStream.DataAvailable && waited < timeout)
         {
             System.Threading.Thread.Sleep(300);
+            waited += 300;
         }
 
         StringBuilder temp = new StringBuilder(); // 受信するデータ用

@@ -3,6 +3,9 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading.Tasks;
 using Tortevex.Mail;
 using Xunit;
 
@@ -159,5 +162,18 @@ public class MailTransferTests : IDisposable
             + MailServers.User + "@example.com\r\nSubject: long\r\nMIME-Version: 1.0\r\nContent-Type: text/plain; charset=UTF-8\r\n"
             + "Content-Transfer-Encoding: 8bit\r\n\r\n" + body + "\r\n", new UTF8Encoding(false));
         Assert.Equal(body, Assert.Single(Receive("", false, out _)).Body.TrimEnd('\r', '\n'));
+    }
+
+    [Fact]
+    public void ServerThatNeverAnswersFailsLoginWithinTheTimeout()
+    {
+        var listener = new TcpListener(IPAddress.Loopback, 0);
+        listener.Start();
+        int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+        var sc = new SmtpClient { Server = "127.0.0.1", Port = port, User = "", Pass = "", OverSsl = false, Timeout = 1000 };
+        var pc = new Pop3Client { Server = "127.0.0.1", Port = port, User = MailServers.User, Password = MailServers.Password, OverSsl = false, Timeout = 1000 };
+        var logins = Task.WhenAll(Task.Run(() => sc.Login()), Task.Run(() => pc.Login()));
+        Assert.Throws<AggregateException>(() => logins.Wait(20000));
+        listener.Stop();
     }
 }
