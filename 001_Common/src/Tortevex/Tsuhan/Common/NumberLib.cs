@@ -63,7 +63,7 @@ namespace Tortevex.Tsuhan.Common
             if (decimal.Compare(value, 0) > 0)
             {
                 // Rounding up here means away from zero: 1.21 at digits 1 gives 1.3, and -1.21 at
-                // line 200 gives -1.3.
+                // digits 1 gives -1.3.
                 return decimal.Ceiling(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
             else
@@ -93,8 +93,8 @@ namespace Tortevex.Tsuhan.Common
             double dblLoad = Math.Pow(10, digits);
             if (decimal.Compare(value, 0) > 0)
             {
-                // Rounding off means toward zero: 1.29 at digits 1 gives 1.2, and -1.29 at line
-                // 229 gives -1.2.
+                // Rounding off means toward zero: 1.29 at digits 1 gives 1.2, and -1.29 at
+                // digits 1 gives -1.2.
                 return decimal.Floor(value * (decimal)dblLoad) / (decimal)dblLoad;
             }
             else
