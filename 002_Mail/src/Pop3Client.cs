@@ -629,8 +629,7 @@ public class Pop3Client
         //send command and data to server
         //コマンドの最後にCRLFをつけて送る
         //[その2] 送る文字列を作る ここから--------------
-        string CRLF = CRLF_STRING;                     // <CR><LF>を作る
-        string myCommand = command + CRLF;            // コマンドにCRLF追加
+        string myCommand = command + CRLF_STRING;     // コマンドにCRLF追加
         // Commands are encoded as ASCII; non-ASCII characters in the user name or password are
         // sent as '?'.
         byte[] ba = Encoding.ASCII.GetBytes(myCommand.ToCharArray()); // 
@@ -655,7 +654,7 @@ public class Pop3Client
             // The PASS line is written to the trace with the password masked; every other command
             // is logged as sent.
             if (command.StartsWith(POP3_REQUEST_PASS))
-                this.TraceOut(POP3_REQUEST_PASS + "********" + CRLF, false);
+                this.TraceOut(POP3_REQUEST_PASS + "********" + CRLF_STRING, false);
             else
                 this.TraceOut(myCommand, false);
         }
@@ -724,10 +723,8 @@ public class Pop3Client
 
         if (uidlCheckOn)
         {
-            string uidlTemp = uidlString;
-
             string[] uidlTempList =
-                uidlTemp.Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
+                uidlString.Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
 
             string uidlTempTarget = uidlTempList[mailIndex - 1];
 

@@ -106,7 +106,7 @@ public class SmtpClient
             {
                 // Only an encoding name that GetEncoding accepts is stored; an invalid name is
                 // silently ignored and the previous one kept.
-                int i = Encoding.GetEncoding(value).CodePage;
+                Encoding.GetEncoding(value);
                 outputEncode = value;
             }
             catch
@@ -428,8 +428,7 @@ public class SmtpClient
         //send command and data to server
         //コマンドの最後にCRLFをつけて送る
         //[その2] 送る文字列を作る ここから--------------
-        string CRLF = CRLF_STRING;                     // <CR><LF>を作る
-        string myCommand = command + CRLF;            // コマンドにCRLF追加
+        string myCommand = command + CRLF_STRING;     // コマンドにCRLF追加
         // Data and commands are encoded with Encode (ASCII by default), so the message body goes
         // out in that encoding.
         byte[] ba = Encoding.GetEncoding(outputEncode).GetBytes(myCommand.ToCharArray()); // 送信データのバイト配列を作る
@@ -448,7 +447,7 @@ public class SmtpClient
         }
 
         //トレースが有効ならば出力（認証情報は伏せる）
-        if (isTrace) this.TraceOut(isSecret ? "********" + CRLF : myCommand, false);
+        if (isTrace) this.TraceOut(isSecret ? "********" + CRLF_STRING : myCommand, false);
     }
     #endregion
 
