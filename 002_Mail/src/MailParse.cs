@@ -798,7 +798,7 @@ public class MailParse
 		//					エンコードされたメッセージ  encodingindexとencodingendindexの間の文字列
 
 		int encodingindex = 0;
-		int encoding = 0;
+		int charsetEnd = 0;
 		int encodetypeindex = 0;
 		int encodetypeindex2 = 0;
 		string encsettype = null;
@@ -813,11 +813,11 @@ public class MailParse
 			if ( encodingindex == -1 ) {
 				break;
 			}
-			encoding = encoded.IndexOf( HEADER_CHARSET_END, encodingindex + HEADER_ENCODED_START.Length );
-			if ( encoding == -1) {
+			charsetEnd = encoded.IndexOf( HEADER_CHARSET_END, encodingindex + HEADER_ENCODED_START.Length );
+			if ( charsetEnd == -1) {
 				break;
 			}
-			encodetypeindex = encoded.IndexOf( HEADER_ENCODING_END, encoding + HEADER_CHARSET_END.Length );
+			encodetypeindex = encoded.IndexOf( HEADER_ENCODING_END, charsetEnd + HEADER_CHARSET_END.Length );
 			if ( encodetypeindex == -1 ) {
 				break;
 			}
@@ -826,8 +826,8 @@ public class MailParse
 				break;
 			}
 
-			encsettype	= encoded.Substring( encodingindex + HEADER_ENCODED_START.Length, encoding - encodingindex - HEADER_ENCODED_START.Length );
-			encodetype	= encoded.Substring( encoding + HEADER_CHARSET_END.Length, encodetypeindex - encoding - HEADER_CHARSET_END.Length );
+			encsettype	= encoded.Substring( encodingindex + HEADER_ENCODED_START.Length, charsetEnd - encodingindex - HEADER_ENCODED_START.Length );
+			encodetype	= encoded.Substring( charsetEnd + HEADER_CHARSET_END.Length, encodetypeindex - charsetEnd - HEADER_CHARSET_END.Length );
 			encoded2		= encoded.Substring( encodetypeindex + HEADER_CHARSET_END.Length, encodetypeindex2 - encodetypeindex - HEADER_CHARSET_END.Length);
 
 			decodestrlast = encoded2;
@@ -1022,13 +1022,13 @@ public class MailParse
 			return;
 
 		ArrayList multiPartList	= new ArrayList();
-		string bb	= BOUNDARY_ADD_STRING + mailBoundary;
+		string dashBoundary	= BOUNDARY_ADD_STRING + mailBoundary;
 		while( boundaryStart != -1 && boundaryEnd != -1 ) {
-			if ( boundaryEnd - boundaryStart - bb.Length - CRLF_STRING.Length > 0 )
-				multiPartList.Add( mailBody.Substring( boundaryStart + bb.Length + CRLF_STRING.Length, boundaryEnd - boundaryStart - bb.Length - CRLF_STRING.Length ) );
+			if ( boundaryEnd - boundaryStart - dashBoundary.Length - CRLF_STRING.Length > 0 )
+				multiPartList.Add( mailBody.Substring( boundaryStart + dashBoundary.Length + CRLF_STRING.Length, boundaryEnd - boundaryStart - dashBoundary.Length - CRLF_STRING.Length ) );
 
 			boundaryStart = boundaryEnd;
-			boundaryEnd = mailBody.IndexOf( bb, boundaryStart + 1 );
+			boundaryEnd = mailBody.IndexOf( dashBoundary, boundaryStart + 1 );
 		}
 
 		string headerWork					= mailHeader;

@@ -745,30 +745,30 @@ public class Pop3Client
     private string AdjustUidl(string uidl)
     {
         // 作業エリア
-        string buffA = string.Empty;
+        string result = string.Empty;
         // Splitting on CR and LF with empty entries removed gives one element per line.
-        string[] buffB = uidl.Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
+        string[] lines = uidl.Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
 
         // 順序番号以内の文字列を切る
-        for (int i=0; i<buffB.Length; i++)
+        for (int i=0; i<lines.Length; i++)
         {
-            if (buffB[i].IndexOf(' ') > -1)
+            if (lines[i].IndexOf(' ') > -1)
             {
                 // Keep everything after the first space: "1 abc.29" becomes "abc.29"; a line with
                 // no space is kept whole.
-                buffB[i] = buffB[i].Substring(buffB[i].IndexOf(' ') + 1);
+                lines[i] = lines[i].Substring(lines[i].IndexOf(' ') + 1);
             }
         }
 
         //改行を含む文字列に変換する
-        for (int i=0; i<buffB.Length; i++)
+        for (int i=0; i<lines.Length; i++)
         {
             // Each identifier gets a CRLF, including the last one, so IsReaded's lookup can rely
             // on it.
-            buffA = buffA + buffB[i] + '\r' + '\n';
+            result = result + lines[i] + '\r' + '\n';
         }
 
-        return buffA;
+        return result;
     }
     #endregion
 

@@ -530,21 +530,21 @@ public class SmtpClient
         string recv = string.Empty;
 
 
-        string[] reponceArray = responseMsg.Split(new char[] { CRLF_STRING[0], CRLF_STRING[1] }, StringSplitOptions.RemoveEmptyEntries);
+        string[] responseLines = responseMsg.Split(new char[] { CRLF_STRING[0], CRLF_STRING[1] }, StringSplitOptions.RemoveEmptyEntries);
         string authname = string.Empty;
-        for (int i = 0; i < reponceArray.Length; i++)
+        for (int i = 0; i < responseLines.Length; i++)
         {
             // Substring(4) skips "250-" or "250 "; a line shorter than 4 characters throws here.
-            if (reponceArray[i].Substring(4).StartsWith(SMTP_AUTH_LINE))
+            if (responseLines[i].Substring(4).StartsWith(SMTP_AUTH_LINE))
             {
                 // PLAIN is chosen over LOGIN when both are offered; only the first AUTH line is
                 // examined.
-                if (-1 < reponceArray[i].IndexOf(" " + SMTP_AUTH_PLAIN))
+                if (-1 < responseLines[i].IndexOf(" " + SMTP_AUTH_PLAIN))
                 {
                     authname = SMTP_AUTH_PLAIN;
                     break;
                 }
-                if (-1 < reponceArray[i].IndexOf(" " + SMTP_AUTH_LOGIN))
+                if (-1 < responseLines[i].IndexOf(" " + SMTP_AUTH_LOGIN))
                 {
                     authname = SMTP_AUTH_LOGIN;
                     break;
