@@ -476,7 +476,7 @@ public class Pop3Client
     /// 1つのメッセージに対する，順序番号とメッセー
     /// ジ一意識別子を返します。
     /// </summary>
-    /// <param name="mailIndex">メールのインデックス(0スタート)</param>
+    /// <param name="mailIndex">メールのインデックス(1スタート)</param>
     public void Uidl(int mailIndex)
     {
         if (tcpClient != null)
