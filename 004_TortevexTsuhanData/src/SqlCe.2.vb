@@ -455,8 +455,8 @@ Public Class SqlCe
         ' x.Value joins the three text nodes, then Trim and the tab replacement give, for table
         ' a]b, "SELECT" LF "    *" LF "   FROM [a]]b]".
         Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
-        Using scom As New SqlCeCommand
-            With scom
+        Using command As New SqlCeCommand
+            With command
                 .Connection = sess
                 .CommandType = CommandType.Text
                 .CommandText = sql
@@ -516,8 +516,8 @@ Public Class SqlCe
         x.Add("]" & vbLf & vbTab & vbTab & " ")
 
         Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
-        Using scom As New SqlCeCommand
-            With scom
+        Using command As New SqlCeCommand
+            With command
                 .Connection = sess
                 .CommandType = CommandType.Text
                 .CommandText = sql
@@ -583,8 +583,8 @@ Public Class SqlCe
 
 
         Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
-        Using scom As New SqlCeCommand
-            With scom
+        Using command As New SqlCeCommand
+            With command
                 .Connection = sess
                 .CommandType = CommandType.Text
                 .CommandText = sql
