@@ -444,8 +444,7 @@ Public Class SqlCe
     ''' <returns>型</returns>
     ''' <remarks></remarks>
     Public Function GetColumnType(ByVal tableName As String, ByVal columnName As String) As Type Implements IDatabase.GetColumnType
-        Dim xNamespace As Xml.Linq.XNamespace = ""
-        Dim x = New Xml.Linq.XElement(xNamespace.GetName("SQL"))
+        Dim x = New Xml.Linq.XElement("SQL")
         x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
         ' Doubling "]" keeps a closing bracket inside the name from ending the bracketed
         ' identifier; Nothing becomes an empty name.
@@ -509,8 +508,7 @@ Public Class SqlCe
     ''' <param name="columnNames">主キー情報格納先</param>
     ''' <remarks></remarks>
     Public Sub GetPrimaryKeys(ByVal tableName As String, ByRef columnNames As List(Of TableKeyInfo)) Implements IDatabase.GetPrimaryKeys
-        Dim xNamespace As Xml.Linq.XNamespace = ""
-        Dim x = New Xml.Linq.XElement(xNamespace.GetName("SQL"))
+        Dim x = New Xml.Linq.XElement("SQL")
         x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
         x.Add(If(tableName, String.Empty).Replace("]", "]]"))
         x.Add("]" & vbLf & vbTab & vbTab & " ")
@@ -573,10 +571,9 @@ Public Class SqlCe
     ''' <param name="sizes">取得結果格納先</param>
     ''' <remarks></remarks>
     Public Sub GetFieldSizes(ByVal tableName As String, ByRef sizes As Dictionary(Of String, String)) Implements IDatabase.GetFieldSizes
-        Dim xNamespace As Xml.Linq.XNamespace = ""
         ' The dictionary is emptied first, and Add throws if a column name appears twice.
         sizes.Clear()
-        Dim x = New Xml.Linq.XElement(xNamespace.GetName("SQL"))
+        Dim x = New Xml.Linq.XElement("SQL")
         x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
         x.Add(If(tableName, String.Empty).Replace("]", "]]"))
         x.Add("]" & vbLf & vbTab & vbTab & " ")
