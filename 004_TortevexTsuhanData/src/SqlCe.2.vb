@@ -444,16 +444,16 @@ Public Class SqlCe
     ''' <returns>型</returns>
     ''' <remarks></remarks>
     Public Function GetColumnType(ByVal tableName As String, ByVal columnName As String) As Type Implements IDatabase.GetColumnType
-        Dim x = New Xml.Linq.XElement("SQL")
-        x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
+        Dim sqlElement = New Xml.Linq.XElement("SQL")
+        sqlElement.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
         ' Doubling "]" keeps a closing bracket inside the name from ending the bracketed
         ' identifier; Nothing becomes an empty name.
-        x.Add(If(tableName, String.Empty).Replace("]", "]]"))
-        x.Add("]" & vbLf & vbTab & vbTab & " ")
+        sqlElement.Add(If(tableName, String.Empty).Replace("]", "]]"))
+        sqlElement.Add("]" & vbLf & vbTab & vbTab & " ")
 
-        ' x.Value joins the three text nodes, then Trim and the tab replacement give, for table
-        ' a]b, "SELECT" LF "    *" LF "   FROM [a]]b]".
-        Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
+        ' sqlElement.Value joins the three text nodes, then Trim and the tab replacement give,
+        ' for table a]b, "SELECT" LF "    *" LF "   FROM [a]]b]".
+        Dim sql As String = sqlElement.Value.Trim().Replace(vbTab, " "c)
         Using command As New SqlCeCommand
             With command
                 .Connection = sess
@@ -508,12 +508,12 @@ Public Class SqlCe
     ''' <param name="columnNames">主キー情報格納先</param>
     ''' <remarks></remarks>
     Public Sub GetPrimaryKeys(ByVal tableName As String, ByRef columnNames As List(Of TableKeyInfo)) Implements IDatabase.GetPrimaryKeys
-        Dim x = New Xml.Linq.XElement("SQL")
-        x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
-        x.Add(If(tableName, String.Empty).Replace("]", "]]"))
-        x.Add("]" & vbLf & vbTab & vbTab & " ")
+        Dim sqlElement = New Xml.Linq.XElement("SQL")
+        sqlElement.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
+        sqlElement.Add(If(tableName, String.Empty).Replace("]", "]]"))
+        sqlElement.Add("]" & vbLf & vbTab & vbTab & " ")
 
-        Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
+        Dim sql As String = sqlElement.Value.Trim().Replace(vbTab, " "c)
         Using command As New SqlCeCommand
             With command
                 .Connection = sess
@@ -573,13 +573,13 @@ Public Class SqlCe
     Public Sub GetFieldSizes(ByVal tableName As String, ByRef sizes As Dictionary(Of String, String)) Implements IDatabase.GetFieldSizes
         ' The dictionary is emptied first, and Add throws if a column name appears twice.
         sizes.Clear()
-        Dim x = New Xml.Linq.XElement("SQL")
-        x.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
-        x.Add(If(tableName, String.Empty).Replace("]", "]]"))
-        x.Add("]" & vbLf & vbTab & vbTab & " ")
+        Dim sqlElement = New Xml.Linq.XElement("SQL")
+        sqlElement.Add(vbLf & vbTab & vbTab & vbTab & "SELECT" & vbLf & vbTab & vbTab & vbTab & vbTab & "*" & vbLf & vbTab & vbTab & vbTab & "FROM [")
+        sqlElement.Add(If(tableName, String.Empty).Replace("]", "]]"))
+        sqlElement.Add("]" & vbLf & vbTab & vbTab & " ")
 
 
-        Dim sql As String = x.Value.Trim().Replace(vbTab, " "c)
+        Dim sql As String = sqlElement.Value.Trim().Replace(vbTab, " "c)
         Using command As New SqlCeCommand
             With command
                 .Connection = sess
