@@ -56,7 +56,8 @@ Public Class Access : Implements IDatabase, IDisposable
 
 	''' <summary>
 	''' Setting True begins a transaction and setting False commits it; discarding work goes
-	''' through RollBack instead. Nothing happens while the connection is not open.
+	''' through RollBack instead. Nothing happens while the connection is not open; before Connect
+	''' or after Disconnect there is no connection and the setter throws NullReferenceException.
 	''' </summary>
 	Public Property Transaction() As Boolean Implements IDatabase.Transaction
 		Get

@@ -214,7 +214,8 @@ Public Class Database
 
 	''' <summary>
 	''' True begins a transaction and False commits it; use RollBack to discard the work.
-	''' Ignored while not connected.
+	''' Ignored while the connection is not open; before Connect or after Disconnect there is no
+	''' connection and setting it throws NullReferenceException.
 	''' </summary>
 	Public Property Transaction() As Boolean
 		Get
