@@ -117,7 +117,7 @@ Class Rakuten
     ''' <returns>成功（true)か、失敗(false)か</returns>
     Public Function Execute() As Boolean
 
-        'TSUHAN-3410 複数送付先対応
+        '複数送付先対応
         Dim bodyArray() As String = Nothing
         Dim itemIndex As Integer = 0
 
@@ -368,7 +368,7 @@ Class Rakuten
                 value = arr(1).Trim()
 
                 '郵便番号+半角空白+以降の住所に分割
-                '郵便番号がない場合も組織変更依頼(TSUHAN-338)
+                '郵便番号がない（半角空白がない）場合は行全体を住所とする
                 braIndex = value.IndexOf(" "c)
                 ' Split at the first half-width space: "〒0101234 申込住所1234-1" gives 0101234 and
                 ' 申込住所1234-1. A full-width space is not a split point. With no space, the whole
@@ -427,7 +427,7 @@ Class Rakuten
     End Sub
 
     ''' <summary>
-    ''' [商品金額,消費税,送料,代引料,請求金額,ポイント利用]について処理する(0000404)
+    ''' [商品金額,消費税,送料,代引料,請求金額,ポイント利用]について処理する
     ''' </summary>
     Private Sub AdjustKingaku()
         Dim resultIndex As Integer = 0
@@ -590,7 +590,7 @@ Class Rakuten
         End If
 
     End Sub
-    'TSUHAN-3410 複数送付先対応
+    '複数送付先対応
     Private Sub AdjustZAddress(ByVal soufIndex As Integer)
 
         Dim findIndex As Integer = 0
@@ -605,7 +605,7 @@ Class Rakuten
         ' soufIndex is one-based; multiSend(0) holds the first recipient.
         sendBody = multiSend(soufIndex - 1)
 
-        '同じタイミングでやられたり(13067~13074)かった(13090)り？
+        '先頭の[送付先]見出しを取り除く
         If sendBody.StartsWith("[" & RAKUTEN_ZADDRESS & "]") Then
             ' TrimStart also drops the LF after the header, so arr(0) is the name line.
             sendBody = sendBody.Substring(("[" & RAKUTEN_ZADDRESS & "]").Length).TrimStart()
@@ -761,7 +761,7 @@ Class Rakuten
     ''' </summary>
     Private Sub AdjustItem(ByRef bodyText As String, ByVal soufIndex As Integer, ByRef itemIndex As Integer)
 
-        'TSUHAN-3410 複数送付先対応
+        '複数送付先対応
         Dim resultIndex As Integer
         Dim arrmodoshi() As String = Nothing
         Dim findIndex As Integer
@@ -780,12 +780,12 @@ Class Rakuten
         Dim wrappingcomp() As String = Nothing
         Dim bodyLines() As String = bodyText.Split(vbLf)
 
-        For i = 0 To bodyLines.Length - 1          'TSUHAN-3137
+        For i = 0 To bodyLines.Length - 1
             ' Lines must equal the markers exactly. A later [商品] before the asterisk line replaces
             ' an earlier one.
             If String.Compare(bodyLines(i), "[商品]") = 0 Then
                 iRow = i
-            ElseIf String.Compare(bodyLines(i), "*********************************************************************") = 0 Then          'TSUHAN-3137
+            ElseIf String.Compare(bodyLines(i), "*********************************************************************") = 0 Then
                 If iRow > -1 Then
                     fRow = i
                     Exit For
@@ -834,7 +834,7 @@ Class Rakuten
         findIndex = -1
         resultIndex = -1
 
-        'TSUHAN-3410 複数送付先対応
+        '複数送付先対応
         For j = LBound(arrmodoshi) To UBound(arrmodoshi)
             If Len(arrmodoshi(j)) = 0 Then
             Else
@@ -844,7 +844,7 @@ Class Rakuten
 
                 Call DivideItemNameId(arr(0), ItemName, ItemId)
 
-                'TSUHAN-3410 複数送付先対応
+                '複数送付先対応
                 itemIndex += 1
 
                 ' Every item field is suffixed with itemIndex, and the base entry must exist for
@@ -967,7 +967,7 @@ Class Rakuten
             wrappingcomp(1) = Mid(wrappingcomp(1), 2, Len(wrappingcomp(1)) - 2)
             wrappingcomp(0) = Mid(wrappingcomp(0), 2, Len(wrappingcomp(0)) - 2)
 
-            'TSUHAN-3410 複数送付先対応
+            '複数送付先対応
             itemIndex += 1
 
             findIndex = GetResultIndex("商品ID", String.Empty, _result)

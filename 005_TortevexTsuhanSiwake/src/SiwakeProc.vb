@@ -1188,20 +1188,17 @@ Partial Public Class SiwakeProc
             ' field of size 20 keeps its first 20 characters.
             If tblFieldSizeList.ContainsKey(fieldName) AndAlso 0 < tblFieldSizeList.Item(fieldName) AndAlso tblFieldSizeList.Item(fieldName) < ret.Length Then
                 ret = ret.Substring(0, tblFieldSizeList.Item(fieldName))
-                '追跡： 0001
                 '仕訳時、切り落としの場合のメッセージ表示をスキップするか判定
                 If Me.IsSiwakeSkipOverflowMsg(fieldName) = False Then
                     ' The message box waits for the user on every cut, once per field per
                     ' mail, unless the field is in the skip list.
                     MessageBox.Show(fieldName & "のフィールドに入りきりません。", SIWAKE_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-                '追跡： 0001
             End If
         End If
 
         Return ret
     End Function
-    '追跡： 0001
     ''' <summary>仕訳時、上書き時のメッセージ表示をスキップするかどうか設定</summary>
     ''' <param name="fieldName">仕訳先フィールド名</param>
     ''' <returns>仕訳時、上書き時のメッセージ表示をスキップするかどうかTrue</returns>
@@ -1216,6 +1213,5 @@ Partial Public Class SiwakeProc
         End If
         Return ret
     End Function
-    '追跡： 0001
 
 End Class
