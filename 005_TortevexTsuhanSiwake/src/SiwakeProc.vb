@@ -354,12 +354,12 @@ Partial Public Class SiwakeProc
             ' Type 8 always splits on a tab and ignores SPLIT_CHAR. Types 1 to 7 differ only
             ' in the bracket pair. A type outside 0 to 12 leaves the results unparsed but
             ' still runs concat and the conditional step.
-            Case 0, 8   'Separator
+            Case SiwakeTypeKind.Separator, SiwakeTypeKind.Tab   'Separator
                 Dim sep As New Separator
                 Select Case Me.SIWAKE_TYPE
-                    Case 0
+                    Case SiwakeTypeKind.Separator
                         sep.Separator = Me.SPLIT_CHAR
-                    Case 8
+                    Case SiwakeTypeKind.Tab
                         sep.Separator = ControlChars.Tab
                 End Select
                 sep.Pattern.PatternString = Me.KART_ITEM
@@ -369,22 +369,22 @@ Partial Public Class SiwakeProc
                     Throw New ApplicationException("仕訳エラー")
                 End If
                 results = sep.GetResult()
-            Case 1 To 7 '括弧
+            Case SiwakeTypeKind.Bracket1 To SiwakeTypeKind.Bracket7 '括弧
                 Dim brac As New Bracket
                 Select Case Me.SIWAKE_TYPE
-                    Case 1
+                    Case SiwakeTypeKind.Bracket1
                         brac.BracketLeft = "--- " : brac.BracketRight = " ---"
-                    Case 2
+                    Case SiwakeTypeKind.Bracket2
                         brac.BracketLeft = "<" : brac.BracketRight = ">"
-                    Case 3
+                    Case SiwakeTypeKind.Bracket3
                         brac.BracketLeft = "[" : brac.BracketRight = "]"
-                    Case 4
+                    Case SiwakeTypeKind.Bracket4
                         brac.BracketLeft = "(" : brac.BracketRight = ")"
-                    Case 5
+                    Case SiwakeTypeKind.Bracket5
                         brac.BracketLeft = "[[ " : brac.BracketRight = " ]]"
-                    Case 6
+                    Case SiwakeTypeKind.Bracket6
                         brac.BracketLeft = "------ " : brac.BracketRight = " ------"
-                    Case 7
+                    Case SiwakeTypeKind.Bracket7
                         brac.BracketLeft = "【" : brac.BracketRight = "】"
                 End Select
                 brac.IncludeFirstCrLf = Me.SPLITC_CRLF
@@ -395,7 +395,7 @@ Partial Public Class SiwakeProc
                     Throw New ApplicationException("仕訳エラー")
                 End If
                 results = brac.GetResult()
-            Case 9          '楽天
+            Case SiwakeTypeKind.Rakuten          '楽天
                 Dim rak As New Rakuten
                 rak.Body = body
                 rak.IsTsuhanDB = Me.IsTsuhanDb
@@ -404,7 +404,7 @@ Partial Public Class SiwakeProc
                     Throw New ApplicationException("仕訳エラー")
                 End If
                 results = rak.GetResult()
-            Case 10         'フリーライン
+            Case SiwakeTypeKind.Freeline         'フリーライン
                 Dim frl As New Freeline
                 frl.Pattern.PatternString = Me.KART_ITEM
                 frl.Body = body
@@ -413,7 +413,7 @@ Partial Public Class SiwakeProc
                     Throw New ApplicationException("仕訳エラー")
                 End If
                 results = frl.GetResult()
-            Case 11         'フリー本文
+            Case SiwakeTypeKind.FreeBody         'フリー本文
                 Dim frl As New FreeBody
                 frl.Pattern = Me.KART_ITEM
                 ' The body is wrapped in a line feed on both sides, so the pattern sees a line
@@ -425,7 +425,7 @@ Partial Public Class SiwakeProc
                     Throw New ApplicationException("仕訳エラー")
                 End If
                 results = frl.GetResult()
-            Case 12 'WooCommerce受注メール
+            Case SiwakeTypeKind.WooCommerce 'WooCommerce受注メール
                 Dim wcomr As New WooCommerce
                 wcomr.Body = body
                 wcomr.SetResult(results)                        '事前設定
