@@ -206,9 +206,7 @@ Friend Class FreeBody
             ' no matching result are ignored. An item left without a value writes Nothing into its
             ' field.
             For Each wItem In _item
-                Dim Key As String = wItem.Name
-                Dim action As String = String.Empty
-                IndexImage = Common.GetResultIndex(Key, action, _result)
+                IndexImage = Common.GetResultIndex(wItem.Name, String.Empty, _result)
                 If IndexImage > -1 Then
                     _result(IndexImage).FieldValue = wItem.Value
                 End If

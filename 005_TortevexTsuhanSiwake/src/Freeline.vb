@@ -97,8 +97,6 @@ Friend Class Freeline
         '-------------------------------------------------------------------
         'デフォルト値を設定
         '-------------------------------------------------------------------
-        Dim sofu_simei_position As Integer = 0
-        Dim resultIndex As Integer = -1
 
         ProcessedResult = New Hashtable
         IsFilled = False
@@ -253,9 +251,6 @@ Friend Class Freeline
                             renkouTargetList.Add(Hit)
 
                         End If
-
-                        '連行対象の場合はいったん if後追加するため 計算式を序数の為、-1を変数処理した
-                        resultIndex = Me._result.Count() - 1
 
                     End If
                     If String.IsNullOrEmpty(Result.OtherTable) = False Then

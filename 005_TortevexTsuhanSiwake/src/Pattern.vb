@@ -104,9 +104,7 @@ Friend Class Pattern
     Public Function IsPatternRow(ByVal rowIndex As Integer) As Boolean
         Dim sb As New System.Text.StringBuilder
         Dim exactMatchString As String = String.Empty
-        Dim preLine As String = String.Empty
         Dim targetLine As String = String.Empty
-        Dim retValue As Boolean
         Dim matches As MatchCollection
 
         Dim firstRow As Integer = rowIndex - _patternLineCount + 1
@@ -142,8 +140,7 @@ Friend Class Pattern
                 Dim m As Match
                 For Each m In matches
                     If m.Index <= pos AndAlso pos < m.Index + m.Length Then
-                        retValue = True
-                        Return retValue
+                        Return True
                     End If
                 Next
 
@@ -190,8 +187,7 @@ Friend Class Pattern
                 For i = 0 To _regGroupName.Length - 1
 
                     Dim groupName As String = _regGroupName(i)
-                    Dim komokuName As String = String.Empty
-                    resultIndex = GetResultIndex(groupName, komokuName, _result)
+                    resultIndex = GetResultIndex(groupName, String.Empty, _result)
                     If -1 < resultIndex Then
 
                         resultFinalIndex += 1
