@@ -173,7 +173,7 @@ Friend Class Bracket
             If Not (_includeFirstCrLf) Then
                 For Each row As Result In _result
                     If row.FieldValue.StartsWith(vbLf) Then
-                        row.FieldValue = row.FieldValue.Substring(vbLf.ToString.Length)
+                        row.FieldValue = row.FieldValue.Substring(vbLf.Length)
                     End If
                 Next
             End If

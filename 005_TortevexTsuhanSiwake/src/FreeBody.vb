@@ -409,7 +409,7 @@ Friend Class FreeBody
         sb = New System.Text.StringBuilder(target)
         '文頭に改行がある場合削除
         If target.StartsWith(vbLf) Then
-            sb.Remove(0, vbLf.ToString.Length)
+            sb.Remove(0, vbLf.Length)
         End If
         '文末に改行がある場合削除
         Do
