@@ -59,14 +59,14 @@ Friend Class Bracket
     Public Function Execute() As Boolean
         Dim itemNo As Integer = -1
         Dim itemNoInChumonD As Integer
-        Dim newItemList As Result
+        Dim newItem As Result
         Dim _index As Integer
         Dim lines() As String
-        Dim counter As Integer = 0
+        Dim rightBracketIndex As Integer = 0
         Dim fieldName As New System.Text.StringBuilder
         Dim newItemCount As Integer
         Dim fieldNameFrom As System.Collections.Generic.List(Of Integer)
-        Dim currentFieldName As String
+        Dim currentOtherTable As String
         Dim removeList As List(Of Result)
         Dim indexes() As Integer
         Dim ii As Integer
@@ -75,10 +75,10 @@ Friend Class Bracket
 
         ' フィールドの抽出(カッコ）
         _index = -1
-        newItemList = Nothing
+        newItem = Nothing
         fieldNameFrom = New System.Collections.Generic.List(Of Integer)
         newItemCount = 0
-        currentFieldName = String.Empty
+        currentOtherTable = String.Empty
         itemNoInChumonD = 0
         For Each buf As String In lines
             _index += 1
@@ -88,31 +88,31 @@ Friend Class Bracket
             If _pattern.IsGroupName(buf) Then
                 Continue For
             End If
-            counter = buf.IndexOf(_bracket_right)
+            rightBracketIndex = buf.IndexOf(_bracket_right)
             fieldName.Length = 0
-            If 0 <= counter Then
+            If 0 <= rightBracketIndex Then
                 If buf.StartsWith(_bracket_left, StringComparison.Ordinal) Then
-                    fieldName.Append(buf.Substring(_bracket_left.Length, counter - _bracket_left.Length))
+                    fieldName.Append(buf.Substring(_bracket_left.Length, rightBracketIndex - _bracket_left.Length))
                     ' A bracketed label that is not a known field is kept as text of the
                     ' current field.
                     If Common.IsSiwakeField(fieldName.ToString(), _result) Then
                         itemNo = Common.GetResultIndex(fieldName.ToString(), String.Empty, _result)
                         If -1 < itemNo Then
                             If String.IsNullOrEmpty(_result(itemNo).OtherTable) Then
-                                _result(itemNo).FieldValue = buf.Substring(counter + _bracket_right.Length)
+                                _result(itemNo).FieldValue = buf.Substring(rightBracketIndex + _bracket_right.Length)
                             Else
                                 ' 別テーブル項目が存在した場合の処理
-                                newItemList = New Result
+                                newItem = New Result
                                 ' Each occurrence of an other-table field becomes a new entry
                                 ' appended to _result. The template entry at itemNo stays as
                                 ' it is and is removed after the loop.
-                                _result(itemNo).Copy(newItemList)
-                                newItemList.FieldValue = buf.Substring(counter + _bracket_right.Length)
+                                _result(itemNo).Copy(newItem)
+                                newItem.FieldValue = buf.Substring(rightBracketIndex + _bracket_right.Length)
                                 ' DestinationNo only advances when a CHUMON_Z label follows a
                                 ' label of another table, so consecutive CHUMON_Z labels share
                                 ' one number. E.g. labels D, Z, Z, D, Z get 0, 1, 1, 1, 2.
                                 If String.Compare(_result(itemNo).OtherTable, "CHUMON_Z", True) = 0 Then
-                                    If String.Compare(currentFieldName, "CHUMON_Z", True) <> 0 Then
+                                    If String.Compare(currentOtherTable, "CHUMON_Z", True) <> 0 Then
                                         newItemCount += 1
                                     End If
                                 Else
@@ -120,18 +120,18 @@ Friend Class Bracket
                                     ' next item number. Inside a CHUMON_D run the number is
                                     ' worked out from the names already added. The number is
                                     ' appended to the field name, so name N becomes N2.
-                                    If String.Compare(currentFieldName, "CHUMON_D", True) <> 0 Then
+                                    If String.Compare(currentOtherTable, "CHUMON_D", True) <> 0 Then
                                         itemNoInChumonD += 1
                                     Else
                                         itemNoInChumonD = Common.GetChumonDItemNo(_result(itemNo), _result)
                                     End If
-                                    newItemList.FieldName &= itemNoInChumonD.ToString
+                                    newItem.FieldName &= itemNoInChumonD.ToString
                                 End If
-                                newItemList.DestinationNo = newItemCount
+                                newItem.DestinationNo = newItemCount
 
                                 ReDim Preserve _result(_result.Length)
 
-                                _result(_result.Length - 1) = newItemList
+                                _result(_result.Length - 1) = newItem
                                 ' Template indexes stay valid because new entries are only
                                 ' ever appended after them.
                                 If Not (fieldNameFrom.Contains(itemNo)) Then
@@ -144,7 +144,7 @@ Friend Class Bracket
                             ' Plain fields do not change the current group, so a plain field
                             ' between two CHUMON_Z labels keeps them on one DestinationNo.
                             If Not (String.IsNullOrEmpty(_result(itemNo).OtherTable)) Then
-                                currentFieldName = _result(itemNo).OtherTable
+                                currentOtherTable = _result(itemNo).OtherTable
                             End If
                         End If
                     Else

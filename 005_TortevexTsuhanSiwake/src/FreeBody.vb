@@ -131,8 +131,8 @@ Friend Class FreeBody
         ' Subtracting 1 turns them into 0-based offsets for CompareInfo.IndexOf.
         Dim NextIndex As Integer
         Dim PrevIndex As Integer
-        Dim IndexImage As Integer
-        Dim errorIndex As Integer
+        Dim resultIndex As Integer
+        Dim lastItemIndex As Integer
         Dim wItem As Item
 
         ' A negative start means the layout was not found. No values are written, but the method
@@ -141,10 +141,10 @@ Friend Class FreeBody
             result = True
 
             'NextIndexに前の項目が表示される終端を設定
-            errorIndex = _item.Length - 1
+            lastItemIndex = _item.Length - 1
 
             ' 項目解析
-            For i As Integer = 0 To errorIndex
+            For i As Integer = 0 To lastItemIndex
                 ' Items flagged in GetParseStartIndex are skipped and keep no value.
                 If _item(i).NoCheck = 0 Then
                     NextIndex = _ci.IndexOf(_body, _item(i).PrevSeparator, startIndex - 1, compareOpt) + 1
@@ -164,13 +164,13 @@ Friend Class FreeBody
                             ' PrevSeparator is found bounds the value. For the last item, the
                             ' value runs to the end of the body.
                             If PrevIndex = 0 Then
-                                If i < errorIndex Then
+                                If i < lastItemIndex Then
                                     '「次の項目」のPrevSeparatorに自分が含まれる場合の処理
                                     If _item(i + 1).NoCheck = 0 Then
                                         result = False
                                         Exit For
                                     End If
-                                    For m As Integer = i + 2 To errorIndex
+                                    For m As Integer = i + 2 To lastItemIndex
                                         If _item(m).NoCheck = 0 Then
                                             PrevIndex = _ci.IndexOf(_body, _item(m).PrevSeparator, startIndex - 1 + _item(i).PrevSeparator.Length, compareOpt) + 1
                                             If PrevIndex <> 0 Then
@@ -201,14 +201,14 @@ Friend Class FreeBody
 
         'アイテムからresultを生成。Itemをnewする前に行う必要がある。
         If result = True Then
-            IndexImage = -1
+            resultIndex = -1
             ' Items are matched to results by name through Common.GetResultIndex, and names with
             ' no matching result are ignored. An item left without a value writes Nothing into its
             ' field.
             For Each wItem In _item
-                IndexImage = Common.GetResultIndex(wItem.Name, String.Empty, _result)
-                If IndexImage > -1 Then
-                    _result(IndexImage).FieldValue = wItem.Value
+                resultIndex = Common.GetResultIndex(wItem.Name, String.Empty, _result)
+                If resultIndex > -1 Then
+                    _result(resultIndex).FieldValue = wItem.Value
                 End If
             Next
 
@@ -543,10 +543,10 @@ Friend Class FreeBody
         Dim checkIndex As Integer      '検査データ検出インデックス
         Dim IndexOffset As Integer = 1 '検索開始インデックス
         Dim errorCount As Integer      'ミスマッチ数
-        Dim errorIndex As Integer      '項目数(上限)
+        Dim lastItemIndex As Integer      '項目数(上限)
 
         result = -1    '検索失敗
-        errorIndex = _item.Length - 1
+        lastItemIndex = _item.Length - 1
 
         'NextIndexに前の項目が表示される終端を設定
         Do
@@ -558,7 +558,7 @@ Friend Class FreeBody
             checkIndex = IndexOffset
             errorCount = 0
             'パターンループ
-            For i As Integer = 1 To errorIndex
+            For i As Integer = 1 To lastItemIndex
                 If String.IsNullOrEmpty(_item(i).PrevSeparator) = False Then
                     '項目が表示される終端を捜す
                     IndexOffset = _ci.IndexOf(_body, _item(i).PrevSeparator, IndexOffset - 1, compareOpt) + 1
@@ -595,10 +595,10 @@ Friend Class FreeBody
                 result = HitIndex
                 Exit Do
             Else
-                If errorIndex > 0 Then
+                If lastItemIndex > 0 Then
                     ' The divisor is the number of items after the first. With 8 of them, 5
                     ' missing (0.625) is accepted and 6 missing (0.75) is not.
-                    If errorCount / errorIndex < USEFUL_HIT_RATE Then
+                    If errorCount / lastItemIndex < USEFUL_HIT_RATE Then
                         '合致した率が一定に達した場合にも処理を終了する。
                         result = HitIndex
                         Exit Do

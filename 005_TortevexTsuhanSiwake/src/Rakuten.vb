@@ -46,7 +46,7 @@ Class Rakuten
 
     Const RAKUTEN_NOSHI_FIELDNAME As String = "のし"
     Const RAKUTEN_DELIVER_FIELDNAME As String = "配送日時指定"
-    Const REKUTEN_DELIVER_DATE_FIELDNAME As String = "配達希望日"
+    Const RAKUTEN_DELIVER_DATE_FIELDNAME As String = "配達希望日"
     Const RAKUTEN_DELIVER_TIME_FIELDNAME As String = "配達希望時間帯"
     Const RAKUTEN_DELIVER_COMMENT_FIELDNAME As String = "配達コメント"
 #End Region
@@ -546,12 +546,12 @@ Class Rakuten
 
                 ' Only reached with at least three lines. With fewer, index stays 0 and the first
                 ' line goes to the time field even when it parses as a date.
-                findIndex = GetResultIndex(REKUTEN_DELIVER_DATE_FIELDNAME, String.Empty, _result)
+                findIndex = GetResultIndex(RAKUTEN_DELIVER_DATE_FIELDNAME, String.Empty, _result)
                 If findIndex = -1 Then
                     AddResults()
                     findIndex = _result.Length() - 1  '配列少なくとも1以上
                 End If
-                _result(findIndex).FieldName = REKUTEN_DELIVER_DATE_FIELDNAME
+                _result(findIndex).FieldName = RAKUTEN_DELIVER_DATE_FIELDNAME
                 _result(findIndex).FieldValue = val
                 index += 1
             End If
@@ -775,7 +775,7 @@ Class Rakuten
         Dim BodyTemp As String = String.Empty
         Dim j As Integer, i As Integer
         Dim arr() As String = Nothing
-        Dim Bariation As String = String.Empty
+        Dim Variation As String = String.Empty
         Dim wrapping As String = String.Empty     'ラッピング切り出し
         Dim wrappingcomp() As String = Nothing
         Dim bodyLines() As String = bodyText.Split(vbLf)
@@ -815,7 +815,7 @@ Class Rakuten
         Qty = 0
         Kingaku = 0
         Bunrui = String.Empty
-        Bariation = String.Empty
+        Variation = String.Empty
         i = 0
         wrapping = String.Empty
         If InStr(1, BodyTemp, vbLf & "[ラッピング]" & vbLf, CompareMethod.Text) > 0 Then
@@ -933,7 +933,7 @@ Class Rakuten
                     ' variations.
                     For i = 1 To UBound(arr) - 1
                         'arr(i) = claraseil ｸﾞﾚｰ(ﾁｬｺｰﾙ)  or αｻｲｽﾞ
-                        Call DivideVariation(arr(i), Bariation)
+                        Call DivideVariation(arr(i), Variation)
                         ' The base entry is looked up per position, e.g. バリエーション1, and named
                         ' バリエーション1-3 for the first variation of item 3.
                         findIndex = GetResultIndex("バリエーション" & i.ToString, String.Empty, _result)
@@ -943,7 +943,7 @@ Class Rakuten
                             _result(findIndex).Copy(_result(resultIndex))
                             _result(resultIndex).FieldName = "バリエーション" & i.ToString & "-" & itemIndex.ToString
                             _result(resultIndex).DestinationNo = soufIndex
-                            _result(resultIndex).FieldValue = Bariation
+                            _result(resultIndex).FieldValue = Variation
                         End If
                         'バリエーション追加処理
                         If _isTsuhanDB AndAlso i > 2 Then
@@ -952,7 +952,7 @@ Class Rakuten
                             ' above.
                             findIndex = GetResultIndex("商品名" & itemIndex.ToString, String.Empty, _result)
                             If findIndex <> -1 Then
-                                _result(findIndex).FieldValue &= " " & Bariation
+                                _result(findIndex).FieldValue &= " " & Variation
                             End If
                         End If
                     Next
@@ -1145,15 +1145,15 @@ Class Rakuten
     ''' 	clarasil ｸﾞﾚｰ(ﾁｬｺｰﾙ) 
     ''' </summary>
     Private Sub DivideVariation(ByVal row As String _
-                                , ByRef valiation As String _
+                                , ByRef variation As String _
                                 )
 
-        valiation = String.Empty
+        variation = String.Empty
         ' Only text after the first half-width ":" is kept; a row without one gives an empty
         ' value.
         Dim index As Integer = row.IndexOf(":")
         If -1 < index Then
-            valiation = row.Substring(index + 1)
+            variation = row.Substring(index + 1)
         End If
 
     End Sub

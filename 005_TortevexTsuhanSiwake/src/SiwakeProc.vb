@@ -209,10 +209,10 @@ Partial Public Class SiwakeProc
                     ' DB_PATH is split at the first backslash only. "SRV\SHOP" gives server
                     ' "SRV" and database "SHOP". With no backslash the whole path is the
                     ' database name and the server is left empty.
-                    Dim iOut As Integer = DB_PATH.IndexOf("\"c)
-                    If -1 < iOut Then
-                        strServer = DB_PATH.Substring(0, iOut)
-                        strDBName = DB_PATH.Substring(iOut + 1)
+                    Dim backslashIndex As Integer = DB_PATH.IndexOf("\"c)
+                    If -1 < backslashIndex Then
+                        strServer = DB_PATH.Substring(0, backslashIndex)
+                        strDBName = DB_PATH.Substring(backslashIndex + 1)
                     Else
                         strDBName = DB_PATH
                     End If

@@ -219,7 +219,7 @@ Friend Class WooCommerce
             Dim pValue As String = String.Empty
             Dim pOrderInfoValue As String
             Dim pLines() As String
-            Dim pIgboxLines As List(Of Integer)
+            Dim pAssignedLines As List(Of Integer)
             Dim pJusyo As System.Text.StringBuilder
             Dim pJLoop As Integer
 
@@ -239,8 +239,8 @@ Friend Class WooCommerce
 
             ' 4. 割付済みの行番号をセットするためのコレクションを作成
             pLines = pOrderInfoValue.Split(vbLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
-            pIgboxLines = New List(Of Integer)
-            pIgboxLines.Add(0)
+            pAssignedLines = New List(Of Integer)
+            pAssignedLines.Add(0)
 
             ' 5.1 郵便番号
             pResult = GetResultIndex(OUTPUTNAME_YUBINNO, String.Empty, _result)
@@ -252,19 +252,19 @@ Friend Class WooCommerce
                 GetResult()(pResult).FieldValue = pValue
             End If
             ' 5.2 メールアドレス（必須）
-            pIgboxLines.Add(pLines.Length - 1)
+            pAssignedLines.Add(pLines.Length - 1)
             pResult = GetResultIndex(OUTPUTNAME_EMAIL, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pLines.Length - 1)
             End If
             ' 5.3 電話番号（必須）
-            pIgboxLines.Add(pLines.Length - 2)
+            pAssignedLines.Add(pLines.Length - 2)
             pResult = GetResultIndex(OUTPUTNAME_TEL, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pLines.Length - 2)
             End If
             ' 5.4 氏名
-            pIgboxLines.Add(pLines.Length - 3)
+            pAssignedLines.Add(pLines.Length - 3)
             pResult = GetResultIndex(OUTPUTNAME_SIMEI, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pLines.Length - 3)
@@ -274,7 +274,7 @@ Friend Class WooCommerce
                 End If
             End If
             ' 5.5 氏名（カナ）
-            pIgboxLines.Add(pLines.Length - 4)
+            pAssignedLines.Add(pLines.Length - 4)
             pResult = GetResultIndex(OUTPUTNAME_SIMEIKANA, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pLines.Length - 4)
@@ -286,7 +286,7 @@ Friend Class WooCommerce
                 pJusyo = New System.Text.StringBuilder
                 ' Address lines keep their order and are joined with LF.
                 For pJLoop = 0 To pLines.Length - 1
-                    If Not pIgboxLines.Contains(pJLoop) Then
+                    If Not pAssignedLines.Contains(pJLoop) Then
                         If 0 < pJusyo.Length Then
                             pJusyo.Append(vbLf)
                         End If
@@ -313,7 +313,7 @@ Friend Class WooCommerce
             Dim pValue As String = String.Empty
             Dim pSendInfoValue As String
             Dim pLines() As String
-            Dim pIgboxLines As List(Of Integer)
+            Dim pAssignedLines As List(Of Integer)
             Dim pSendInfoCount As Integer
             Dim pJusyo As System.Text.StringBuilder
             Dim pJLoop As Integer
@@ -333,8 +333,8 @@ Friend Class WooCommerce
 
             ' 4. 割付済みの行番号をセットするためのコレクションを作成
             pLines = pSendInfoValue.Split(vbLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
-            pIgboxLines = New List(Of Integer)
-            pIgboxLines.Add(0)
+            pAssignedLines = New List(Of Integer)
+            pAssignedLines.Add(0)
 
             ' 5.1 郵便番号（必須）
             pResult = GetResultIndex(OUTPUTNAME_ZYUBINNO, String.Empty, _result)
@@ -349,7 +349,7 @@ Friend Class WooCommerce
             pSendInfoCount = pLines.Length - 1
             ' 5.2 電話番号（任意）
             If CheckValidTelNo(pLines(pSendInfoCount)) Then
-                pIgboxLines.Add(pSendInfoCount)
+                pAssignedLines.Add(pSendInfoCount)
                 pResult = GetResultIndex(OUTPUTNAME_ZTEL, String.Empty, _result)
                 If -1 < pResult Then
                     GetResult()(pResult).FieldValue = pLines(pSendInfoCount)
@@ -357,7 +357,7 @@ Friend Class WooCommerce
                 pSendInfoCount -= 1
             End If
             ' 5.3 氏名
-            pIgboxLines.Add(pSendInfoCount)
+            pAssignedLines.Add(pSendInfoCount)
             pResult = GetResultIndex(OUTPUTNAME_ZSIMEI, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pSendInfoCount)
@@ -367,7 +367,7 @@ Friend Class WooCommerce
             End If
             pSendInfoCount -= 1
             ' 5.4 氏名（カナ）
-            pIgboxLines.Add(pSendInfoCount)
+            pAssignedLines.Add(pSendInfoCount)
             pResult = GetResultIndex(OUTPUTNAME_ZSIMEIKANA, String.Empty, _result)
             If -1 < pResult Then
                 GetResult()(pResult).FieldValue = pLines(pSendInfoCount)
@@ -379,7 +379,7 @@ Friend Class WooCommerce
                 ' 割付済みの行を除いて連結する
                 pJusyo = New System.Text.StringBuilder
                 For pJLoop = 0 To pLines.Length - 1
-                    If Not pIgboxLines.Contains(pJLoop) Then
+                    If Not pAssignedLines.Contains(pJLoop) Then
                         If 0 < pJusyo.Length Then
                             pJusyo.Append(vbLf)
                         End If
