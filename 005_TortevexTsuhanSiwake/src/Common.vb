@@ -292,7 +292,7 @@ Friend Class Common
     End Function
 
     ''' <summary>
-    ''' 各項目の先頭、後尾の改行を削除する
+    ''' 各項目の値を整える（##定数の設定、1行項目は1行目のみ、数値型は数値部分のみ、改行はCRLFに）
     ''' </summary>
     Friend Shared Sub Adjust(ByRef _result() As Result)
         For Each item As Result In _result

@@ -52,7 +52,7 @@ Friend Class Pattern
     Private _allBody As String = String.Empty
 
     ''' <summary>
-    ''' 複数テーブルにまたがる場合、結果となるテーブル名(CHUMON_M,CHUMON_Z)
+    ''' 複数テーブルにまたがる場合、結果となるテーブル名(CHUMON_D,CHUMON_Z)
     ''' </summary>
     Private _otherTable As String = String.Empty
 
