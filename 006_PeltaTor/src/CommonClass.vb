@@ -107,7 +107,7 @@ Friend Class CommonClass
     Try
       _xls.SheetNo = _xls.SheetNo2(sheetName)
 
-      Dim xmax As System.Drawing.Point = _xls.GetMaxArea(CType(1, AdvanceSoftware.ExcelCreator.MaxEndPoint))
+      Dim xmax As System.Drawing.Point = _xls.GetMaxArea(AdvanceSoftware.ExcelCreator.MaxEndPoint.xlkMaxPos)
       ' X is used inclusively as a 0-based column index and row 0 as the header row: X = 3 yields
       ' the four cells in columns 0 to 3.
       For cnt As Integer = 0 To xmax.X
@@ -137,7 +137,7 @@ Friend Class CommonClass
     _xls.ReadBook(fileName)
     Try
       _xls.SheetNo = _xls.SheetNo2(sheetName)
-      retMax = _xls.GetMaxArea(CType(1, AdvanceSoftware.ExcelCreator.MaxEndPoint))
+      retMax = _xls.GetMaxArea(AdvanceSoftware.ExcelCreator.MaxEndPoint.xlkMaxPos)
 
     Catch
       Throw

@@ -274,7 +274,7 @@ Public Class ItemImport
                         End If
 
                         'カウンター表示
-                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", Parser.LineNumber - 1, fields(0))
+                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", Parser.LineNumber - 1, fields(ArrayIndex.ITEM_ID))
                         lineNo = Parser.LineNumber - 1
 
                     Case FileType.ftExcel
@@ -288,7 +288,7 @@ Public Class ItemImport
                         Next
 
                         'カウンター表示
-                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", startY + 1, fields(0))
+                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", startY + 1, fields(ArrayIndex.ITEM_ID))
                         lineNo = startY + 1
 
                 End Select
@@ -297,7 +297,7 @@ Public Class ItemImport
                 Common.Common.DoEvents()
 
                 '商品IDがブランクの場合は、飛ばす
-                If String.IsNullOrWhiteSpace(fields(0)) Then
+                If String.IsNullOrWhiteSpace(fields(ArrayIndex.ITEM_ID)) Then
                     If nFileType = FileType.ftExcel Then startY += 1
                     Continue While
                 End If
@@ -400,7 +400,7 @@ Public Class ItemImport
     Private Function CheckImportValue(ByRef fields() As String, lineNo As Long) As Boolean
 
         '項目数チェック
-        If fields.Length <= 8 Then
+        If fields.Length <= ArrayIndex.SORT_KEY Then
             MessageBoxEx.Show(Me, String.Format("{0}行目の項目数が合いません。", lineNo), Me.Title, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return False
         End If

@@ -363,7 +363,7 @@ NEXT_MSG_NO:
 										,[BODY]
 										,[ATTACH]
 										,CASE WHEN LEN(CONVERT(NVARCHAR, [ATTACH])) &lt;> 0 THEN '<%= _db.Escape("有") %>' ELSE '' END AS ATTACHFLG
-										,CASE WHEN [JRNL_FLG] &lt;> <%= CType(0, Int16) %> THEN '<%= _db.Escape("済み") %>' ELSE '<%= _db.Escape("未") %>' END AS SIWAKEFLG
+										,CASE WHEN [JRNL_FLG] &lt;> <%= CType(MailData.JrnlFlgKind.None, Int16) %> THEN '<%= _db.Escape("済み") %>' ELSE '<%= _db.Escape("未") %>' END AS SIWAKEFLG
 									FROM [MAILDATA]
 									ORDER BY
 										[RECV_DATE] DESC
