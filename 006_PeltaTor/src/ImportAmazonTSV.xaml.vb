@@ -382,52 +382,52 @@ Partial Public Class ImportAmazonTSV
 						If IsExist(orderedNo, orderDate) = False Then
 							If String.Compare(orderedNo, orderNo) <> 0 Then
 								chumonRow = chumonTable.NewRow()
-								chumonRow(0) = orderedNo
-								chumonRow(1) = CStr(cboPayment.SelectedValue)
+								chumonRow(ChumonColumnIndex.OrderNo) = orderedNo
+								chumonRow(ChumonColumnIndex.Payment) = CStr(cboPayment.SelectedValue)
 								If -1 < chumonDr.payment_method AndAlso String.IsNullOrWhiteSpace(columns(chumonDr.payment_method)) = False Then
 									If String.Compare(columns(chumonDr.payment_method), "COD", True) = 0 Then
-										chumonRow(1) = "代引き"
+										chumonRow(ChumonColumnIndex.Payment) = "代引き"
 									ElseIf String.Compare(columns(chumonDr.payment_method), "CVS", True) = 0 Then
-										chumonRow(1) = "コンビニ決済"
+										chumonRow(ChumonColumnIndex.Payment) = "コンビニ決済"
 									Else
-										chumonRow(1) = StringLib.CutString(columns(chumonDr.payment_method), 50)
+										chumonRow(ChumonColumnIndex.Payment) = StringLib.CutString(columns(chumonDr.payment_method), 50)
 									End If
 								End If
-								chumonRow(2) = orderDate
+								chumonRow(ChumonColumnIndex.OrderDate) = orderDate
 
 								If -1 < chumonDr.bill_address_1 Then
-									chumonRow(3) = StringLib.CutString(columns(chumonDr.buyer_name), 50)			' 請求先お名前
-									chumonRow(4) = columns(chumonDr.bill_postal_code)								' 請求先郵便番号
-									chumonRow(5) = StringLib.CutString(columns(chumonDr.bill_state) + columns(chumonDr.bill_city) + columns(chumonDr.bill_address_1) + columns(chumonDr.bill_address_2) + columns(chumonDr.bill_address_3), 255)		' 請求先住所
-									chumonRow(6) = StringLib.CutString(columns(chumonDr.buyer_phone_number), 14)	' 請求先電話番号
-									chumonRow(7) = StringLib.CutString(columns(chumonDr.buyer_email), 255)			' 請求先連絡先
+									chumonRow(ChumonColumnIndex.Simei) = StringLib.CutString(columns(chumonDr.buyer_name), 50)			' 請求先お名前
+									chumonRow(ChumonColumnIndex.Yubin) = columns(chumonDr.bill_postal_code)								' 請求先郵便番号
+									chumonRow(ChumonColumnIndex.Jusyo) = StringLib.CutString(columns(chumonDr.bill_state) + columns(chumonDr.bill_city) + columns(chumonDr.bill_address_1) + columns(chumonDr.bill_address_2) + columns(chumonDr.bill_address_3), 255)		' 請求先住所
+									chumonRow(ChumonColumnIndex.Tel) = StringLib.CutString(columns(chumonDr.buyer_phone_number), 14)	' 請求先電話番号
+									chumonRow(ChumonColumnIndex.Email) = StringLib.CutString(columns(chumonDr.buyer_email), 255)			' 請求先連絡先
 								Else
-									chumonRow(3) = StringLib.CutString(columns(chumonDr.recipient_name), 50)		' 請求先お名前
-									chumonRow(4) = columns(chumonDr.ship_postal_code)								' 請求先郵便番号
-									chumonRow(5) = StringLib.CutString(columns(chumonDr.ship_state) + columns(chumonDr.ship_city) + columns(chumonDr.ship_address_1) + columns(chumonDr.ship_address_2) + columns(chumonDr.ship_address_3), 255)		' 請求先住所
+									chumonRow(ChumonColumnIndex.Simei) = StringLib.CutString(columns(chumonDr.recipient_name), 50)		' 請求先お名前
+									chumonRow(ChumonColumnIndex.Yubin) = columns(chumonDr.ship_postal_code)								' 請求先郵便番号
+									chumonRow(ChumonColumnIndex.Jusyo) = StringLib.CutString(columns(chumonDr.ship_state) + columns(chumonDr.ship_city) + columns(chumonDr.ship_address_1) + columns(chumonDr.ship_address_2) + columns(chumonDr.ship_address_3), 255)		' 請求先住所
 									If -1 < chumonDr.ship_phone_number Then
-										chumonRow(6) = StringLib.CutString(columns(chumonDr.ship_phone_number), 14)		' 請求先電話番号
+										chumonRow(ChumonColumnIndex.Tel) = StringLib.CutString(columns(chumonDr.ship_phone_number), 14)		' 請求先電話番号
 									Else
-										chumonRow(6) = String.Empty
+										chumonRow(ChumonColumnIndex.Tel) = String.Empty
 									End If
-									chumonRow(7) = StringLib.CutString(columns(chumonDr.buyer_email), 255)			' 請求先連絡先
+									chumonRow(ChumonColumnIndex.Email) = StringLib.CutString(columns(chumonDr.buyer_email), 255)			' 請求先連絡先
 								End If
 								If -1 < chumonDr.bill_address_1 Then
-									chumonRow(8) = StringLib.CutString(columns(chumonDr.recipient_name), 50)	' 送付先お名前
-									chumonRow(9) = columns(chumonDr.ship_postal_code)							' 送付先郵便番号
-									chumonRow(10) = StringLib.CutString(columns(chumonDr.ship_state) + columns(chumonDr.ship_city) + columns(chumonDr.ship_address_1) + columns(chumonDr.ship_address_2) + columns(chumonDr.ship_address_3), 255)	' 送付先住所
+									chumonRow(ChumonColumnIndex.ZSimei) = StringLib.CutString(columns(chumonDr.recipient_name), 50)	' 送付先お名前
+									chumonRow(ChumonColumnIndex.ZYubin) = columns(chumonDr.ship_postal_code)							' 送付先郵便番号
+									chumonRow(ChumonColumnIndex.ZJusyo) = StringLib.CutString(columns(chumonDr.ship_state) + columns(chumonDr.ship_city) + columns(chumonDr.ship_address_1) + columns(chumonDr.ship_address_2) + columns(chumonDr.ship_address_3), 255)	' 送付先住所
 									If -1 < chumonDr.ship_phone_number Then
-										chumonRow(11) = StringLib.CutString(columns(chumonDr.ship_phone_number), 14)		' 送付先電話番号
+										chumonRow(ChumonColumnIndex.ZTel) = StringLib.CutString(columns(chumonDr.ship_phone_number), 14)		' 送付先電話番号
 									Else
-										chumonRow(11) = String.Empty
+										chumonRow(ChumonColumnIndex.ZTel) = String.Empty
 									End If
 								Else
-									chumonRow(8) = chumonRow(3)		' 送付先お名前
-									chumonRow(9) = chumonRow(4)		' 送付先郵便番号
-									chumonRow(10) = chumonRow(5)	' 送付先住所
-									chumonRow(11) = chumonRow(6)	' 送付先電話番号
+									chumonRow(ChumonColumnIndex.ZSimei) = chumonRow(ChumonColumnIndex.Simei)		' 送付先お名前
+									chumonRow(ChumonColumnIndex.ZYubin) = chumonRow(ChumonColumnIndex.Yubin)		' 送付先郵便番号
+									chumonRow(ChumonColumnIndex.ZJusyo) = chumonRow(ChumonColumnIndex.Jusyo)	' 送付先住所
+									chumonRow(ChumonColumnIndex.ZTel) = chumonRow(ChumonColumnIndex.Tel)	' 送付先電話番号
 								End If
-								If isNyuKesi Then chumonRow(12) = AdjustOrderDate(columns(chumonDr.payments_date))
+								If isNyuKesi Then chumonRow(ChumonColumnIndex.NyuDate) = AdjustOrderDate(columns(chumonDr.payments_date))
 
 								chumonTable.Rows.Add(chumonRow)
 								orderNo = orderedNo
@@ -437,13 +437,13 @@ Partial Public Class ImportAmazonTSV
 
 							' 明細
 							chumonRow = detailTable.NewRow()
-							chumonRow(0) = orderedNo
-							chumonRow(1) = itemNo										' 行No
-							chumonRow(2) = StringLib.CutString(columns(chumonDr.sku), 30)				' 商品ID
-							chumonRow(3) = StringLib.CutString(columns(chumonDr.product_name), 50)		' 商品名
-							chumonRow(4) = StringLib.EmptyToZeroD(columns(chumonDr.quantity_purchased))	' 数量
-							chumonRow(5) = StringLib.EmptyToZeroD(columns(chumonDr.item_price))			' 小計
-							chumonRow(6) = CDec(chumonRow(5)) / CDec(chumonRow(4))						' 単価
+							chumonRow(DetailColumnIndex.OrderNo) = orderedNo
+							chumonRow(DetailColumnIndex.ItemNo) = itemNo										' 行No
+							chumonRow(DetailColumnIndex.ItemId) = StringLib.CutString(columns(chumonDr.sku), 30)				' 商品ID
+							chumonRow(DetailColumnIndex.ItemMei) = StringLib.CutString(columns(chumonDr.product_name), 50)		' 商品名
+							chumonRow(DetailColumnIndex.ItemQty) = StringLib.EmptyToZeroD(columns(chumonDr.quantity_purchased))	' 数量
+							chumonRow(DetailColumnIndex.ItemPrice) = StringLib.EmptyToZeroD(columns(chumonDr.item_price))			' 小計
+							chumonRow(DetailColumnIndex.ItemTanka) = CDec(chumonRow(DetailColumnIndex.ItemPrice)) / CDec(chumonRow(DetailColumnIndex.ItemQty))						' 単価
 							detailTable.Rows.Add(chumonRow)
 
 							chumonRow = GetHeaderRow(chumonTable, orderedNo)
