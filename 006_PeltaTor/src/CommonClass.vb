@@ -517,7 +517,7 @@ Friend Class CommonClass
 
       ' One ScaleTransform is shared by all top-level logical children; each must be a
       ' FrameworkElement or the loop's cast throws.
-      For Each element As FrameworkElement In LogicalTreeHelper.GetChildren(CType(win, FrameworkElement))
+      For Each element As FrameworkElement In LogicalTreeHelper.GetChildren(win)
         element.LayoutTransform = scale
       Next
 

@@ -366,7 +366,7 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
                 ' Dispose runs even when a record write throws, so the output object is always
                 ' released.
                 If contactFile IsNot Nothing Then
-                    DirectCast(contactFile, IDisposable).Dispose()
+                    contactFile.Dispose()
                End If
             End Try
 

@@ -199,12 +199,12 @@ Public Class CustomerDetail
 
         If (TypeOf setCtrl Is TextBox) Then
             ' ->前後の空白を取り除く
-            CType(CType(setCtrl, Object), TextBox).Text = CType(CType(setCtrl, Object), TextBox).Text.Trim()
+            CType(setCtrl, TextBox).Text = CType(setCtrl, TextBox).Text.Trim()
             ' <-
 
         ElseIf (TypeOf setCtrl Is ComboBox) Then
             ' ->前後の空白を取り除く
-            CType(CType(setCtrl, Object), ComboBox).Text = CType(CType(setCtrl, Object), ComboBox).Text.Trim()
+            CType(setCtrl, ComboBox).Text = CType(setCtrl, ComboBox).Text.Trim()
             ' <-
 
         End If
@@ -214,9 +214,9 @@ Public Class CustomerDetail
             OrElse String.Compare(setCtrl.Name, txtSYubin.Name) = 0) Then
             ' Marking the preview event handled cancels the focus change, so focus stays in the
             ' postal-code box until it is corrected or emptied.
-            If (IsValidYubin(CType(CType(setCtrl, Object), TextBox).Text) = False) Then
+            If (IsValidYubin(CType(setCtrl, TextBox).Text) = False) Then
                 ' 誤ってる場合は再入力
-                CType(CType(setCtrl, Object), TextBox).SelectAll()
+                CType(setCtrl, TextBox).SelectAll()
                 e.Handled = True
             End If
         End If
@@ -1078,8 +1078,6 @@ Public Class CustomerDetail
 
     ''' <summary>担当者入力変更</summary>
     Private Sub txtTanto_PreviewLostKeyboardFocus(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyboardFocusChangedEventArgs) Handles txtTanto.PreviewLostKeyboardFocus
-        Dim tb As TextBox = CType(sender, TextBox)
-
         ' ->担当者名の表示
         DisplayTantoInfo(txtTanto, lblTanto)
         ' <-

@@ -61,10 +61,9 @@ Public Class CustomerExport
             Try
                 Me.Cursor = Cursors.Wait
                 ExportData()
-                Dim h As Boolean = True
                 ' The header choice is saved only after a successful export, as "1" for output and
                 ' "0" for none. IsChecked is nullable, so it is compared with True.
-                CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, If(Me.optHeaderOutput.IsChecked = h, "1", "0"), "CustExportH")
+                CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, If(Me.optHeaderOutput.IsChecked = True, "1", "0"), "CustExportH")
                 MessageBoxEx.Show(Me, "出力しました。", Me.Title, MessageBoxButton.OK, MessageBoxImage.Information)
             Catch ex As ApplicationException
                 Return

@@ -825,7 +825,7 @@ Public Class InsertCrLf
             ''１行あたりの最大バイト数を計算
             Dim lineLenB As Integer = ctrl.Width / Per - 2
             ''最大バイト数を返却
-            Return System.Convert.ToInt32(lineLenB)
+            Return lineLenB
 
         Else
             ' Text that is empty, or only spaces and line breaks, gives 0.
