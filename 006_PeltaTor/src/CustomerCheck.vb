@@ -240,8 +240,8 @@ Public Class CustomerCheck
         updateForm.Title = Me._selectFormCaption
         updateForm.lblCaption.Content = Me._SelectFormLabel
 
-        ' The dialog receives this instance through Ccc.
-        updateForm.Ccc = Me
+        ' The dialog receives this instance through CustCheck.
+        updateForm.CustCheck = Me
         updateForm.Owner = Me._owner
         ' ShowDialog blocks until the dialog closes.
         updateForm.ShowDialog()

@@ -57,7 +57,7 @@ Public Class CustomerUpdate
     Private _db As Database = Nothing
     Private _simei As String = String.Empty
     Private _custno As String = String.Empty
-    Private _ccc As CustomerCheck = Nothing
+    Private _custCheck As CustomerCheck = Nothing
     Private cusList As List(Of Customer) = New List(Of Customer)
 
     Public WriteOnly Property Simei As String
@@ -72,9 +72,9 @@ Public Class CustomerUpdate
         End Set
     End Property
 
-    Public WriteOnly Property Ccc As CustomerCheck
+    Public WriteOnly Property CustCheck As CustomerCheck
         Set(ByVal value As CustomerCheck)
-            Me._ccc = value
+            Me._custCheck = value
         End Set
     End Property
 
@@ -86,10 +86,10 @@ Public Class CustomerUpdate
 
     ''' <summary>
     ''' Setting NO_OPE first means closing the window without pressing a button leaves the caller
-    ''' with NO_OPE. Ccc must be assigned before the window is shown, or this line throws.
+    ''' with NO_OPE. CustCheck must be assigned before the window is shown, or this line throws.
     ''' </summary>
     Private Sub CustomerUpdate_ContentRendered(sender As Object, e As EventArgs) Handles Me.ContentRendered
-        _ccc.UpdateMode = CustomerCheck.CustomerUpdateMode.NO_OPE
+        _custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.NO_OPE
         Me.SetCombo()
         ' Selecting the first entry raises SelectionChanged, which fills the labels. With no
         ' candidates, update and reverse are disabled because both read the selected item.
@@ -166,11 +166,11 @@ Public Class CustomerUpdate
             Using dt = Me._db.Read(sql)
                 For Each dr As DataRow In dt.Rows
                     find_flg = False
-                    If 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号").ToString()).Replace("-", String.Empty)) Then
+                    If 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号").ToString()).Replace("-", String.Empty)) Then
                         find_flg = True
-                    ElseIf 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号2").ToString()).Replace("-", String.Empty)) Then
+                    ElseIf 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号2").ToString()).Replace("-", String.Empty)) Then
                         find_flg = True
-                    ElseIf 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号3").ToString()).Replace("-", String.Empty)) Then
+                    ElseIf 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号3").ToString()).Replace("-", String.Empty)) Then
                         find_flg = True
                     End If
                     If find_flg Then
@@ -196,11 +196,11 @@ Public Class CustomerUpdate
                 Using dt = Me._db.Read(sql)
                     For Each dr As DataRow In dt.Rows
                         find_flg = False
-                        If 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号").ToString()).Replace("-", String.Empty)) Then
+                        If 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号").ToString()).Replace("-", String.Empty)) Then
                             find_flg = True
-                        ElseIf 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号2").ToString()).Replace("-", String.Empty)) Then
+                        ElseIf 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号2").ToString()).Replace("-", String.Empty)) Then
                             find_flg = True
-                        ElseIf 0 = StringLib.CompareText(Me._ccc.Tel, NullToEmpty(dr("TEL番号3").ToString()).Replace("-", String.Empty)) Then
+                        ElseIf 0 = StringLib.CompareText(Me._custCheck.Tel, NullToEmpty(dr("TEL番号3").ToString()).Replace("-", String.Empty)) Then
                             find_flg = True
                         End If
                         If find_flg Then
@@ -235,21 +235,21 @@ Public Class CustomerUpdate
     End Sub
 
     Private Sub btnInsert_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles btnInsert.Click
-        Me._ccc.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_INSERT
+        Me._custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_INSERT
         Me.Close()
     End Sub
 
     Private Sub btnUpdate_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles btnUpdate.Click
-        Me._ccc.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_UPDATE
+        Me._custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_UPDATE
         ' DATA_UPDATE passes the 顧客NO of the selected record so the caller knows which row to
         ' update.
-        Me._ccc.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
+        Me._custCheck.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
         Me.Close()
     End Sub
 
     Private Sub btnNoUpdate_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles btnNoUpdate.Click
-        Me._ccc.UpdateMode = CustomerCheck.CustomerUpdateMode.NO_UPDATE
-        Me._ccc.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
+        Me._custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.NO_UPDATE
+        Me._custCheck.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
         Me.Close()
     End Sub
 
@@ -258,17 +258,17 @@ Public Class CustomerUpdate
     ''' holds and values the operator saw as matching.
     ''' </summary>
     Private Sub btnReverse_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles btnReverse.Click
-        Me._ccc.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_REVERSE
-        Me._ccc.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
-        Me._ccc.CustNo = DirectCast(Me.lblCustNo.Content, String)
-        Me._ccc.Company = DirectCast(Me.lblCompany.Content, String)
-        Me._ccc.Division = DirectCast(Me.lblDivision.Content, String)
-        Me._ccc.Simei = DirectCast(Me.lblName.Content, String)
-        Me._ccc.Kana = DirectCast(Me.lblKana.Content, String)
-        Me._ccc.Yubin = DirectCast(Me.lblYubin.Content, String)
-        Me._ccc.Jusyo = DirectCast(Me.lblJusyo.Content, String)
-        Me._ccc.Tel = DirectCast(Me.lblTel.Content, String)
-        Me._ccc.EMail = DirectCast(Me.lblEMail.Content, String)
+        Me._custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.DATA_REVERSE
+        Me._custCheck.No = DirectCast(Me.cboSelect.SelectedItem, Customer).No
+        Me._custCheck.CustNo = DirectCast(Me.lblCustNo.Content, String)
+        Me._custCheck.Company = DirectCast(Me.lblCompany.Content, String)
+        Me._custCheck.Division = DirectCast(Me.lblDivision.Content, String)
+        Me._custCheck.Simei = DirectCast(Me.lblName.Content, String)
+        Me._custCheck.Kana = DirectCast(Me.lblKana.Content, String)
+        Me._custCheck.Yubin = DirectCast(Me.lblYubin.Content, String)
+        Me._custCheck.Jusyo = DirectCast(Me.lblJusyo.Content, String)
+        Me._custCheck.Tel = DirectCast(Me.lblTel.Content, String)
+        Me._custCheck.EMail = DirectCast(Me.lblEMail.Content, String)
         Me.Close()
     End Sub
 
@@ -341,29 +341,29 @@ Public Class CustomerUpdate
                 ' Hyphens are removed to match the phone form used in the lookup, so
                 ' "03-1234-5678" compares as "0312345678".
                 Dim d_tel As String = DirectCast(Me.lblTel.Content, String).Replace("-", String.Empty)
-                If 0 <> StringLib.CompareText(Me._ccc.CustNo, d_custno) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.CustNo, d_custno) Then
                     Me.lblCustNo.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Simei, d_custname) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Simei, d_custname) Then
                     Me.lblName.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Kana, d_custkana) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Kana, d_custkana) Then
                     Me.lblKana.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Company, d_company) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Company, d_company) Then
                     Me.lblCompany.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Division, d_division) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Division, d_division) Then
                     Me.lblDivision.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Yubin, d_yubin) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Yubin, d_yubin) Then
                     Me.lblYubin.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
-                If 0 <> StringLib.CompareText(Me._ccc.Jusyo, d_jusyo) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Jusyo, d_jusyo) Then
                     Me.lblJusyo.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
                 ' EMail is displayed but never compared, so it is never shown in red.
-                If 0 <> StringLib.CompareText(Me._ccc.Tel, d_tel) Then
+                If 0 <> StringLib.CompareText(Me._custCheck.Tel, d_tel) Then
                     Me.lblTel.Foreground = Me.LABEL_DIFF_FORECOLOR
                 End If
             End If
