@@ -115,7 +115,7 @@ Partial Public Class ImportAmazonTSV
 #End Region
 
 #Region "Formイベント"
-	Private Sub ImportYahooCSV_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+	Private Sub ImportAmazonTSV_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
 		InitialScreen()
 	End Sub
 
