@@ -126,7 +126,7 @@ Public Class CalcChumonT
         Dim dt As DataTable
         Dim oRow As DataRow
 
-        Dim sheetCharge As Long         ' 送料 
+        Dim shippingCharge As Long      ' 送料 
         Dim handlingCharge As Long      ' 手数料 
         Dim pointCharge8 As Long        ' ポイント利用料（８％） 
         Dim pointCharge10 As Long       ' ポイント利用料（１０％） 
@@ -162,7 +162,7 @@ Public Class CalcChumonT
         Dim strXml As System.Xml.Linq.XElement
         Dim strSql As String
 
-        Dim maxTax As Integer
+        Dim taxCalKbn As Integer
 
         ' デフォルト値をセット
         itemPrice = 0
@@ -185,7 +185,7 @@ Public Class CalcChumonT
 
         useDateT = Nothing
 
-        sheetCharge = 0
+        shippingCharge = 0
         handlingCharge = 0
         pointCharge10 = 0
         pointCharge8 = 0
@@ -241,7 +241,7 @@ Public Class CalcChumonT
                                 StringLib.NullToEmpty(oRow("出荷日").ToString()), _
                                 StringLib.NullToEmpty(oRow("請求日").ToString()))
                 '
-                sheetCharge = StringLib.EmptyToZeroL(oRow("送料").ToString())
+                shippingCharge = StringLib.EmptyToZeroL(oRow("送料").ToString())
                 handlingCharge = StringLib.EmptyToZeroL(oRow("決済手数料").ToString())
                 pointCharge8 = StringLib.EmptyToZeroL(oRow("ポイント利用８％").ToString())
                 pointCharge10 = StringLib.EmptyToZeroL(oRow("ポイント利用１０％").ToString())
@@ -251,7 +251,7 @@ Public Class CalcChumonT
                 calKbn = StringLib.EmptyToZeroI(oRow("TAX_INCLUDES_DECLARED").ToString())
                 shippingTaxKbn = StringLib.EmptyToZeroI(oRow("SHIPPING_TAXKBN").ToString())
                 handlingTaxkbn = StringLib.EmptyToZeroI(oRow("HANDLING_TAXKBN").ToString())
-                maxTax = StringLib.EmptyToZeroI(oRow("TAX_CALKBN").ToString())
+                taxCalKbn = StringLib.EmptyToZeroI(oRow("TAX_CALKBN").ToString())
             End If
 
             If Not useDateT.HasValue Then
@@ -328,7 +328,7 @@ Public Class CalcChumonT
             If uwakekesusu = 0 Then
                 zeikin(0) -= (pointCharge10 + couponCharge10)
                 If shippingTaxKbn <> 0 Then
-                    zeikin(0) += sheetCharge
+                    zeikin(0) += shippingCharge
                 End If
                 If handlingTaxkbn <> 0 Then
                     zeikin(0) += handlingCharge
@@ -339,7 +339,7 @@ Public Class CalcChumonT
                 '旧消費税は８％のまま
                 zeikin(2) -= (pointCharge8 + pointCharge10 + couponCharge8 + couponCharge10)
                 If shippingTaxKbn <> 0 Then
-                    zeikin(2) += sheetCharge
+                    zeikin(2) += shippingCharge
                 End If
                 If handlingTaxkbn <> 0 Then
                     zeikin(2) += handlingCharge
@@ -350,7 +350,7 @@ Public Class CalcChumonT
             zeikin(0) -= (pointCharge8 + pointCharge10 + _
                           couponCharge8 + couponCharge10)
             If shippingTaxKbn <> 0 Then
-                zeikin(0) += sheetCharge
+                zeikin(0) += shippingCharge
             End If
             If handlingTaxkbn <> 0 Then
                 zeikin(0) += handlingCharge
@@ -371,37 +371,37 @@ Public Class CalcChumonT
 
                 '送料なし、手数料あり
                 If uwakekesusu = 0 Then
-                    utikin(0) += sheetCharge
+                    utikin(0) += shippingCharge
                 Else
-                    utikin(2) += sheetCharge
+                    utikin(2) += shippingCharge
                 End If
             Else
                 '送料なし、手数料なし
                 If uwakekesusu = 0 Then
-                    utikin(0) += (sheetCharge + handlingCharge)
+                    utikin(0) += (shippingCharge + handlingCharge)
                 Else
-                    utikin(2) += (sheetCharge + handlingCharge)
+                    utikin(2) += (shippingCharge + handlingCharge)
                 End If
             End If
         End If
 
         ' 内消費税
         uwakeTaxGaku10 = _
-            CLng(TaxRoundUpOff(utikin(0) * _zeiInfo.NormalRate, maxTax))
+            CLng(TaxRoundUpOff(utikin(0) * _zeiInfo.NormalRate, taxCalKbn))
         uwakeTaxGaku8 = _
-            CLng(TaxRoundUpOff(utikin(1) * _zeiInfo.ReducedRate, maxTax))
+            CLng(TaxRoundUpOff(utikin(1) * _zeiInfo.ReducedRate, taxCalKbn))
         uwakeTaxOldGaku10 = _
-            CLng(TaxRoundUpOff(utikin(2) * _zeiInfo.OldNormalRate, maxTax))
+            CLng(TaxRoundUpOff(utikin(2) * _zeiInfo.OldNormalRate, taxCalKbn))
 
         ' 外消費税
         uwakeGaku10 = _
-            CLng(TaxRoundUpOff(zeikin(0) * (_zeiInfo.NormalRate * 100) / (100 + (_zeiInfo.NormalRate * 100)), maxTax))
+            CLng(TaxRoundUpOff(zeikin(0) * (_zeiInfo.NormalRate * 100) / (100 + (_zeiInfo.NormalRate * 100)), taxCalKbn))
 
         uwakeGaku8 = _
-            CLng(TaxRoundUpOff(zeikin(1) * (_zeiInfo.ReducedRate * 100) / (100 + (_zeiInfo.ReducedRate * 100)), maxTax))
+            CLng(TaxRoundUpOff(zeikin(1) * (_zeiInfo.ReducedRate * 100) / (100 + (_zeiInfo.ReducedRate * 100)), taxCalKbn))
 
         uwakeGakuOld = _
-          CLng(TaxRoundUpOff(zeikin(2) * (_zeiInfo.OldNormalRate * 100) / (100 + (_zeiInfo.OldNormalRate * 100)), maxTax))
+          CLng(TaxRoundUpOff(zeikin(2) * (_zeiInfo.OldNormalRate * 100) / (100 + (_zeiInfo.OldNormalRate * 100)), taxCalKbn))
 
         If 0 <> (zeikin(0) + utikin(0) + uwakeTaxGaku10) Then
             zeiRitu(0) = _zeiInfo.NormalRate

@@ -420,16 +420,16 @@ Friend Class CommonClass
       End If
     Next
 
-    Dim nextColumnDisplayIndex As DataGridColumn = Nothing
+    Dim nextColumn As DataGridColumn = Nothing
     ' The pending edit is committed before the cursor moves so the typed value is kept.
     If cc.DisplayIndex <> lastDisplayIndex Then
       '最後の列以外は「次の列」へ移動
       grd.CommitEdit()
 
       '次の列Index取得
-      nextColumnDisplayIndex = GetNextColumn(grd, cc.DisplayIndex + 1)
-      If nextColumnDisplayIndex IsNot Nothing Then
-        grd.CurrentColumn = nextColumnDisplayIndex
+      nextColumn = GetNextColumn(grd, cc.DisplayIndex + 1)
+      If nextColumn IsNot Nothing Then
+        grd.CurrentColumn = nextColumn
       End If
     Else
       '最後の列は先頭列の次の行へ移動
@@ -444,8 +444,8 @@ Friend Class CommonClass
 
         ' GetNextColumn only confirms that a visible column exists; the new cell is always in
         ' Columns(0).
-        nextColumnDisplayIndex = GetNextColumn(grd, 0)
-        If nextColumnDisplayIndex IsNot Nothing Then
+        nextColumn = GetNextColumn(grd, 0)
+        If nextColumn IsNot Nothing Then
           grd.SelectedIndex = currentIndex + 1
           grd.CurrentCell = New DataGridCellInfo(grd.Items.Item(currentIndex + 1), grd.Columns(0))
         End If
@@ -461,16 +461,16 @@ Friend Class CommonClass
   Private Shared Function GetNextColumn(ByRef grd As DataGrid, displayIndex As Integer) As DataGridColumn
     ' First visible column at or after displayIndex in collection order, or Nothing when none
     ' remains.
-    Dim nextColumnDisplayIndex As DataGridColumn = Nothing
+    Dim nextColumn As DataGridColumn = Nothing
     'DisplayIndex位置分の繰り返し
     For i As Integer = displayIndex To grd.Columns.Count - 1
       '非表示列は除く
       If grd.Columns(i).Visibility = Visibility.Visible Then
-        nextColumnDisplayIndex = grd.Columns(i)
+        nextColumn = grd.Columns(i)
         Exit For
       End If
     Next
-    Return nextColumnDisplayIndex
+    Return nextColumn
   End Function
 
   ''' <summary>

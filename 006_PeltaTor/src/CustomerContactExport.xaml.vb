@@ -108,14 +108,14 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
 
             Dim sql As String = .Value.Trim()
 
-            Using module_dt As DataTable = Me._db.Read(sql)
+            Using dt As DataTable = Me._db.Read(sql)
                 ' Setting Handled on the preview event cancels the focus change, so the caret
                 ' stays in the phone box until a known number is entered.
-                If module_dt.Rows.Count = 0 Then
+                If dt.Rows.Count = 0 Then
                     MessageBoxEx.Show(Me, "電話番号が見つかりません。", Me.Title, MessageBoxButton.OK, MessageBoxImage.Warning)
                     e.Handled = True
-                ElseIf module_dt.Rows.Count = 1 Then
-                    Dim dr As DataRow = module_dt.Rows(0)
+                ElseIf dt.Rows.Count = 1 Then
+                    Dim dr As DataRow = dt.Rows(0)
                     Dim name As String = StringLib.NullToEmpty(dr("顧客会社名").ToString()) + StringLib.NullToEmpty(dr("顧客名").ToString())
                     ' The name is cut to fit the label. A 25-character company plus name shows its
                     ' first 20 characters.
@@ -244,7 +244,7 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
             Dim sjis As New ShiftJis
             ' False overwrites an existing file instead of appending. The dialog has already asked
             ' the user to confirm.
-            Using module_writer As New StreamWriter(csvfile, False, sjis.Encoding)
+            Using writer As New StreamWriter(csvfile, False, sjis.Encoding)
 
                 For Each row As DataRow In dt.Rows
                     buf.Length = 0
@@ -266,11 +266,11 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
                     buf.AppendFormat(",""{0}""", StringLib.EscapeForCSV(StringLib.NullToEmpty(row("生年月日").ToString())))
                     buf.AppendFormat(",""{0}""", StringLib.EscapeForCSV(StringLib.NullToEmpty(row("性別").ToString())))
 
-                    module_writer.WriteLine(buf.ToString())
+                    writer.WriteLine(buf.ToString())
                 Next
-                module_writer.Flush()
-                module_writer.Close()
-            End Using 'module_writer
+                writer.Flush()
+                writer.Close()
+            End Using 'writer
         End Using 'dt
 
 		MessageBoxEx.Show(Me, "出力しました。", Me.Title, MessageBoxButton.OK, MessageBoxImage.Information)

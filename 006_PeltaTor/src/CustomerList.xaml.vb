@@ -339,7 +339,7 @@ Partial Public Class CustomerList
     Private Sub ShowDetail(ByVal isNew As Boolean)
 
         ' 詳細画面表示
-        Dim oderNo As Integer = 0
+        Dim custNo As Integer = 0
         If isNew = False Then
             ' 詳細
 
@@ -348,15 +348,15 @@ Partial Public Class CustomerList
             End If
 
             Dim row As DataRowView = DirectCast(Me.grdList.SelectedItem, DataRowView)
-            oderNo = StringLib.EmptyToZeroI(row("顧客NO").ToString)
+            custNo = StringLib.EmptyToZeroI(row("顧客NO").ToString)
 
         End If
 
         Dim wnd As New CustomerDetail(_db, _loginInfo)
 
         ' 0 means no existing record, so a new customer is opened. An empty 顧客NO also gives 0.
-        If oderNo <> 0 Then
-            wnd.No = oderNo
+        If custNo <> 0 Then
+            wnd.No = custNo
         End If
 
         wnd.Owner = Me

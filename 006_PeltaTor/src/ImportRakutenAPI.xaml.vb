@@ -469,10 +469,10 @@ Partial Public Class ImportRakutenAPI
             Dim useTaxPoint10 As Decimal
             Dim taxCoupon8 As Decimal
             Dim taxCoupon10 As Decimal
-            Dim usePoint8 As Decimal
-            Dim usePoint10 As Decimal
-            Dim coupon8 As Decimal
-            Dim coupon10 As Decimal
+            Dim reqPrice8 As Decimal
+            Dim reqPrice10 As Decimal
+            Dim reqPriceTax8 As Decimal
+            Dim reqPriceTax10 As Decimal
             Using chumonTable As DataTable = MakeChumonTable()
             Dim rowData As DataRow = Nothing
 
@@ -515,10 +515,10 @@ Partial Public Class ImportRakutenAPI
                                             useTaxPoint10 = 0D
                                             taxCoupon8 = 0D
                                             taxCoupon10 = 0D
-                                            usePoint8 = 0D
-                                            coupon8 = 0D
-                                            usePoint10 = 0D
-                                            coupon10 = 0D
+                                            reqPrice8 = 0D
+                                            reqPriceTax8 = 0D
+                                            reqPrice10 = 0D
+                                            reqPriceTax10 = 0D
 
                                             If orderModel.TaxSummaryModelList IsNot Nothing Then
                                                 For Each taxModel As RMS.Response.TaxSummaryModel In orderModel.TaxSummaryModelList
@@ -529,17 +529,17 @@ Partial Public Class ImportRakutenAPI
                                                     If taxRate = 0.08D Then
                                                         useTaxPoint8 += StringLib.EmptyToZeroD(taxModel.point)
                                                         taxCoupon8 += StringLib.EmptyToZeroD(taxModel.couponPrice)
-                                                        ' usePoint8/usePoint10 accumulate reqPrice and
-                                                        ' coupon8/coupon10 accumulate reqPriceTax. These
-                                                        ' four feed only the tax table, while useTaxPoint
-                                                        ' and taxCoupon feed the header.
-                                                        usePoint8 += StringLib.EmptyToZeroD(taxModel.reqPrice)
-                                                        coupon8 += StringLib.EmptyToZeroD(taxModel.reqPriceTax)
+                                                        ' reqPrice8/reqPrice10 accumulate reqPrice and
+                                                        ' reqPriceTax8/reqPriceTax10 accumulate reqPriceTax.
+                                                        ' These four feed only the tax table, while
+                                                        ' useTaxPoint and taxCoupon feed the header.
+                                                        reqPrice8 += StringLib.EmptyToZeroD(taxModel.reqPrice)
+                                                        reqPriceTax8 += StringLib.EmptyToZeroD(taxModel.reqPriceTax)
                                                     Else
                                                         useTaxPoint10 += StringLib.EmptyToZeroD(taxModel.point)
                                                         taxCoupon10 += StringLib.EmptyToZeroD(taxModel.couponPrice)
-                                                        usePoint10 += StringLib.EmptyToZeroD(taxModel.reqPrice)
-                                                        coupon10 += StringLib.EmptyToZeroD(taxModel.reqPriceTax)
+                                                        reqPrice10 += StringLib.EmptyToZeroD(taxModel.reqPrice)
+                                                        reqPriceTax10 += StringLib.EmptyToZeroD(taxModel.reqPriceTax)
                                                     End If
                                                 Next
                                             End If
@@ -660,16 +660,16 @@ Partial Public Class ImportRakutenAPI
                                                 ' The Kin and Zei columns are Integer in
                                                 ' MakeChumonTTable, so the Decimal totals are stored
                                                 ' as whole numbers.
-                                                rowData(ChumonTColumnIndex.ZeiRate1Kin) = usePoint10
-                                                rowData(ChumonTColumnIndex.ZeiRate1Zei) = coupon10
+                                                rowData(ChumonTColumnIndex.ZeiRate1Kin) = reqPrice10
+                                                rowData(ChumonTColumnIndex.ZeiRate1Zei) = reqPriceTax10
                                                 rowData(ChumonTColumnIndex.ZeiRate2) = 8
-                                                rowData(ChumonTColumnIndex.ZeiRate2Kin) = usePoint8
-                                                rowData(ChumonTColumnIndex.ZeiRate2Zei) = coupon8
+                                                rowData(ChumonTColumnIndex.ZeiRate2Kin) = reqPrice8
+                                                rowData(ChumonTColumnIndex.ZeiRate2Zei) = reqPriceTax8
                                             Else
                                                 '新税率日付以前
                                                 rowData(ChumonTColumnIndex.ZeiRate1) = 8
-                                                rowData(ChumonTColumnIndex.ZeiRate1Kin) = usePoint8
-                                                rowData(ChumonTColumnIndex.ZeiRate1Zei) = coupon8
+                                                rowData(ChumonTColumnIndex.ZeiRate1Kin) = reqPrice8
+                                                rowData(ChumonTColumnIndex.ZeiRate1Zei) = reqPriceTax8
                                                 rowData(ChumonTColumnIndex.ZeiRate2) = Decimal.Zero
                                                 rowData(ChumonTColumnIndex.ZeiRate2Kin) = Decimal.Zero
                                                 rowData(ChumonTColumnIndex.ZeiRate2Zei) = Decimal.Zero
@@ -1369,16 +1369,16 @@ Partial Public Class ImportRakutenAPI
                     Return
                 End If
 
-                Dim colon As Integer = 0
+                Dim findIdx As Integer = 0
                 deliTemp = deliTemp.Replace(vbCrLf, vbLf)
                 deliTempArray = deliTemp.Split(vbLf)
                 If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 Then Return
                 deliTemp = deliTempArray(1)
                 ' Text from the last "(" is cut before the date check, e.g. "X(Y)" becomes "X". A
                 ' "(" at position 0 is kept.
-                colon = deliTemp.LastIndexOf("("c)
-                If 0 < colon Then
-                    deliTemp = deliTemp.Substring(0, colon)
+                findIdx = deliTemp.LastIndexOf("("c)
+                If 0 < findIdx Then
+                    deliTemp = deliTemp.Substring(0, findIdx)
                 End If
                 deliTemp = deliTemp.Replace("-"c, "/"c)
                 If IsDate(deliTemp) Then
@@ -1399,14 +1399,14 @@ Partial Public Class ImportRakutenAPI
                 Return
             End If
 
-            Dim colon As Integer = 0
+            Dim findIdx As Integer = 0
             deliTemp = deliTemp.Replace(vbCrLf, vbLf)
             deliTempArray = deliTemp.Split(vbLf)
             If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 Then Return
             deliTemp = deliTempArray(1)
-            colon = deliTemp.LastIndexOf("("c)
-            If 0 < colon Then
-                deliTemp = deliTemp.Substring(0, colon)
+            findIdx = deliTemp.LastIndexOf("("c)
+            If 0 < findIdx Then
+                deliTemp = deliTemp.Substring(0, findIdx)
             End If
             deliTemp = deliTemp.Replace("-"c, "/"c)
             If IsDate(deliTemp) Then

@@ -196,11 +196,11 @@ Partial Public Class ImportYahooCSV
         dlgYahoo.Title = "注文情報ファイル"
         If dlgYahoo.ShowDialog(Me) = True Then
             txtOrderFile.Text = dlgYahoo.FileName
-            Dim nyukinFInfo As System.IO.FileInfo = New System.IO.FileInfo(dlgYahoo.FileName)
+            Dim csvFileInfo As System.IO.FileInfo = New System.IO.FileInfo(dlgYahoo.FileName)
             ' Both dialogs share this folder setting, so picking either file moves the
             ' starting folder for both.
-            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, nyukinFInfo.DirectoryName, YAHOO_INITDIR)
-            csvDirPath = nyukinFInfo.DirectoryName
+            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, csvFileInfo.DirectoryName, YAHOO_INITDIR)
+            csvDirPath = csvFileInfo.DirectoryName
         End If
         Keyboard.Focus(txtOrderFile)
     End Sub
@@ -222,9 +222,9 @@ Partial Public Class ImportYahooCSV
         dlgYahoo.Title = "商品情報ファイル"
         If dlgYahoo.ShowDialog(Me) = True Then
             txtItemFile.Text = dlgYahoo.FileName
-            Dim nyukinFInfo As System.IO.FileInfo = New System.IO.FileInfo(dlgYahoo.FileName)
-            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, nyukinFInfo.DirectoryName, YAHOO_INITDIR)
-            csvDirPath = nyukinFInfo.DirectoryName
+            Dim csvFileInfo As System.IO.FileInfo = New System.IO.FileInfo(dlgYahoo.FileName)
+            CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, csvFileInfo.DirectoryName, YAHOO_INITDIR)
+            csvDirPath = csvFileInfo.DirectoryName
         End If
         Keyboard.Focus(txtItemFile)
     End Sub

@@ -204,7 +204,7 @@ Public Class ItemImport
         Dim nFileType As FileType = FileType.ftText
 
         'ヘッダーが存在しているか
-        Dim fgNoHeader As Boolean = (optHeaderExist.IsChecked = True)
+        Dim fgHeader As Boolean = (optHeaderExist.IsChecked = True)
 
         'バッファ変数
         Dim fields() As String = Nothing
@@ -253,7 +253,7 @@ Public Class ItemImport
                     maxX = maxPos.X : maxY = maxPos.Y
 
                     '行位置
-                    If fgNoHeader = True Then startY += 1
+                    If fgHeader = True Then startY += 1
             End Select
             '-----------------------------------------------------
 
@@ -268,8 +268,8 @@ Public Class ItemImport
                         fields = Parser.ReadFields()
 
                         'ヘッダーを飛ばす
-                        If fgNoHeader = True Then
-                            fgNoHeader = False
+                        If fgHeader = True Then
+                            fgHeader = False
                             Continue While
                         End If
 

@@ -1292,12 +1292,12 @@ CheckIfPhraseExit:
 				dbUser.Execute(sql.ToString)
 
 			Case SendTmpl.DBorCSVKind.EXCEL
-				Dim strtmp As Integer = StringLib.EmptyToZeroI(dr.Item("KEY").ToString)
-				Dim sentTable As Integer = GetFieldNumber(_template.SENT_FLD)
+				Dim sentRow As Integer = StringLib.EmptyToZeroI(dr.Item("KEY").ToString)
+				Dim sentCol As Integer = GetFieldNumber(_template.SENT_FLD)
 				If _template.SENT_TYPE = SendTmpl.ExtrTypeKind.INT32 Then
-					xlsx.Pos(sentTable, strtmp).Value = StringLib.EmptyToZeroD(wkValue)
+					xlsx.Pos(sentCol, sentRow).Value = StringLib.EmptyToZeroD(wkValue)
 				Else
-					xlsx.Pos(sentTable, strtmp).Str = wkValue
+					xlsx.Pos(sentCol, sentRow).Str = wkValue
 				End If
 		End Select
 	End Sub
