@@ -6,7 +6,7 @@ Public Class Kansuji
 
 #Region "漢数字定数"
 
-    '2009/08/03 伝票No.1466の為の漢数字の長さを 8 にする処理を追加
+    '2009/08/03 漢数字の長さを 8 にする処理を追加
     Private Const KANSUJI_TYOU As String = "兆"
     Private Const KANSUJI_OKU As String = "億"
     Private Const KANSUJI_MAN As String = "万"
@@ -148,7 +148,7 @@ Public Class Kansuji
         '兆
         '兆の位置が1より大きい場合
         If intPos > 1 Then
-            ''2009/08/03 伝票No.1466の為漢数字の長さを８にチェック
+            ''2009/08/03 漢数字の長さを８にチェック
             cho = F_Get4Keta(Left(value, intPos - 1))
         End If
 
