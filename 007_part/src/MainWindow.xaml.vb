@@ -19,10 +19,10 @@ Class MainWindow
     ''' message box is running finds it already false and does nothing.
     ''' </summary>
     Private Sub MainWindow_Activated(sender As System.Object, e As System.EventArgs) Handles Me.Activated
-        Static ff As Boolean = True
+        Static firstActivation As Boolean = True
 
-        If ff Then
-            ff = False
+        If firstActivation Then
+            firstActivation = False
 
             ' The update runs on the UI thread and blocks it until it ends. The wait cursor is
             ' set, and DoEvents is called, so the cursor change can show before the work starts.
@@ -111,7 +111,7 @@ Class MainWindow
         ' everything is plain text, the title and size tags included, and it is read back through
         ' Value. Top values run down the whole page instead of restarting in each section: the
         ' first title of the three sections sits at top .3, 98.2 and 195.
-        Dim xsql As XElement = <FORMAT><![CDATA[
+        Dim xformat As XElement = <FORMAT><![CDATA[
 <name=納品書>
 
 <section=【1段目】>
@@ -2595,7 +2595,7 @@ Class MainWindow
         ' in the literal into LF. This puts CRLF back so the written file has Windows line ends.
         ' Trim runs first and drops the line break after the CDATA opener and the one before its
         ' closer, so the file starts with the name line and ends with the last section close.
-        Dim xml = xsql.Value.Trim.Replace(vbLf, vbCrLf)
+        Dim xml = xformat.Value.Trim.Replace(vbLf, vbCrLf)
 
         ' False means overwrite, not append. Every run replaces form_00.itrf, and any edits made
         ' to that file in this folder are lost. The folder is created first when it is missing.
@@ -2723,9 +2723,9 @@ Class MainWindow
     ''' engines.
     ''' </summary>
     Private Sub DBConnect()
-        Dim ss As String = CommonClass.GetSettingValue(Setting.REGKEY.RegNoSelect, String.Empty, "ConnectString")
+        Dim connectString As String = CommonClass.GetSettingValue(Setting.REGKEY.RegNoSelect, String.Empty, "ConnectString")
 
-        If String.IsNullOrWhiteSpace(ss) Then
+        If String.IsNullOrWhiteSpace(connectString) Then
             ' _db is assigned before Connect is called, so if Connect throws, DBDisconnect in the
             ' caller's Finally still finds an object.
             _db = New Database(Database.DataTypeKind.SqlCe)
@@ -2733,7 +2733,7 @@ Class MainWindow
             _db.Connect()
         Else
             _db = New Database(Database.DataTypeKind.SqlServer)
-            _db.ConnectionString = ss
+            _db.ConnectionString = connectString
             _db.Connect()
         End If
     End Sub
