@@ -98,14 +98,14 @@ Friend Class CommonClass
     ''' </summary>
     Public Shared Function HomePath() As String
 
-        Dim today As String
+        Dim homeDir As String
 
         ' This is the user's roaming ApplicationData folder, and DataFilePath builds on it.
-        today = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & _
+        homeDir = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & _
                 "\Tortevex\" & _
                  "ItsTsuhan7"
 
-        Return today
+        Return homeDir
 
     End Function
 
