@@ -482,8 +482,8 @@ Public Class SqlServer
             ' KeyInfo runs the query for real and returns key and identity metadata.
             Using reader As SqlDataReader = cmd.ExecuteReader(CommandBehavior.KeyInfo)
                 Try
-                    Using shemaTable As DataTable = reader.GetSchemaTable()
-                        For Each row As DataRow In shemaTable.Rows
+                    Using schemaTable As DataTable = reader.GetSchemaTable()
+                        For Each row As DataRow In schemaTable.Rows
                             If CBool(row("IsKey")) Then
                                 Dim tki As New TableKeyInfo()
                                 tki.ColumnName = row("ColumnName").ToString
