@@ -345,9 +345,9 @@ Public Class Access
     End Sub
 
     ''' <summary>
-    ''' データベース中のテーブルおよびビュー名一覧を取得します
+    ''' データベース中のテーブル名一覧を取得します
     ''' </summary>
-    ''' <param name="tableNames">テーブル名およびビュー名の一覧</param>
+    ''' <param name="tableNames">テーブル名の一覧</param>
     Public Sub GetTables(ByRef tableNames As List(Of String)) Implements IDatabase.GetTables
         ' The list passed in must already exist, because it is cleared and refilled rather than
         ' replaced.
@@ -395,7 +395,7 @@ Public Class Access
     End Sub
 
     ''' <summary>
-    ''' データベース中のテーブル名およびビュー名を取得します
+    ''' 指定テーブルまたはビューの列名一覧を取得します
     ''' </summary>
     ''' <param name="tableName">対象のテーブル名またはビュー名</param>
     ''' <param name="columnNames">テーブルまたはビューの列名一覧</param>
@@ -529,7 +529,7 @@ Public Class Access
     End Function
 
     ''' <summary>
-    ''' データベース中のテーブル名およびビュー名を取得します
+    ''' 指定テーブルまたはビューの文字列の列の長さを取得します
     ''' </summary>
     ''' <param name="tableName">対象のテーブル名またはビュー名</param>
     ''' <param name="sizes">テーブル列名とその長さの一覧</param>

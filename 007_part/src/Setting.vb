@@ -454,13 +454,13 @@ Public Class Setting
     ''' </summary>
     Public Enum REGKEY
         RegNoSelect = 0
-        RegBDbPath = 1           ' "BDbPath"
+        RegBDbPath = 1           ' "BDBPath"
         RegAttachPath = 2        ' "AttachPath"
         RegTimeOut = 3           ' "TimeOut"
         RegSavePathB = 4         ' "SavePathB"
         RegSavePathT = 5         ' "SavePathT"
-        RegTDbPath = 6           ' "TDbPath"
-        RegDbPath = 7            ' "DbPath"
+        RegTDbPath = 6           ' "TDBPath"
+        RegDbPath = 7            ' "DBPath"
         RegTax = 8               ' "Tax"
         RegAutoDelete = 9        ' "AutoDelete"
         RegWaveFile = 10         ' "WaveFile"

@@ -9,7 +9,7 @@ Public Class SqlServer
     Implements IDatabase
     Implements IDisposable
 
-#Region "デリゲート"
+#Region "メンバー変数"
     ''' <summary>日付データ所囲い文字</summary>
     Private Const DATETIME_ENCLOSURE As String = "'"
 
