@@ -144,8 +144,6 @@ Public Class Access
     ''' <param name="sql">SQL文</param>
     ''' <returns>影響を与えたレコード数</returns>
     Public Function Execute(ByVal sql As String) As Integer Implements IDatabase.Execute
-        Dim rec As Integer = 0
-
         Using command As New OleDbCommand
             command.Connection = sess
             command.CommandType = CommandType.Text
@@ -154,11 +152,9 @@ Public Class Access
             If _transaction Then command.Transaction = trans
             command.CommandTimeout = _commandTimeout
 
-            rec = command.ExecuteNonQuery
+            Return command.ExecuteNonQuery
 
         End Using
-
-        Return rec
 
     End Function
 
@@ -172,8 +168,6 @@ Public Class Access
     ''' <returns>影響を与えたレコード数</returns>
     Public Function Execute(ByVal sql As String, _
                             ByVal params() As Database.Parameter) As Integer Implements IDatabase.Execute
-
-        Dim rec As Integer = 0
 
         Using command As New OleDbCommand
             command.Connection = sess
@@ -224,10 +218,8 @@ Public Class Access
                 Next
             End If
 
-            rec = command.ExecuteNonQuery
+            Return command.ExecuteNonQuery
         End Using
-
-        Return rec
 
     End Function
 
