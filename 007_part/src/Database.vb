@@ -105,7 +105,7 @@ Public Class Database
 
     ReadOnly Property Session() As IDatabase
         Get
-            Return CType(sess, IDatabase)
+            Return sess
         End Get
     End Property
 
@@ -117,11 +117,11 @@ Public Class Database
         sess = Nothing
         Select Case type
             Case DataTypeKind.SqlCe
-                sess = CType(New SqlCe, IDatabase)
+                sess = New SqlCe
             Case DataTypeKind.SqlServer
-                sess = CType(New SqlServer, IDatabase)
+                sess = New SqlServer
             Case DataTypeKind.Access
-                sess = CType(New Access, IDatabase)
+                sess = New Access
         End Select
 
     End Sub
