@@ -139,9 +139,7 @@ Friend Class Zaiko
             sSql.Append(",[SOU_CD]")
             sSql.Append(",[ITEM_ID]")
             sSql.Append(",[QTY]")
-            '### <-- 2014/12/11 118272次世代車種連番対応
             sSql.Append(",[HIKIQTY]")
-            '### --> 2014/12/11 118272次世代車種連番対応
             sSql.Append(",[LASTSYUYMD]")
             sSql.Append(",[LASTNYUYMD]")
             sSql.Append(",[TANAYMD]")
@@ -151,14 +149,12 @@ Friend Class Zaiko
             sSql.AppendFormat(",'{0}'", _db.Escape(data.SouCd))
             sSql.AppendFormat(",'{0}'", _db.Escape(data.ItemId))
             sSql.AppendFormat(",{0}", data.Qty)
-            '### <-- 2014/12/11 118272次世代車種連番対応
             If data.ChumonId <> 0 Then
                 '発注データから作成された出荷データであれば引当てを行った場合
                 sSql.AppendFormat(",{0}", data.Qty * -1)
             Else
                 sSql.Append(",0")
             End If
-            '### --> 2014/12/11 118272次世代車種連番対応
             If data.Kbn = KbnKind.Syuko AndAlso data.TorYmd.HasValue Then
                 sSql.AppendFormat(",CONVERT(DATETIME, '{0}')", data.TorYmd.Value.ToString("yyyy/MM/dd"))
             Else
@@ -180,12 +176,10 @@ Friend Class Zaiko
             'UPDATE
             sSql.Append("UPDATE [ZAIKO] SET")
             sSql.AppendFormat(" [QTY] = [QTY] + {0}", data.Qty)
-            '### <-- 2014/12/11 118272次世代車種連番対応
             If data.ChumonId <> 0 Then
                 '発注データから作成された出荷データであれば引当てを行った場合
                 sSql.AppendFormat(",[HIKIQTY] = [HIKIQTY] - {0}", data.Qty)
             End If
-            '### --> 2014/12/11 118272次世代車種連番対応
             If data.Kbn = KbnKind.Syuko Then
                 If data.IsCancel Then
                     If lastSyu.HasValue Then
