@@ -257,7 +257,7 @@ Partial Public Class SettingPrint
 
         'プリンタ名
         For i As Integer = 0 To cboDeviceName.Items.Count - 1
-            If String.Compare(CStr(dbRep.Device_name), CStr(cboDeviceName.Items(i)), True) = 0 _
+            If String.Compare(dbRep.Device_name, CStr(cboDeviceName.Items(i)), True) = 0 _
             Then
                 ' Selecting the printer raises cboDeviceName_SelectionChanged, which rebuilds the
                 ' paper bin and paper size lists for that printer. That is why the printer must be
@@ -271,7 +271,7 @@ Partial Public Class SettingPrint
         '給紙方法
         If Not String.IsNullOrEmpty(dbRep.Paper_bin_name) Then
             For i As Integer = 0 To cboPaperBin.Items.Count - 1
-                If String.Compare(CStr(dbRep.Paper_bin_name), CStr(CType(cboPaperBin.Items(i), PaperBinSize).Name), True) = 0 _
+                If String.Compare(dbRep.Paper_bin_name, CType(cboPaperBin.Items(i), PaperBinSize).Name, True) = 0 _
                 Then
                     cboPaperBin.SelectedIndex = i
                     Exit For
@@ -279,7 +279,7 @@ Partial Public Class SettingPrint
             Next
         Else
             For i As Integer = 0 To cboPaperBin.Items.Count - 1
-                If String.Compare(CStr(dbRep.Paper_bin), CStr(CType(cboPaperBin.Items(i), PaperBinSize).NO), True) = 0 _
+                If String.Compare(CStr(dbRep.Paper_bin), CType(cboPaperBin.Items(i), PaperBinSize).NO, True) = 0 _
                 Then
                     cboPaperBin.SelectedIndex = i
                     Exit For
@@ -290,7 +290,7 @@ Partial Public Class SettingPrint
         '用紙サイズ
         If Not String.IsNullOrEmpty(dbRep.Paper_size_name) Then
             For i As Integer = 0 To cboPaperSize.Items.Count - 1
-                If String.Compare(CStr(dbRep.Paper_size_name), CStr(CType(cboPaperSize.Items(i), PaperBinSize).Name), True) = 0 _
+                If String.Compare(dbRep.Paper_size_name, CType(cboPaperSize.Items(i), PaperBinSize).Name, True) = 0 _
                 Then
                     cboPaperSize.SelectedIndex = i
                     Exit For
@@ -298,7 +298,7 @@ Partial Public Class SettingPrint
             Next
         Else
             For i As Integer = 0 To cboPaperSize.Items.Count - 1
-                If String.Compare(CStr(dbRep.Paper_size), CStr(CType(cboPaperSize.Items(i), PaperBinSize).NO), True) = 0 _
+                If String.Compare(CStr(dbRep.Paper_size), CType(cboPaperSize.Items(i), PaperBinSize).NO, True) = 0 _
                 Then
                     cboPaperSize.SelectedIndex = i
                     Exit For
@@ -335,7 +335,7 @@ Partial Public Class SettingPrint
             optPaperTypeCustom.IsEnabled = True
         End If
 
-        lblFld_lbl1.Content = CStr(dbRep.Fld_lbl1)
+        lblFld_lbl1.Content = dbRep.Fld_lbl1
         ' An empty label means the report has no such field. The box is disabled, and the save
         ' leaves FLD_TXT1 untouched.
         If String.IsNullOrEmpty(dbRep.Fld_lbl1) Then
@@ -343,66 +343,66 @@ Partial Public Class SettingPrint
         Else
             txtFld_txt1.IsEnabled = True
         End If
-        txtFld_txt1.Text = CStr(dbRep.Fld_txt1)
+        txtFld_txt1.Text = dbRep.Fld_txt1
 
-        lblFld_lbl2.Content = CStr(dbRep.Fld_lbl2)
+        lblFld_lbl2.Content = dbRep.Fld_lbl2
         If String.IsNullOrEmpty(dbRep.Fld_lbl2) Then
             txtFld_txt2.IsEnabled = False
         Else
             txtFld_txt2.IsEnabled = True
         End If
-        txtFld_txt2.Text = CStr(dbRep.Fld_txt2)
+        txtFld_txt2.Text = dbRep.Fld_txt2
 
-        lblFld_lbl3.Content = CStr(dbRep.Fld_lbl3)
+        lblFld_lbl3.Content = dbRep.Fld_lbl3
         If String.IsNullOrEmpty(dbRep.Fld_lbl3) Then
             txtFld_txt3.IsEnabled = False
         Else
             txtFld_txt3.IsEnabled = True
         End If
-        txtFld_txt3.Text = CStr(dbRep.Fld_txt3)
+        txtFld_txt3.Text = dbRep.Fld_txt3
 
-        lblFld_lbl4.Content = CStr(dbRep.Fld_lbl4)
+        lblFld_lbl4.Content = dbRep.Fld_lbl4
         If String.IsNullOrEmpty(dbRep.Fld_lbl4) Then
             txtFld_txt4.IsEnabled = False
         Else
             txtFld_txt4.IsEnabled = True
         End If
-        txtFld_txt4.Text = CStr(dbRep.Fld_txt4)
+        txtFld_txt4.Text = dbRep.Fld_txt4
 
-        lblFld_lbl5.Content = CStr(dbRep.Fld_lbl5)
+        lblFld_lbl5.Content = dbRep.Fld_lbl5
         If String.IsNullOrEmpty(dbRep.Fld_lbl5) = True Then
             txtFld_txt5.IsEnabled = False
         Else
             txtFld_txt5.IsEnabled = True
         End If
-        txtFld_txt5.Text = CStr(dbRep.Fld_txt5)
+        txtFld_txt5.Text = dbRep.Fld_txt5
 
         If Not String.IsNullOrEmpty(dbRep.Fld_tooltip1) Then
-            lblFld_lbl1.ToolTip = CStr(dbRep.Fld_tooltip1)
+            lblFld_lbl1.ToolTip = dbRep.Fld_tooltip1
         Else
             lblFld_lbl1.ToolTip = Nothing
         End If
 
         If Not String.IsNullOrEmpty(dbRep.Fld_tooltip2) Then
-            lblFld_lbl2.ToolTip = CStr(dbRep.Fld_tooltip2)
+            lblFld_lbl2.ToolTip = dbRep.Fld_tooltip2
         Else
             lblFld_lbl2.ToolTip = Nothing
         End If
 
         If Not String.IsNullOrEmpty(dbRep.Fld_tooltip3) Then
-            lblFld_lbl3.ToolTip = CStr(dbRep.Fld_tooltip3)
+            lblFld_lbl3.ToolTip = dbRep.Fld_tooltip3
         Else
             lblFld_lbl3.ToolTip = Nothing
         End If
 
         If Not String.IsNullOrEmpty(dbRep.Fld_tooltip4) Then
-            lblFld_lbl4.ToolTip = CStr(dbRep.Fld_tooltip4)
+            lblFld_lbl4.ToolTip = dbRep.Fld_tooltip4
         Else
             lblFld_lbl4.ToolTip = Nothing
         End If
 
         If Not String.IsNullOrEmpty(dbRep.Fld_tooltip5) Then
-            lblFld_lbl5.ToolTip = CStr(dbRep.Fld_tooltip5)
+            lblFld_lbl5.ToolTip = dbRep.Fld_tooltip5
         Else
             lblFld_lbl5.ToolTip = Nothing
         End If
