@@ -511,9 +511,9 @@ SELECT
 FROM [CHUMON_T]
 WHERE [ID] = <%= id %></SQL>.Value.Trim
 
-        Using dr As DataTable = _db.Read(wk_sql)
-            If dr.Rows.Count > 0 Then
-                Dim oneRow As DataRow = dr.Rows(0)
+        Using dt As DataTable = _db.Read(wk_sql)
+            If dt.Rows.Count > 0 Then
+                Dim oneRow As DataRow = dt.Rows(0)
                 result = StringLib.EmptyToZeroD(oneRow("ZEIRATE1ZEI").ToString) + StringLib.EmptyToZeroD(oneRow("ZEIRATE2ZEI").ToString) + StringLib.EmptyToZeroD(oneRow("ZEIRATE3ZEI").ToString)
             Else
                 flgCheck = True
