@@ -245,23 +245,23 @@ Public Class ShipmentImportInvoiceNumber
     Private Sub optTypeChecked(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Dim rb As RadioButton = GetCheckedType()
         If rb Is Nothing Then Exit Sub
-        Dim vB As Boolean = False
-        Dim vE As Boolean = False
+        Dim showType As Boolean = False
+        Dim showQty As Boolean = False
         If String.Compare(rb.Name, optTypeB2V6.Name) = 0 Then
-            vB = True
+            showType = True
         ElseIf String.Compare(rb.Name, optTypeEHiden2.Name) = 0 Then
-            vE = True
+            showQty = True
         ElseIf String.Compare(rb.Name, optTypeEHiden3.Name) = 0 Then
-            vE = True
+            showQty = True
         ElseIf String.Compare(rb.Name, optTypeYupackR.Name) = 0 Then
-            vB = True
+            showType = True
         End If
-        If vB Then
+        If showType Then
             Me.grdList.Columns(ListColumnKind.Type).Visibility = System.Windows.Visibility.Visible
         Else
             Me.grdList.Columns(ListColumnKind.Type).Visibility = System.Windows.Visibility.Collapsed
         End If
-        If vE Then
+        If showQty Then
             Me.grdList.Columns(ListColumnKind.Qty).Visibility = System.Windows.Visibility.Visible
         Else
             Me.grdList.Columns(ListColumnKind.Qty).Visibility = System.Windows.Visibility.Collapsed
