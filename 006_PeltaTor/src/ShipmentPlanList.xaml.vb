@@ -8,7 +8,7 @@ Imports System.Windows.Controls.Primitives
 Public Class ShipmentPlanList
     Private _db As Tortevex.Tsuhan.Data.Database = Nothing
     Private _loginInfo As LoginInfo = Nothing
-    Private _isLoaded As Boolean = True
+    Private _isLoading As Boolean = True
 
     Private data As New ShipmentPlanListViewModel
 
@@ -28,7 +28,7 @@ Public Class ShipmentPlanList
         'ウィンドウの初期化
         InitialWindow()
 
-        _isLoaded = False
+        _isLoading = False
 
         ' 参照の場合は業務ボタンを無効にします
         Select Case Me._loginInfo.Permission
@@ -353,14 +353,14 @@ Public Class ShipmentPlanList
 
 
     Private Sub cboDate_SelectionChanged(sender As System.Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles cboDate.SelectionChanged
-        If _isLoaded Then
+        If _isLoading Then
             Return
         End If
         CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, cboDate.SelectedIndex.ToString, "ShipPlanListDate")
     End Sub
 
     Private Sub chkNoEntrySyuYmdOnly_Checked(sender As Object, e As System.Windows.RoutedEventArgs) Handles chkNoEntrySyuYmdOnly.Checked, chkNoEntrySyuYmdOnly.Unchecked
-        If _isLoaded Then
+        If _isLoading Then
             Return
         End If
         CommonClass.SetSettingValue(Setting.REGKEY.RegNoSelect, If(Me.chkNoEntrySyuYmdOnly.IsChecked = True, "1", "0"), "ShipPlanListSyuDate")
