@@ -633,16 +633,16 @@ Public Class SetteiShop
 
 
         Dim cur As Cursor = Me.Cursor
-        ' b is True only between opening the transaction and Transaction = False. A failure while
-        ' refreshing the combo afterwards therefore does not call RollBack.
-        Dim b As Boolean = False
+        ' inTransaction is True only between opening the transaction and Transaction = False. A
+        ' failure while refreshing the combo afterwards therefore does not call RollBack.
+        Dim inTransaction As Boolean = False
         Try
             Me.Cursor = Cursors.Wait
             Me._db.Transaction = True
-            b = True
+            inTransaction = True
             Shop.Delete(Me._db, CStr(Me.cboShop.SelectedValue))
             Me._db.Transaction = False
-            b = False
+            inTransaction = False
             ' shops is the combo's ItemsSource, so its index matches SelectedIndex. Items.Refresh
             ' is needed because a List raises no change notice.
             Me.shops.RemoveAt(Me.cboShop.SelectedIndex)
@@ -653,7 +653,7 @@ Public Class SetteiShop
                 Me.cboShop.SelectedValue = Me.shops(0).ID
             End If
         Catch ex As Exception
-            If (b) Then Me._db.RollBack()
+            If (inTransaction) Then Me._db.RollBack()
             MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
         Finally
             Me.Cursor = cur
