@@ -1715,18 +1715,18 @@ Public Partial Class SetteiSiwakeDetail
 
             Dim namePattern As List(Of String)
             Dim sb As StringBuilder
-            Dim amount As String()
+            Dim lines As String()
 
             namePattern = New List(Of String)
             sb = New StringBuilder(body)
 
             ' CR is removed before splitting on LF, so CRLF and LF bodies give the same lines.
             sb.Replace(ControlChars.Cr, String.Empty)
-            amount = sb.ToString().Split(ControlChars.Lf)
+            lines = sb.ToString().Split(ControlChars.Lf)
 
             Dim line As String
             Dim pos As Integer
-            For Each line In amount
+            For Each line In lines
                 ' The item name is the text before the first split character, trimmed at the end.
                 ' With "=", "Name = Taro" gives "Name". A line without the character, or one
                 ' starting with it, adds nothing. An empty split character also adds nothing,
