@@ -1275,8 +1275,8 @@ Partial Public Class SetteiSendTmplDetail
         Dim cbo2 As ComboBox = Nothing
         Dim txt As TextBox = Nothing
         Dim cbo3 As ComboBox = Nothing
-        ' num is used only as the output of DateTime.TryParse.
-        Dim num As DateTime
+        ' parsedDate is used only as the output of DateTime.TryParse.
+        Dim parsedDate As DateTime
 
         '3つチェック
         For i As Integer = 1 To 3
@@ -1324,7 +1324,7 @@ Partial Public Class SetteiSendTmplDetail
                         If String.Compare(txt.Text, "#ITS_TODAY#") <> 0 AndAlso
                             String.Compare(txt.Text, "#ITS_TOMORROW#") <> 0 AndAlso
                             String.Compare(txt.Text, "#ITS_YESTERDAY#") <> 0 AndAlso
-                            DateTime.TryParse(txt.Text, num) = False Then
+                            DateTime.TryParse(txt.Text, parsedDate) = False Then
                             tabWhere.IsSelected = True
                             MessageBoxEx.Show(Me, "日付型のフィールドには、日付と認識できる形式で入力して下さい。", Me.Title, , MessageBoxImage.Warning)
                             Keyboard.Focus(txt)
@@ -1378,7 +1378,7 @@ Partial Public Class SetteiSendTmplDetail
                     If String.Compare(txtSentValue.Text, "#ITS_TODAY#") <> 0 AndAlso
                        String.Compare(txtSentValue.Text, "#ITS_TOMORROW#") <> 0 AndAlso
                        String.Compare(txtSentValue.Text, "#ITS_YESTERDAY#") <> 0 AndAlso
-                       DateTime.TryParse(txtSentValue.Text, num) = False Then
+                       DateTime.TryParse(txtSentValue.Text, parsedDate) = False Then
                         tabWhere.IsSelected = True
                         MessageBoxEx.Show(Me, "日付型のフィールドには、日付と認識できる形式で入力して下さい。", Me.Title, , MessageBoxImage.Warning)
                         Keyboard.Focus(txtSentValue)
