@@ -268,7 +268,7 @@ Partial Public Class ShipmentOutputNoForRMS
         Using ChumonData As DataTable = _db.Read(sqlText.ToString())
 
             Dim sjis As New ShiftJis
-            Dim header As String() = Nothing
+            Dim record As String() = Nothing
             Dim firstLine As Boolean = True
             Dim indexs As CSVIndex = Nothing
             Dim sb As New StringBuilder
@@ -290,10 +290,10 @@ Partial Public Class ShipmentOutputNoForRMS
                     While Not csv.EndOfData
                         ' The first record is the column header. Its positions decide which
                         ' fields the later records use, and it is written back as it was read.
-                        header = csv.ReadFields()
+                        record = csv.ReadFields()
                         If (firstLine) Then
                             firstLine = False
-                            indexs = Me.GetTransferNoIndex(header)
+                            indexs = Me.GetTransferNoIndex(record)
                         Else
                             ' Without a 注文番号 column every line is copied through unchanged.
                             ' When that column exists, 送付先ID and お荷物伝票番号 must exist as well,
@@ -318,9 +318,9 @@ Partial Public Class ShipmentOutputNoForRMS
                                     ' A line matches only when its order number equals
                                     ' 電子決済受付No and its 送付先ID equals the item record number
                                     ' from GetRecNo. The first matching row wins.
-                                    If (String.Compare(header(indexs.OrderNO), StringLib.NullToEmpty(row("電子決済受付No").ToString())) = 0 _
-                                        AndAlso String.Compare(header(indexs.SoufuID), recno) = 0) Then
-                                        header(indexs.TransferNO) = StringLib.NullToEmpty(row("SOUF_TRANSFERNO").ToString())
+                                    If (String.Compare(record(indexs.OrderNO), StringLib.NullToEmpty(row("電子決済受付No").ToString())) = 0 _
+                                        AndAlso String.Compare(record(indexs.SoufuID), recno) = 0) Then
+                                        record(indexs.TransferNO) = StringLib.NullToEmpty(row("SOUF_TRANSFERNO").ToString())
                                         Exit For
                                     End If
                                 Next
@@ -329,8 +329,8 @@ Partial Public Class ShipmentOutputNoForRMS
 
                         '書込み
                         sb.Length = 0
-                        For i As Integer = 0 To header.Count - 1 Step 1
-                            sb.AppendFormat("{0},", StringLib.EscapeForCSV(header(i)))
+                        For i As Integer = 0 To record.Count - 1 Step 1
+                            sb.AppendFormat("{0},", StringLib.EscapeForCSV(record(i)))
                         Next
                         ' Drops the trailing comma. For example, fields a and b build "a,b,"
                         ' and are written as "a,b".
