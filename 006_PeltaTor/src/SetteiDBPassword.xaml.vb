@@ -39,7 +39,7 @@ Public Class SetteiDBPassword
 	''' <summary>
 	'''  ロード時
 	''' </summary>
-	Private Sub SetteiSecurity_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
+	Private Sub SetteiDBPassword_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
 		InitialScreen()
 	End Sub
 

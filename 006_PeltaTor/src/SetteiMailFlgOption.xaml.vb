@@ -28,7 +28,7 @@ Public Class SetteiMailFlgOption
 #End Region
 
 #Region "画面初期化"
-    Private Sub SetteiDMKbn_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub SetteiMailFlgOption_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         InitialScreen()
     End Sub
 
