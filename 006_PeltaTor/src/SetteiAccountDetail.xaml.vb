@@ -134,11 +134,11 @@ Public Class SetteiAccountDetail
 				' Values outside 0 to 2 match no case and leave the default from InitialScreen.
 				' This is the same encoding that Updatedata writes.
 				Select Case EmptyToZeroI(dr("MODE").ToString())
-					Case 0
+					Case AccountMode.POP3SMTP
 						optModeAll.IsChecked = True
-					Case 1
+					Case AccountMode.POP3Only
 						optModeRecv.IsChecked = True
-					Case 2
+					Case AccountMode.SMTPOnly
 						optModeSend.IsChecked = True
 				End Select
 				txtRecvAddr.Text = NullToEmpty(dr("MAIL_ID").ToString())

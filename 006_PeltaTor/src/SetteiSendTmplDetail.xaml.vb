@@ -1731,7 +1731,7 @@ Partial Public Class SetteiSendTmplDetail
 				[ACCOUNT_ID]
 			FROM [ACCOUNT]
 			WHERE [ENABLED] = 1
-			 AND [MODE] IN (<%= 0 %>, <%= 2 %>)
+			 AND [MODE] IN (<%= CInt(AccountMode.POP3SMTP) %>, <%= CInt(AccountMode.SMTPOnly) %>)
 			ORDER BY
 				[ACCOUNT_ID]
 		 </SQL>.Value.Trim.Replace(vbTab, " ")
