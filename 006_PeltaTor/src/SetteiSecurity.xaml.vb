@@ -45,7 +45,7 @@ Partial Public Class SetteiSecurity
             .Add(vbTab & "[AUTO_LOGIN]" & vbLf)
             .Add("FROM [CONTROL]" & vbLf)
             .Add("WHERE [ID] = ")
-            .Add(1)
+            .Add(LoginInfo.AUTOLOGIN_ID)
             sqlString = .Value.Trim
         End With
         dt = Me._db.Read(sqlString)
@@ -68,7 +68,7 @@ Partial Public Class SetteiSecurity
                     .Add(vbTab & ",[AUTO_LOGIN]" & vbLf)
                     .Add(")VALUES(" & vbLf)
                     .Add(vbTab)
-                    .Add(1)
+                    .Add(LoginInfo.AUTOLOGIN_ID)
                     .Add(vbLf & vbTab & ",1" & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbLf)
                     .Add(")" & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbLf)
                     .Add(vbTab & vbTab & vbTab & vbTab & vbTab)
@@ -112,7 +112,7 @@ Partial Public Class SetteiSecurity
             .Add(If(Me.optNo.IsChecked = True, 1, 0))
             .Add(vbLf)
             .Add("WHERE [ID] = ")
-            .Add(1)
+            .Add(LoginInfo.AUTOLOGIN_ID)
             sqlString = .Value.Trim
         End With
         Me._db.Execute(sqlString)
