@@ -87,9 +87,9 @@ Partial Public Class SetteiLoginDetail
                     txtUserName.Text = StringLib.NullToEmpty(dr("USER_NAME").ToString())
                     txtPasswd.Password = StringLib.NullToEmpty(dr("PASSWD").ToString())
                     Select Case StringLib.EmptyToZeroI(dr("PERMISSION").ToString())
-                        Case 2
+                        Case LoginInfo.LOGIN_PERMISSION.ReadWrite
                             optPermissionReadWrite.IsChecked = True
-                        Case 3
+                        Case LoginInfo.LOGIN_PERMISSION.Admin
                             optPermissionAdmin.IsChecked = True
                         Case Else
                             optPermissionReadOnly.IsChecked = True
