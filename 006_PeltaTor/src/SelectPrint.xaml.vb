@@ -527,7 +527,7 @@ WHERE [ID] = <%= id %></SQL>.Value.Trim
             Dim payCls As New CalcChumonT(_db)
             payCls.ID = id
             payCls.Calc()
-            result = CDec(payCls.Zeikin1 + payCls.Zeikin2 + payCls.Zeikin3)
+            result = payCls.Zeikin1 + payCls.Zeikin2 + payCls.Zeikin3
             payCls = Nothing
         End If
 

@@ -1948,7 +1948,6 @@ Partial Public Class SetteiSendTmplDetail
         ' Numeric types map to "2", DateTime maps to "3", and every other type, Boolean included,
         ' maps to "1". The Yes/No code "4" is therefore never chosen automatically.
         If fldType Is Nothing = False Then
-            Dim res As String = String.Empty
             Select Case fldType
                 Case GetType(Byte), GetType(Short), GetType(Integer), GetType(Long),
                                     GetType(Decimal), GetType(Single), GetType(Double), GetType(SByte),
