@@ -31,7 +31,7 @@ Public Class ZeiInfo
         Get
             Dim i As Integer
             For i = 0 To kbns.Length - 1
-                If kbns(i) = 1 Then
+                If kbns(i) = ReducedKbnKind.Reduced Then
                     Return True
                 End If
             Next
@@ -49,7 +49,7 @@ Public Class ZeiInfo
         Get
             Dim i As Integer
             For i = 0 To kbns.Length - 1
-                If kbns(i) = 0 Then
+                If kbns(i) = ReducedKbnKind.Normal Then
                     Return rates(i)
                 End If
             Next
@@ -61,7 +61,7 @@ Public Class ZeiInfo
         Get
             Dim i As Integer
             For i = 0 To kbns.Length - 1
-                If kbns(i) = 1 Then
+                If kbns(i) = ReducedKbnKind.Reduced Then
                     Return rates(i)
                 End If
             Next
@@ -73,7 +73,7 @@ Public Class ZeiInfo
         Get
             Dim i As Integer
             For i = 0 To kbns.Length - 1
-                If kbns(i) = 0 Then
+                If kbns(i) = ReducedKbnKind.Normal Then
                     Return oldrates(i)
                 End If
             Next
