@@ -67,7 +67,7 @@ Partial Public Class SetteiSendTmplDetail
     End Enum
 
     ''' <summary>
-    ''' 添付ファイルのサイズ制限
+    ''' 添付ファイル数の上限
     ''' </summary>
     ''' <remarks></remarks>
     Const MAX_ATTACH_FILE As Int64 = 10
