@@ -91,11 +91,8 @@ Class TSVIndexForAmazon
         End Get
     End Property
 
-    ''' <summary>
-    ''' Exposed as currencyIdx, although the header name it matches is "currency".
-    ''' </summary>
     Private m_currency As Integer
-    Public ReadOnly Property currencyIdx() As Integer
+    Public ReadOnly Property currency() As Integer
         Get
             Return m_currency
         End Get
