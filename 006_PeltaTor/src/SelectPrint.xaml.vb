@@ -755,25 +755,25 @@ WHERE [ID] = <%= id %></SQL>.Value.Trim
     ''' <param name="outputList"></param>
     Private Sub OutputCusList(ByVal fileName As String, ByRef outputList As System.Collections.Generic.List(Of OutputData))
         Dim shift As New ShiftJis
-        Dim sqlBuff As New System.Text.StringBuilder
+        Dim lineBuff As New System.Text.StringBuilder
 
         ' The file is overwritten (append False) and written in Shift-JIS.
         Using sw As New StreamWriter(fileName, False, shift.Encoding)
 
-            sqlBuff.Length = 0
-            sqlBuff.Append("郵便番号")
-            sqlBuff.Append(",住所")
-            sqlBuff.Append(",名前")
-            sw.WriteLine(sqlBuff.ToString)
+            lineBuff.Length = 0
+            lineBuff.Append("郵便番号")
+            lineBuff.Append(",住所")
+            lineBuff.Append(",名前")
+            sw.WriteLine(lineBuff.ToString)
 
             For Each oneOutput As OutputData In outputList
-                sqlBuff.Length = 0
+                lineBuff.Length = 0
                 ' Each field is quoted, with CR/LF pairs removed before escaping so a record stays
                 ' on one line.
-                sqlBuff.AppendFormat("""{0}""", StringLib.EscapeForCSV(oneOutput.YUBIN.Replace(vbCrLf, String.Empty)))
-                sqlBuff.AppendFormat(",""{0}""", StringLib.EscapeForCSV(oneOutput.JUSYO.Replace(vbCrLf, String.Empty)))
-                sqlBuff.AppendFormat(",""{0}""", StringLib.EscapeForCSV(oneOutput.SIMEI.Replace(vbCrLf, String.Empty)))
-                sw.WriteLine(sqlBuff.ToString)
+                lineBuff.AppendFormat("""{0}""", StringLib.EscapeForCSV(oneOutput.YUBIN.Replace(vbCrLf, String.Empty)))
+                lineBuff.AppendFormat(",""{0}""", StringLib.EscapeForCSV(oneOutput.JUSYO.Replace(vbCrLf, String.Empty)))
+                lineBuff.AppendFormat(",""{0}""", StringLib.EscapeForCSV(oneOutput.SIMEI.Replace(vbCrLf, String.Empty)))
+                sw.WriteLine(lineBuff.ToString)
             Next
             sw.Close()
 
@@ -1587,12 +1587,12 @@ WHERE [ID] = <%= id %></SQL>.Value.Trim
         Dim result As New Dictionary(Of String, String)
         ' siteid.txt is read from the startup folder. If the file is missing, the table is empty
         ' and every site ID is blank.
-        Dim startupPath As String = Common.GetStartupPath & "\siteid.txt"
+        Dim siteIdFile As String = Common.GetStartupPath & "\siteid.txt"
 
-        If File.Exists(startupPath) = True Then
+        If File.Exists(siteIdFile) = True Then
             Dim sjis As New ShiftJis
 
-            Using sr As New StreamReader(startupPath, sjis.Encoding)
+            Using sr As New StreamReader(siteIdFile, sjis.Encoding)
                 Dim tempLine As String = String.Empty
                 Dim tempIndex As Integer = 0
                 Dim shopID As String = String.Empty
@@ -1621,10 +1621,10 @@ WHERE [ID] = <%= id %></SQL>.Value.Trim
 
     End Function
 
-    Private Function GetSiteId(ByRef siteID As Dictionary(Of String, String), ByVal shopId As String) As String
+    Private Function GetSiteId(ByRef siteIdTable As Dictionary(Of String, String), ByVal shopId As String) As String
         ' An unknown shop ID returns an empty string instead of throwing.
-        If siteID.ContainsKey(shopId) = True Then
-            Return siteID(shopId)
+        If siteIdTable.ContainsKey(shopId) = True Then
+            Return siteIdTable(shopId)
         Else
             Return String.Empty
         End If
