@@ -166,7 +166,7 @@ Public Class SetteiMailImport
 
                 Dim fields() As String
                 Dim iLoop As Integer = 0
-                Dim dt As DateTime = Nothing
+                Dim parsedDate As DateTime = Nothing
                 Dim sql As New StringBuilder
                 Dim import As Boolean = False
 
@@ -275,8 +275,8 @@ RenameLoop:
                                                 ' as an error. Parsing uses the current culture, and
                                                 ' the value is rewritten as yyyy/MM/dd HH:mm:ss.
                                                 If String.IsNullOrEmpty(fields(iLoop)) = False Then
-                                                    If DateTime.TryParse(fields(iLoop), dt) Then
-                                                        sql.AppendFormat("'{0}',", dt.ToString("yyyy/MM/dd HH:mm:ss"))
+                                                    If DateTime.TryParse(fields(iLoop), parsedDate) Then
+                                                        sql.AppendFormat("'{0}',", parsedDate.ToString("yyyy/MM/dd HH:mm:ss"))
                                                     Else
                                                         sql.Append("null,")
                                                     End If
@@ -334,8 +334,8 @@ RenameLoop:
                                                 sql.AppendFormat("{0},", StringLib.EmptyToZeroD(fields(iLoop)))
                                             ElseIf dSchema.Columns(iLoop - 1).DataType.Equals(GetType(DateTime)) Then
                                                 If String.IsNullOrEmpty(fields(iLoop)) = False Then
-                                                    If DateTime.TryParse(fields(iLoop), dt) Then
-                                                        sql.AppendFormat("'{0}',", dt.ToString("yyyy/MM/dd HH:mm:ss"))
+                                                    If DateTime.TryParse(fields(iLoop), parsedDate) Then
+                                                        sql.AppendFormat("'{0}',", parsedDate.ToString("yyyy/MM/dd HH:mm:ss"))
                                                     Else
                                                         sql.Append("null,")
                                                     End If
@@ -412,8 +412,8 @@ RenameLoop2:
                                                 sql.AppendFormat("{0},", StringLib.EmptyToZeroD(fields(iLoop)))
                                             ElseIf dSchema.Columns(iLoop - 1).DataType.Equals(GetType(DateTime)) Then
                                                 If String.IsNullOrEmpty(fields(iLoop)) = False Then
-                                                    If DateTime.TryParse(fields(iLoop), dt) Then
-                                                        sql.AppendFormat("'{0}',", dt.ToString("yyyy/MM/dd HH:mm:ss"))
+                                                    If DateTime.TryParse(fields(iLoop), parsedDate) Then
+                                                        sql.AppendFormat("'{0}',", parsedDate.ToString("yyyy/MM/dd HH:mm:ss"))
                                                     Else
                                                         sql.Append("null,")
                                                     End If
