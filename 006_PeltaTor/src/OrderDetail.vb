@@ -621,7 +621,7 @@ Partial Public Class OrderDetail
         End If
 
         ' カーソルを砂時計にする
-        Dim curCurosor As Cursor = Me.Cursor
+        Dim curCursor As Cursor = Me.Cursor
         Me.Cursor = Cursors.Wait
 
         ' result stays True while no record has been found, so False means an id was read.
@@ -682,7 +682,7 @@ Partial Public Class OrderDetail
 
 
         ' カーソルを通常に戻す
-        Me.Cursor = curCurosor
+        Me.Cursor = curCursor
 
     End Sub
 

@@ -116,10 +116,10 @@ Partial Public Class rptList
         total2Shipping = 0D
         Dim totalHandlingCharge As Decimal
         totalHandlingCharge = 0D
-        Dim totelUsePoint As Decimal
-        totelUsePoint = 0D
-        Dim totelUseCoupon As Decimal
-        totelUseCoupon = 0D
+        Dim totalUsePoint As Decimal
+        totalUsePoint = 0D
+        Dim totalUseCoupon As Decimal
+        totalUseCoupon = 0D
 
         Dim sPayMethod As String
         sPayMethod = String.Empty
@@ -136,8 +136,8 @@ Partial Public Class rptList
                     totalSyouhi += StringLib.EmptyToZeroD(dr("請求額").ToString)
                     total2Shipping += StringLib.EmptyToZeroD(dr("送料").ToString)
                     totalHandlingCharge += StringLib.EmptyToZeroD(dr("決済手数料").ToString)
-                    totelUsePoint += StringLib.EmptyToZeroD(dr("USEPOINT").ToString)
-                    totelUseCoupon += StringLib.EmptyToZeroD(dr("USECOUPON").ToString)
+                    totalUsePoint += StringLib.EmptyToZeroD(dr("USEPOINT").ToString)
+                    totalUseCoupon += StringLib.EmptyToZeroD(dr("USECOUPON").ToString)
 
                     sPayMethod = StringLib.NullToEmpty(dr("支払方法").ToString)
                     If String.IsNullOrEmpty(sPayMethod) Then
@@ -159,8 +159,8 @@ Partial Public Class rptList
         txtSeiGakuTotal.Value = totalSyouhi
         txtShipping2.Value = total2Shipping
         txtHandlingTotal.Value = totalHandlingCharge
-        txtUsePointTotal.Value = totelUsePoint
-        txtUseCouponTotal.Value = totelUseCoupon
+        txtUsePointTotal.Value = totalUsePoint
+        txtUseCouponTotal.Value = totalUseCoupon
 
         ' Padding uses the byte count under sjisEnc as the display width. If that encoding is
         ' Shift_JIS, a full-width character takes two bytes. For example, a 4-byte key with an

@@ -385,7 +385,7 @@ Partial Public Class rptTELDARASeikyu
         Dim FormName As String
         Dim arrData() As String
         Dim sLine As String
-        Dim tpyeControl As Type
+        Dim typeControl As Type
         Dim fontSize As System.Drawing.Font
         fontTmp = Nothing
 
@@ -406,7 +406,7 @@ Partial Public Class rptTELDARASeikyu
         On Error Resume Next
         ' Under Resume Next, a short line, a bad number or a missing control skips only the
         ' failing statement, and the loop continues.
-        tpyeControl = Nothing
+        typeControl = Nothing
         fontSize = Nothing
         Using sr As New StreamReader(String.Concat(Tortevex.Tsuhan.Common.Common.GetStartupPath(), "\seikyu_form.txt"), sjisEnc)
             Do Until sr.EndOfStream
@@ -419,21 +419,21 @@ Partial Public Class rptTELDARASeikyu
                 arrData = Split(sLine)
                 FormName = arrData(0)
 
-                tpyeControl = GetARControlType(FormName)
+                typeControl = GetARControlType(FormName)
 
                 ' Names that are not a Label, TextBox or Barcode in Detail are skipped.
-                If tpyeControl Is GetType(Object) Then
+                If typeControl Is GetType(Object) Then
                     Continue Do
                 End If
 
                 'V4.3-1450 item(iとしているが。）はPPクラスのフォント属性が無い。
-                If Not tpyeControl.GetProperty("Font") Is Nothing Then
+                If Not typeControl.GetProperty("Font") Is Nothing Then
 
                     If StringLib.EmptyToZeroI(arrData.ElementAt(1)) > 0 Then
                         ' The current font is read so its family is kept and only the size
                         ' changes.
-                        fontSize = tpyeControl.InvokeMember("Font", System.Reflection.BindingFlags.GetProperty, Nothing, Me.Detail.Controls(FormName), Nothing)
-                        tpyeControl.InvokeMember("Font", System.Reflection.BindingFlags.SetProperty, Nothing, Me.Detail.Controls(FormName), New Object() {New System.Drawing.Font(fontSize.FontFamily, Single.Parse(arrData.ElementAt(1)))})
+                        fontSize = typeControl.InvokeMember("Font", System.Reflection.BindingFlags.GetProperty, Nothing, Me.Detail.Controls(FormName), Nothing)
+                        typeControl.InvokeMember("Font", System.Reflection.BindingFlags.SetProperty, Nothing, Me.Detail.Controls(FormName), New Object() {New System.Drawing.Font(fontSize.FontFamily, Single.Parse(arrData.ElementAt(1)))})
                     End If
                 End If
 
