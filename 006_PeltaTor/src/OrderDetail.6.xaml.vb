@@ -43,8 +43,8 @@ Partial Public Class OrderDetail
 		' DeleteSeikyu runs only for existing orders and before the UPDATE, so it has already
 		' happened if the UPDATE then throws.
 		If id <> 0 Then
-			Dim my As New Chumon(_db)
-			my.DeleteSeikyu(id)
+			Dim chumon As New Chumon(_db)
+			chumon.DeleteSeikyu(id)
 		End If
 
 		If id = 0 Then

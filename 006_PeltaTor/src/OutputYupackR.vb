@@ -713,82 +713,83 @@ Friend Class OutputYupackR
     Private Function ChangeTime2Code(value As String) As String
         ' Turns a free-text delivery time into a two-digit time slot code. Text that cannot be
         ' read gives "00".
-        Dim teim2 As Integer
-        Dim InStr2 As Integer
-        Dim Tt As Integer
-        Dim Tp As Boolean = False
+        Dim endHour As Integer
+        Dim separatorPos As Integer
+        Dim startHour As Integer
+        Dim isPM As Boolean = False
         '空白文字をすべて除外
-        Dim whatTeim As String = Replace(value, Space(1), String.Empty, 1, -1, CompareMethod.Text)
+        Dim timeText As String = Replace(value, Space(1), String.Empty, 1, -1, CompareMethod.Text)
         ' This is tested before the narrowing below, so these keywords must match as stored, apart
         ' from half-width spaces. "午前中" or "午前" gives "51", and blank or "no preference" gives
         ' "00".
-        Select Case whatTeim
+        Select Case timeText
             Case String.Empty, "指定なし", "指定無し", "希望なし", "希望無し"
                 Return "00"
             Case "午前中", "午前"
                 Return "51"
         End Select
         '英字を全て大文字にする
-        whatTeim = UCase(StrConv(whatTeim, VbStrConv.Narrow))
+        timeText = UCase(StrConv(timeText, VbStrConv.Narrow))
         '先頭が数字
-        If IsNumeric(Left$(whatTeim, 1)) = True Then
-            ' A leading digit with no "-" or "～" leaves InStr2 at 0 and Tt at 0, so "14時" gives
-            ' "00". "-" is checked first, so it wins when both appear.
-            If 0 < InStr(1, whatTeim, "-", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "-", CompareMethod.Text)
-            ElseIf 0 < InStr(1, whatTeim, "～", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "～", CompareMethod.Text)
+        If IsNumeric(Left$(timeText, 1)) = True Then
+            ' A leading digit with no "-" or "～" leaves separatorPos at 0 and startHour at 0, so
+            ' "14時" gives "00". "-" is checked first, so it wins when both appear.
+            If 0 < InStr(1, timeText, "-", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "-", CompareMethod.Text)
+            ElseIf 0 < InStr(1, timeText, "～", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "～", CompareMethod.Text)
             End If
-            If Not (InStr2 = 0) Then
-                Tt = ValI(Left$(whatTeim, InStr2 - 1))
-                teim2 = ValI(Mid$(whatTeim, InStr2 + 1))
+            If Not (separatorPos = 0) Then
+                startHour = ValI(Left$(timeText, separatorPos - 1))
+                endHour = ValI(Mid$(timeText, separatorPos + 1))
             End If
-        ElseIf Left$(whatTeim, 2) = "AM" Then
-            If 0 < InStr(1, whatTeim, "-", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "-", CompareMethod.Text)
-            ElseIf 0 < InStr(1, whatTeim, "～", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "～", CompareMethod.Text)
+        ElseIf Left$(timeText, 2) = "AM" Then
+            If 0 < InStr(1, timeText, "-", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "-", CompareMethod.Text)
+            ElseIf 0 < InStr(1, timeText, "～", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "～", CompareMethod.Text)
             End If
-            If InStr2 <> 0 Then
-                ' Mid$ from position 3 skips the "AM" prefix. For "AM10-12", InStr2 is 5 and the
-                ' hour text is "10". An "AM" after the separator is skipped the same way.
-                Tt = ValI(Mid$(whatTeim, 3, InStr2 - 3))
-                If Mid$(whatTeim, InStr2 + 1, 2) = "AM" Then
-                    teim2 = ValI(Mid$(whatTeim, InStr2 + 3))
+            If separatorPos <> 0 Then
+                ' Mid$ from position 3 skips the "AM" prefix. For "AM10-12", separatorPos is 5 and
+                ' the hour text is "10". An "AM" after the separator is skipped the same way.
+                startHour = ValI(Mid$(timeText, 3, separatorPos - 3))
+                If Mid$(timeText, separatorPos + 1, 2) = "AM" Then
+                    endHour = ValI(Mid$(timeText, separatorPos + 3))
                 Else
-                    teim2 = ValI(Mid$(whatTeim, InStr2 + 1))
+                    endHour = ValI(Mid$(timeText, separatorPos + 1))
                 End If
             End If
-        ElseIf Left$(whatTeim, 2) = "PM" Then
-            Tp = True
-            If 0 < InStr(1, whatTeim, "-", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "-", CompareMethod.Text)
-            ElseIf 0 < InStr(1, whatTeim, "～", CompareMethod.Text) Then
-                InStr2 = InStr(1, whatTeim, "～", CompareMethod.Text)
+        ElseIf Left$(timeText, 2) = "PM" Then
+            isPM = True
+            If 0 < InStr(1, timeText, "-", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "-", CompareMethod.Text)
+            ElseIf 0 < InStr(1, timeText, "～", CompareMethod.Text) Then
+                separatorPos = InStr(1, timeText, "～", CompareMethod.Text)
             End If
-            If InStr2 <> 0 Then
-                Tt = ValI(Mid$(whatTeim, 3, InStr2 - 3))
-                If Mid$(whatTeim, InStr2 + 1, 2) = "PM" Then
-                    teim2 = ValI(Mid$(whatTeim, InStr2 + 3))
+            If separatorPos <> 0 Then
+                startHour = ValI(Mid$(timeText, 3, separatorPos - 3))
+                If Mid$(timeText, separatorPos + 1, 2) = "PM" Then
+                    endHour = ValI(Mid$(timeText, separatorPos + 3))
                 Else
-                    teim2 = ValI(Mid$(whatTeim, InStr2 + 1))
+                    endHour = ValI(Mid$(timeText, separatorPos + 1))
                 End If
             End If
         End If
         ' Both branches add 12 whenever a PM prefix was seen, even if no hour was read. So "PM"
-        ' alone gives Tt 12 and code "52", and "PM12-14" gives Tt 24 and falls to "00".
-        If Tt <> 0 And Tp Then
-            Tt += 12
-            teim2 += 12
-        ElseIf Tt = 0 And Tp Then
-            Tt += 12
-            teim2 += 12
+        ' alone gives startHour 12 and code "52", and "PM12-14" gives startHour 24 and falls to
+        ' "00".
+        If startHour <> 0 And isPM Then
+            startHour += 12
+            endHour += 12
+        ElseIf startHour = 0 And isPM Then
+            startHour += 12
+            endHour += 12
         End If
 
-        ' Only the start hour Tt picks the code; the end hour does not. The bands are 1–11 "51",
+        ' Only startHour picks the code; the end hour does not. The bands are 1–11 "51",
         ' 12–13 "52", 14–15 "53", 16–17 "54", 18–19 "55" and 20–21 "56". Zero and 22 or more give
         ' "00", so "14-16" gives "53".
-        Select Case Tt
+        Select Case startHour
             Case 0
                 Return "00"
             Case 1 To 11

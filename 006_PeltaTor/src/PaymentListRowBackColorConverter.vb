@@ -27,15 +27,15 @@ Class PaymentListRowBackColorConverter
 		' throws.
 		Dim oDetail As PaymentListDetail = CType(CType(value, DataGridRow).DataContext, PaymentListDetail)
 		If (Not String.IsNullOrEmpty(oDetail.SyuDate)) Then
-			Dim synukiDate As Date = Nothing
+			Dim shipDate As Date = Nothing
 			If Not oDetail.NyuDate.HasValue Then
-				If Date.TryParse(oDetail.SyuDate, synukiDate) Then
+				If Date.TryParse(oDetail.SyuDate, shipDate) Then
 					' Days counts whole elapsed days. For example, 13 days 23 hours gives 13, so
 					' the row is not yet yellow.
-					Dim date2 As TimeSpan = Date.Now.Subtract(synukiDate)
-					If (DAYS_RED <= date2.Days) Then
+					Dim elapsed As TimeSpan = Date.Now.Subtract(shipDate)
+					If (DAYS_RED <= elapsed.Days) Then
 						Return New SolidColorBrush(System.Windows.Media.Color.FromRgb(255, 200, 200))
-					ElseIf (DAYS_YELLOW <= date2.Days) Then
+					ElseIf (DAYS_YELLOW <= elapsed.Days) Then
 						Return Brushes.Yellow
 					End If
 				End If

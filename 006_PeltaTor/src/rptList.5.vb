@@ -110,8 +110,8 @@ Partial Public Class rptList
         totalShipping = 0D
         Dim totalTax As Decimal
         totalTax = 0D
-        Dim totalSyouhi As Decimal
-        totalSyouhi = 0D
+        Dim totalSeiGaku As Decimal
+        totalSeiGaku = 0D
         Dim total2Shipping As Decimal
         total2Shipping = 0D
         Dim totalHandlingCharge As Decimal
@@ -133,7 +133,7 @@ Partial Public Class rptList
                     old = StringLib.EmptyToZeroI(dr("ID").ToString)
                     totalShipping += StringLib.EmptyToZeroD(dr("SHIPPINGSUM").ToString)
                     totalTax += StringLib.EmptyToZeroD(dr("消費税").ToString)
-                    totalSyouhi += StringLib.EmptyToZeroD(dr("請求額").ToString)
+                    totalSeiGaku += StringLib.EmptyToZeroD(dr("請求額").ToString)
                     total2Shipping += StringLib.EmptyToZeroD(dr("送料").ToString)
                     totalHandlingCharge += StringLib.EmptyToZeroD(dr("決済手数料").ToString)
                     totalUsePoint += StringLib.EmptyToZeroD(dr("USEPOINT").ToString)
@@ -156,7 +156,7 @@ Partial Public Class rptList
 
         txtShippingTotal.Value = totalShipping
         txtTaxTotal.Value = totalTax
-        txtSeiGakuTotal.Value = totalSyouhi
+        txtSeiGakuTotal.Value = totalSeiGaku
         txtShipping2.Value = total2Shipping
         txtHandlingTotal.Value = totalHandlingCharge
         txtUsePointTotal.Value = totalUsePoint
