@@ -249,7 +249,7 @@ WHERE [CHUMON].[ID] = <%= StringLib.EmptyToZeroI(txtID.Text) %></SQL>.Value.Repl
             ' The window handle exists from SourceInitialized on, so the placement can be applied
             ' here before the window is shown. It runs after WindowScale, so the saved placement
             ' takes effect.
-            Dim wih As New WindowInteropHelper(CType(Me, Window))
+            Dim wih As New WindowInteropHelper(Me)
             Dim windowHandle As IntPtr = wih.Handle
 
             NativeMethods.SetWindowPlacement(windowHandle, Me.detailWindowPlacement)

@@ -294,9 +294,9 @@ Partial Public Class OrderDetail
         Dim kingakuRate1 As Decimal
         Dim kingakuRate2 As Decimal
         ' Per-rate total is tax-included + tax-excluded + added tax. It is the base for the split.
-        kingakuRate0 = CDec(komiKin(0) + nukiKin(0) + zei(0))
-        kingakuRate1 = CDec(komiKin(1) + nukiKin(1) + zei(1))
-        kingakuRate2 = CDec(komiKin(2) + nukiKin(2) + zei(2))
+        kingakuRate0 = komiKin(0) + nukiKin(0) + zei(0)
+        kingakuRate1 = komiKin(1) + nukiKin(1) + zei(1)
+        kingakuRate2 = komiKin(2) + nukiKin(2) + zei(2)
 
         '合計金額
         kingaku8 = 0
@@ -368,9 +368,9 @@ Partial Public Class OrderDetail
             zeirate(2) = _zeiInfo.OldNormalRate
         End If
 
-        kingakuRate0 = CDec(komiKin(0) + nukiKin(0) + zei(0))
-        kingakuRate1 = CDec(komiKin(1) + nukiKin(1) + zei(1))
-        kingakuRate2 = CDec(komiKin(2) + nukiKin(2) + zei(2))
+        kingakuRate0 = komiKin(0) + nukiKin(0) + zei(0)
+        kingakuRate1 = komiKin(1) + nukiKin(1) + zei(1)
+        kingakuRate2 = komiKin(2) + nukiKin(2) + zei(2)
 
         'クーポン利用分を差し引く
         kingaku8 = StringLib.EmptyToZeroD(txtUseCoupon.Text) * -1

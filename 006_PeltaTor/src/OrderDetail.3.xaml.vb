@@ -396,7 +396,7 @@ Partial Public Class OrderDetail
                         rowData("出荷日") = txtSyu_date.Text
                     End If
                 Next
-                DisplaySoufuDetail(CType(Me.tabSoufu.SelectedIndex, Integer))
+                DisplaySoufuDetail(Me.tabSoufu.SelectedIndex)
                 ' Setting the invoice date raises this handler again for that picker, which only
                 ' reaches the tax rate check.
                 txtSei_date.Text = txtSyu_date.Text
