@@ -576,7 +576,7 @@ Partial Public Class rptTELDARASeikyu
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + vbTab + "[CNT]" + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + "FROM [PRINTED]" + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + "WHERE [ID] = " + CStr(ID) + vbLf)
-        sqlWk.Add(vbTab + vbTab + vbTab + vbTab + " AND [REPORT_NO] = " + CStr(38))
+        sqlWk.Add(vbTab + vbTab + vbTab + vbTab + " AND [REPORT_NO] = " + CStr(Report.ReportNo.CNSSEIKYU_NO))
         'V3.3-465
 
         Dim sqlWks As String = sqlWk.Value.Trim.Replace(vbTab, " ")
