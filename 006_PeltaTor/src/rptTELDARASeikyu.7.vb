@@ -33,13 +33,13 @@ Partial Public Class rptTELDARASeikyu
         Dim chkID As Integer
         Dim ItemSuryouArray() As Decimal
         Dim ItemBikoArray() As String
-        Dim SH As String
-        Dim TE As String
+        Dim strSeikyuCompany As String
+        Dim strSeikyuDivision As String
         Dim InsertSQL1 As String
         Dim strIDList As String
         Dim ItemCodeArray() As String
         Dim ItemNameArray() As String
-        Dim SR As String
+        Dim strSeikyuJusyo As String
         Dim ItemNoshiArray() As String
         Dim strReply As String
         Dim strSeikyuDate As String
@@ -48,15 +48,15 @@ Partial Public Class rptTELDARASeikyu
         Dim strShopName As String
         Dim strShopTel As String
         Dim strShopPost As String
-        Dim BF As String
-        Dim fe As String
+        Dim strPayment As String
+        Dim strSeikyuSimei As String
         Dim InsertSQL2 As String
         Dim strShipping As String
         Dim StrSZEIRATE As String
-        Dim ro As String
+        Dim strSeikyuSearchTel As String
         Dim strSeikyuTel As String
         Dim strSoufTransfer As String
-        Dim FO As String
+        Dim strSeikyuYubin As String
         Dim MaxSyusinZeirate1 As Decimal
         Dim MaxSyusinZeirate1Kin As Integer
         Dim MaxSyusinZeirate1Zei As Integer
@@ -164,8 +164,8 @@ Partial Public Class rptTELDARASeikyu
         Array.Clear(ItemNoshiArray, 0, ItemNoshiArray.Length)
         Array.Clear(ReducedKbnArray, 0, ReducedKbnArray.Length)
 
-        ro = ""
-        fe = ""
+        strSeikyuSearchTel = ""
+        strSeikyuSimei = ""
         ' readRowCnt holds the ID of the group's first order, not a count, and -1 is replaced
         ' before any use.
         readRowCnt = -1
@@ -196,8 +196,8 @@ Partial Public Class rptTELDARASeikyu
 
         ' The first row's key seeds the group comparison, so that row does not cause an empty
         ' write-back. Rows(0) above requires the query to return at least one row.
-        ro = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())            '請求先 電話番号
-        fe = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
+        strSeikyuSearchTel = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())            '請求先 電話番号
+        strSeikyuSimei = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
 
         arrID = New List(Of Integer)
         wkMaxSyukaDate = String.Empty
@@ -221,7 +221,7 @@ Partial Public Class rptTELDARASeikyu
 
             ' A group is one billing customer, keyed by the search phone and billing name
             ' together. Two customers with the same phone and name fall into one group.
-            If ro <> StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString()) OrElse fe <> StringLib.NullToEmpty(RowChumon("請求先氏名").ToString()) Then
+            If strSeikyuSearchTel <> StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString()) OrElse strSeikyuSimei <> StringLib.NullToEmpty(RowChumon("請求先氏名").ToString()) Then
 
                 ' The group's totals are written onto every row of each order in the finished
                 ' group. This overwrites the rows' own ZEIRATE values, so write-back waits for the
@@ -274,8 +274,8 @@ Partial Public Class rptTELDARASeikyu
                 wkMaxSeikyuDate = String.Empty
                 ' The new key comes from the row that broke the group. The totalling below then
                 ' starts the new group with that same row, so the resets must come first.
-                ro = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())            '請求先 電話番号
-                fe = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
+                strSeikyuSearchTel = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())            '請求先 電話番号
+                strSeikyuSimei = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
 
             End If
 
@@ -386,13 +386,13 @@ Partial Public Class rptTELDARASeikyu
 
         readRowCnt = StringLib.EmptyToZeroI(RowChumon("ID").ToString())
 
-        ro = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())
-        SH = StringLib.NullToEmpty(RowChumon("請求先会社名").ToString())
-        TE = StringLib.NullToEmpty(RowChumon("請求先所属").ToString())
-        fe = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
-        FO = StringLib.NullToEmpty(RowChumon("請求先郵便番号").ToString())
-        SR = StringLib.NullToEmpty(RowChumon("請求先住所").ToString())
-        BF = StringLib.NullToEmpty(RowChumon("支払方法").ToString())
+        strSeikyuSearchTel = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())
+        strSeikyuCompany = StringLib.NullToEmpty(RowChumon("請求先会社名").ToString())
+        strSeikyuDivision = StringLib.NullToEmpty(RowChumon("請求先所属").ToString())
+        strSeikyuSimei = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
+        strSeikyuYubin = StringLib.NullToEmpty(RowChumon("請求先郵便番号").ToString())
+        strSeikyuJusyo = StringLib.NullToEmpty(RowChumon("請求先住所").ToString())
+        strPayment = StringLib.NullToEmpty(RowChumon("支払方法").ToString())
         strSoufTransfer = StringLib.NullToEmpty(RowChumon("SOUF_TRANSFER").ToString())               '宅配業者コード
 
         strReply = StringLib.NullToEmpty(RowChumon("返信(出荷)").ToString())
@@ -424,7 +424,7 @@ Partial Public Class rptTELDARASeikyu
         For Each RowChumon In WkChumon.Rows
 
 
-            If ro <> StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString()) OrElse fe <> StringLib.NullToEmpty(RowChumon("請求先氏名").ToString()) Then
+            If strSeikyuSearchTel <> StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString()) OrElse strSeikyuSimei <> StringLib.NullToEmpty(RowChumon("請求先氏名").ToString()) Then
                 FirstID = 0
 
                 ' Slot 0 is the marker that the page holds items. Array.Clear sets strings to
@@ -436,8 +436,8 @@ Partial Public Class rptTELDARASeikyu
                     ' The ID column gets the group's first order ID and ORD gets the page number
                     ' within the group. Totals, shop and payment fields are the group's, repeated
                     ' on every page. Unused item slots are written as empty text and 0.
-                    InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(FO) + "',"
-                    InsertSQL2 += "'" + _db.Escape(SR) + "','" + _db.Escape(SH) + "','" + _db.Escape(TE) + "','" + _db.Escape(fe) + "',"
+                    InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(strSeikyuYubin) + "',"
+                    InsertSQL2 += "'" + _db.Escape(strSeikyuJusyo) + "','" + _db.Escape(strSeikyuCompany) + "','" + _db.Escape(strSeikyuDivision) + "','" + _db.Escape(strSeikyuSimei) + "',"
                     InsertSQL2 += "'" + _db.Escape(ItemCodeArray(0)) + "','" + _db.Escape(ItemNameArray(0)) + "'," + Format(ItemSuryouArray(0), "") + "," + Format(ItemTankaArray(0), "") + ",'" + _db.Escape(ItemBikoArray(0)) + "','" + _db.Escape(ItemNoshiArray(0)) + "',"
                     InsertSQL2 += "'" + _db.Escape(ItemCodeArray(1)) + "','" + _db.Escape(ItemNameArray(1)) + "'," + Format(ItemSuryouArray(1), "") + "," + Format(ItemTankaArray(1), "") + ",'" + _db.Escape(ItemBikoArray(1)) + "','" + _db.Escape(ItemNoshiArray(1)) + "',"
                     InsertSQL2 += "'" + _db.Escape(ItemCodeArray(2)) + "','" + _db.Escape(ItemNameArray(2)) + "'," + Format(ItemSuryouArray(2), "") + "," + Format(ItemTankaArray(2), "") + ",'" + _db.Escape(ItemBikoArray(2)) + "','" + _db.Escape(ItemNoshiArray(2)) + "',"
@@ -449,7 +449,7 @@ Partial Public Class rptTELDARASeikyu
                     InsertSQL2 += "'" + _db.Escape(ItemCodeArray(8)) + "','" + _db.Escape(ItemNameArray(8)) + "'," + Format(ItemSuryouArray(8), "") + "," + Format(ItemTankaArray(8), "") + ",'" + _db.Escape(ItemBikoArray(8)) + "','" + _db.Escape(ItemNoshiArray(8)) + "',"
                     InsertSQL2 += "'" + _db.Escape(ItemCodeArray(9)) + "','" + _db.Escape(ItemNameArray(9)) + "'," + Format(ItemSuryouArray(9), "") + "," + Format(ItemTankaArray(9), "") + ",'" + _db.Escape(ItemBikoArray(9)) + "','" + _db.Escape(ItemNoshiArray(9)) + "',"
                     InsertSQL2 += Format(DaikinTotal, "") + "," + Format(DaikinTotalTax, "") + "," + Format(SoryoTotalTax, "") + "," + Format(TesuryoTotalTax, "") + "," + Format(SeikyuTotalTax, "") + ","
-                    InsertSQL2 += "'" + _db.Escape(BF) + "','" + _db.Escape(strReply) + "',"
+                    InsertSQL2 += "'" + _db.Escape(strPayment) + "','" + _db.Escape(strReply) + "',"
                     InsertSQL2 += "'" + _db.Escape(strShopPost) + "','" + _db.Escape(strShopAdress) + "','" + _db.Escape(strShopName) + "','" + _db.Escape(strShopTel) + "',"
                     ' strIDList grows as rows are read and is reset only at a group break. Each
                     ' page therefore lists the order IDs seen so far, and only the group's last
@@ -507,13 +507,13 @@ Partial Public Class rptTELDARASeikyu
                 ' These loads must follow the insert above, which still needs the previous group's
                 ' values.
                 readRowCnt = StringLib.EmptyToZeroI(RowChumon("ID").ToString())
-                ro = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())
-                SH = StringLib.NullToEmpty(RowChumon("請求先会社名").ToString())
-                TE = StringLib.NullToEmpty(RowChumon("請求先所属").ToString())
-                fe = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
-                FO = StringLib.NullToEmpty(RowChumon("請求先郵便番号").ToString())
-                SR = StringLib.NullToEmpty(RowChumon("請求先住所").ToString())
-                BF = StringLib.NullToEmpty(RowChumon("支払方法").ToString())
+                strSeikyuSearchTel = StringLib.NullToEmpty(RowChumon("請求先検索用電話番号").ToString())
+                strSeikyuCompany = StringLib.NullToEmpty(RowChumon("請求先会社名").ToString())
+                strSeikyuDivision = StringLib.NullToEmpty(RowChumon("請求先所属").ToString())
+                strSeikyuSimei = StringLib.NullToEmpty(RowChumon("請求先氏名").ToString())
+                strSeikyuYubin = StringLib.NullToEmpty(RowChumon("請求先郵便番号").ToString())
+                strSeikyuJusyo = StringLib.NullToEmpty(RowChumon("請求先住所").ToString())
+                strPayment = StringLib.NullToEmpty(RowChumon("支払方法").ToString())
                 strSoufTransfer = StringLib.NullToEmpty(RowChumon("SOUF_TRANSFER").ToString())               '宅配業者コード
 
                 strReply = StringLib.NullToEmpty(RowChumon("返信(出荷)").ToString())
@@ -647,8 +647,8 @@ Partial Public Class rptTELDARASeikyu
             ' group.
             If ItemCnt + 1 = 10 Then
 
-                InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(FO) + "',"
-                InsertSQL2 += "'" + _db.Escape(SR) + "','" + _db.Escape(SH) + "','" + _db.Escape(TE) + "','" + _db.Escape(fe) + "',"
+                InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(strSeikyuYubin) + "',"
+                InsertSQL2 += "'" + _db.Escape(strSeikyuJusyo) + "','" + _db.Escape(strSeikyuCompany) + "','" + _db.Escape(strSeikyuDivision) + "','" + _db.Escape(strSeikyuSimei) + "',"
                 InsertSQL2 += "'" + _db.Escape(ItemCodeArray(0)) + "','" + _db.Escape(ItemNameArray(0)) + "'," + Format(ItemSuryouArray(0), "") + "," + Format(ItemTankaArray(0), "") + ",'" + _db.Escape(ItemBikoArray(0)) + "','" + _db.Escape(ItemNoshiArray(0)) + "',"
                 InsertSQL2 += "'" + _db.Escape(ItemCodeArray(1)) + "','" + _db.Escape(ItemNameArray(1)) + "'," + Format(ItemSuryouArray(1), "") + "," + Format(ItemTankaArray(1), "") + ",'" + _db.Escape(ItemBikoArray(1)) + "','" + _db.Escape(ItemNoshiArray(1)) + "',"
                 InsertSQL2 += "'" + _db.Escape(ItemCodeArray(2)) + "','" + _db.Escape(ItemNameArray(2)) + "'," + Format(ItemSuryouArray(2), "") + "," + Format(ItemTankaArray(2), "") + ",'" + _db.Escape(ItemBikoArray(2)) + "','" + _db.Escape(ItemNoshiArray(2)) + "',"
@@ -661,7 +661,7 @@ Partial Public Class rptTELDARASeikyu
                 InsertSQL2 += "'" + _db.Escape(ItemCodeArray(9)) + "','" + _db.Escape(ItemNameArray(9)) + "'," + Format(ItemSuryouArray(9), "") + "," + Format(ItemTankaArray(9), "") + ",'" + _db.Escape(ItemBikoArray(9)) + "','" + _db.Escape(ItemNoshiArray(9)) + "',"
                 InsertSQL2 += Format(DaikinTotal, "") + "," + Format(DaikinTotalTax, "") + "," + Format(SoryoTotalTax, "") + "," + Format(TesuryoTotalTax, "") + "," + Format(SeikyuTotalTax, "") + ","
 
-                InsertSQL2 += "'" + _db.Escape(BF) + "','" + _db.Escape(strReply) + "',"
+                InsertSQL2 += "'" + _db.Escape(strPayment) + "','" + _db.Escape(strReply) + "',"
                 InsertSQL2 += "'" + _db.Escape(strShopPost) + "','" + _db.Escape(strShopAdress) + "','" + _db.Escape(strShopName) + "','" + _db.Escape(strShopTel) + "',"
                 InsertSQL2 += "'" + _db.Escape(strShipping) + "','" + Mid(strIDList, 2) + "','" + _db.Escape(strSeikyuTel) + "'," + Format(SeikyuCount, "") + ","
                 InsertSQL2 += "'" + _db.Escape(shopid) + "'," + Format(PointUseTotalTax, "") + ",'" + _db.Escape(strSoufTransfer) + "','" + StrSZEIRATE + "'"
@@ -732,8 +732,8 @@ Partial Public Class rptTELDARASeikyu
         If ItemCodeArray(0) <> "" Then
             ' The last group, or its last partial page, is still pending after the loop. It uses
             ' the same slot-0 test as at the group break.
-            InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(FO) + "',"
-            InsertSQL2 += "'" + _db.Escape(SR) + "','" + _db.Escape(SH) + "','" + _db.Escape(TE) + "','" + _db.Escape(fe) + "',"
+            InsertSQL2 = Format(readRowCnt, "") + "," + Format(RowCnt, "") + ",'" + _db.Escape(strSeikyuYubin) + "',"
+            InsertSQL2 += "'" + _db.Escape(strSeikyuJusyo) + "','" + _db.Escape(strSeikyuCompany) + "','" + _db.Escape(strSeikyuDivision) + "','" + _db.Escape(strSeikyuSimei) + "',"
             InsertSQL2 += "'" + _db.Escape(ItemCodeArray(0)) + "','" + _db.Escape(ItemNameArray(0)) + "'," + Format(ItemSuryouArray(0), "") + "," + Format(ItemTankaArray(0), "") + ",'" + _db.Escape(ItemBikoArray(0)) + "','" + _db.Escape(ItemNoshiArray(0)) + "',"
             InsertSQL2 += "'" + _db.Escape(ItemCodeArray(1)) + "','" + _db.Escape(ItemNameArray(1)) + "'," + Format(ItemSuryouArray(1), "") + "," + Format(ItemTankaArray(1), "") + ",'" + _db.Escape(ItemBikoArray(1)) + "','" + _db.Escape(ItemNoshiArray(1)) + "',"
             InsertSQL2 += "'" + _db.Escape(ItemCodeArray(2)) + "','" + _db.Escape(ItemNameArray(2)) + "'," + Format(ItemSuryouArray(2), "") + "," + Format(ItemTankaArray(2), "") + ",'" + _db.Escape(ItemBikoArray(2)) + "','" + _db.Escape(ItemNoshiArray(2)) + "',"
@@ -747,7 +747,7 @@ Partial Public Class rptTELDARASeikyu
 
             InsertSQL2 += Format(DaikinTotal, "") + "," + Format(DaikinTotalTax, "") + "," + Format(SoryoTotalTax, "") + "," + Format(TesuryoTotalTax, "") + "," + Format(SeikyuTotalTax, "") + ","
 
-            InsertSQL2 += "'" + _db.Escape(BF) + "','" + _db.Escape(strReply) + "',"
+            InsertSQL2 += "'" + _db.Escape(strPayment) + "','" + _db.Escape(strReply) + "',"
             InsertSQL2 += "'" + _db.Escape(strShopPost) + "','" + _db.Escape(strShopAdress) + "','" + _db.Escape(strShopName) + "','" + _db.Escape(strShopTel) + "',"
             InsertSQL2 += "'" + _db.Escape(strShipping) + "','" + Mid(strIDList, 2) + "','" + _db.Escape(strSeikyuTel) + "'," + Format(SeikyuCount, "") + ","
             InsertSQL2 += "'" + _db.Escape(shopid) + "'," + Format(PointUseTotalTax, "") + ",'" + _db.Escape(strSoufTransfer) + "','" + StrSZEIRATE + "'"
