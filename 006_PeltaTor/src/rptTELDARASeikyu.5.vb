@@ -96,23 +96,23 @@ Partial Public Class rptTELDARASeikyu
 
     Me.lblADDRESS1.Text = Trim(FieldValueString(Fields("住所").Value))
 
-    Dim x As String = FieldValueString(Fields("会社名").Value)
-    Dim s As String = FieldValueString(Fields("所属").Value)
+    Dim strCompany As String = FieldValueString(Fields("会社名").Value)
+    Dim strDivision As String = FieldValueString(Fields("所属").Value)
 
     Dim intState As Byte
 
     ' The address box shrinks as company and department lines are added: maximum height with
     ' neither, medium with one, minimum with both.
-    If Len(x) = 0 And Len(s) = 0 Then
+    If Len(strCompany) = 0 And Len(strDivision) = 0 Then
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MAX
       Me.lblCompany.Visible = False
       Me.lblCompany2.Visible = False
 
-    ElseIf Len(x) > 0 And Len(s) = 0 Then
+    ElseIf Len(strCompany) > 0 And Len(strDivision) = 0 Then
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MED
       ' A nonzero intState after this call selects the 10-point font. Otherwise both company
       ' labels use 11 points.
-      CommonClass.Edit_CompanyDivision(x, s, 28, intState)
+      CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, intState)
 
       ' 文字数が33又は34なら
       If intState <> 0 Then
@@ -120,67 +120,67 @@ Partial Public Class rptTELDARASeikyu
 
         Me.lblCompany.Visible = False
         Me.lblCompany2.Visible = True
-        Me.lblCompany2.Text = x
+        Me.lblCompany2.Text = strCompany
       Else
         lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
         lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
 
-        If Len(s) = 0 Then
+        If Len(strDivision) = 0 Then
           Me.lblCompany.Visible = False
           Me.lblCompany2.Visible = True
-          Me.lblCompany2.Text = x
+          Me.lblCompany2.Text = strCompany
 
         Else
           Me.lblCompany.Visible = True
           Me.lblCompany2.Visible = True
-          Me.lblCompany.Text = x
-          Me.lblCompany2.Text = s
+          Me.lblCompany.Text = strCompany
+          Me.lblCompany2.Text = strDivision
         End If
       End If
 
-    ElseIf Len(x) = 0 And Len(s) > 0 Then
+    ElseIf Len(strCompany) = 0 And Len(strDivision) > 0 Then
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MED
-      CommonClass.Edit_CompanyDivision(x, s, 28, intState)
+      CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, intState)
       If intState <> 0 Then
         lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
 
         Me.lblCompany.Visible = False
         Me.lblCompany2.Visible = True
-        Me.lblCompany2.Text = s
+        Me.lblCompany2.Text = strDivision
       Else
         lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
         lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
 
-        If Len(x) <> 0 Then
+        If Len(strCompany) <> 0 Then
           Me.lblCompany.Visible = False
           Me.lblCompany2.Visible = True
-          Me.lblCompany2.Text = s
+          Me.lblCompany2.Text = strDivision
 
         Else
           Me.lblCompany.Visible = True
           Me.lblCompany2.Visible = True
-          Me.lblCompany.Text = x
-          Me.lblCompany2.Text = s
+          Me.lblCompany.Text = strCompany
+          Me.lblCompany2.Text = strDivision
         End If
       End If
     Else
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MIN
-      CommonClass.Edit_CompanyDivision(x, s, 28, intState)
+      CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, intState)
       If intState <> 0 Then
         lblCompany.Font = New Font(lblCompany.Font.FontFamily, 10)
         lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
 
         Me.lblCompany.Visible = True
         Me.lblCompany2.Visible = True
-        Me.lblCompany.Text = x
-        Me.lblCompany2.Text = s
+        Me.lblCompany.Text = strCompany
+        Me.lblCompany2.Text = strDivision
       Else
         lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
         lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
         Me.lblCompany.Visible = True
         Me.lblCompany2.Visible = True
-        Me.lblCompany.Text = x
-        Me.lblCompany2.Text = s
+        Me.lblCompany.Text = strCompany
+        Me.lblCompany2.Text = strDivision
       End If
     End If
 
@@ -209,7 +209,7 @@ Partial Public Class rptTELDARASeikyu
     ' The second and third name labels show company plus department when either one exists,
     ' otherwise the customer's name. When mbytFormConfigExist is nonzero, the text prints
     ' unwrapped and without the honorific.
-    If (Len(x) + Len(s)) = 0 Then
+    If (Len(strCompany) + Len(strDivision)) = 0 Then
 
       If mbytFormConfigExist = 0 Then
         insCrLf.LineLength = 38 '２行の場合限定

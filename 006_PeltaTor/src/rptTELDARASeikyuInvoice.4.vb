@@ -109,21 +109,21 @@ Partial Public Class rptTELDARASeikyuInvoice
         lblADDRESS1.Text = Trim(FieldValueString(Fields("住所").Value))
 
         '--- 会社名＋所属の編集 --------------------------------------
-        Dim strCompany, strToday As String
+        Dim strCompany, strDivision As String
         ' These two strings decide the address height, the company labels and which text the name
         ' labels use.
         strCompany = FieldValueString(Fields("会社名").Value)
-        strToday = FieldValueString(Fields("所属").Value)
+        strDivision = FieldValueString(Fields("所属").Value)
 
         ' There are four cases for company and department. Neither present gives the address the
         ' most height, exactly one gives medium height, and both give the least height.
-        If Len(strCompany) = 0 And Len(strToday) = 0 Then
+        If Len(strCompany) = 0 And Len(strDivision) = 0 Then
             lblADDRESS1.Height = ADDRESS_HEIGHT_MAX
             lblCompany.Visible = False
             lblCompany2.Visible = False
-        ElseIf Len(strCompany) <> 0 And Len(strToday) = 0 Then
+        ElseIf Len(strCompany) <> 0 And Len(strDivision) = 0 Then
             lblADDRESS1.Height = ADDRESS_HEIGHT_MED
-            Call CommonClass.Edit_CompanyDivision(strCompany, strToday, 28, bytLineCount)
+            Call CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, bytLineCount)
             ' A nonzero line count from Edit_CompanyDivision (width 28) switches to 10-point text.
             ' Otherwise 11 points is used.
             If bytLineCount Then
@@ -134,7 +134,7 @@ Partial Public Class rptTELDARASeikyuInvoice
             Else
                 lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
                 lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
-                If Len(strToday) = 0 Then
+                If Len(strDivision) = 0 Then
                     lblCompany.Visible = False
                     lblCompany2.Visible = True
                     lblCompany2.Text = strCompany
@@ -142,34 +142,34 @@ Partial Public Class rptTELDARASeikyuInvoice
                     lblCompany.Visible = True
                     lblCompany2.Visible = True
                     lblCompany.Text = strCompany
-                    lblCompany2.Text = strToday
+                    lblCompany2.Text = strDivision
                 End If
             End If
-        ElseIf Len(strCompany) = 0 And Len(strToday) <> 0 Then
+        ElseIf Len(strCompany) = 0 And Len(strDivision) <> 0 Then
             lblADDRESS1.Height = ADDRESS_HEIGHT_MED
-            Call CommonClass.Edit_CompanyDivision(strCompany, strToday, 28, bytLineCount)
+            Call CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, bytLineCount)
             If bytLineCount Then
                 lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
                 lblCompany.Visible = False
                 lblCompany2.Visible = True
-                lblCompany2.Text = strToday
+                lblCompany2.Text = strDivision
             Else
                 lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
                 lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
                 If Len(strCompany) Then
                     lblCompany.Visible = False
                     lblCompany2.Visible = True
-                    lblCompany2.Text = strToday
+                    lblCompany2.Text = strDivision
                 Else
                     lblCompany.Visible = True
                     lblCompany2.Visible = True
                     lblCompany.Text = strCompany
-                    lblCompany2.Text = strToday
+                    lblCompany2.Text = strDivision
                 End If
             End If
         Else
             lblADDRESS1.Height = ADDRESS_HEIGHT_MIN
-            Call CommonClass.Edit_CompanyDivision(strCompany, strToday, 28, bytLineCount)
+            Call CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, bytLineCount)
             ' With both company and department present, the two labels always stay visible. Only
             ' the font size depends on the line count.
             If bytLineCount Then
@@ -178,14 +178,14 @@ Partial Public Class rptTELDARASeikyuInvoice
                 lblCompany.Visible = True
                 lblCompany2.Visible = True
                 lblCompany.Text = strCompany
-                lblCompany2.Text = strToday
+                lblCompany2.Text = strDivision
             Else
                 lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
                 lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
                 lblCompany.Visible = True
                 lblCompany2.Visible = True
                 lblCompany.Text = strCompany
-                lblCompany2.Text = strToday
+                lblCompany2.Text = strDivision
             End If
         End If
         '--------------------------------------------------------------------
@@ -214,7 +214,7 @@ Partial Public Class rptTELDARASeikyuInvoice
         sName = Nothing
 
         '※　会社、所属がブランクの時、氏名を複数行にわたらせる処理
-        If Len(strCompany) + Len(strToday) = 0 Then
+        If Len(strCompany) + Len(strDivision) = 0 Then
             If mbytFormConfigExist = 0 Then
                 insCrLf.LineLength = 38
                 lblName2.Text = insCrLf.EditName(FieldValueString(Fields("氏名").Value)) & "　様"
