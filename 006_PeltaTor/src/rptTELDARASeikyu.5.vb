@@ -116,14 +116,14 @@ Partial Public Class rptTELDARASeikyu
 
       ' 文字数が33又は34なら
       If intState <> 0 Then
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
 
         Me.lblCompany.Visible = False
         Me.lblCompany2.Visible = True
         Me.lblCompany2.Text = strCompany
       Else
-        lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+        lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
 
         If Len(strDivision) = 0 Then
           Me.lblCompany.Visible = False
@@ -142,14 +142,14 @@ Partial Public Class rptTELDARASeikyu
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MED
       CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, intState)
       If intState <> 0 Then
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
 
         Me.lblCompany.Visible = False
         Me.lblCompany2.Visible = True
         Me.lblCompany2.Text = strDivision
       Else
-        lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+        lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
 
         If Len(strCompany) <> 0 Then
           Me.lblCompany.Visible = False
@@ -167,16 +167,16 @@ Partial Public Class rptTELDARASeikyu
       Me.lblADDRESS1.Height = ADDRESS_HEIGHT_MIN
       CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, intState)
       If intState <> 0 Then
-        lblCompany.Font = New Font(lblCompany.Font.FontFamily, 10)
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+        lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_SMALL_FONT)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
 
         Me.lblCompany.Visible = True
         Me.lblCompany2.Visible = True
         Me.lblCompany.Text = strCompany
         Me.lblCompany2.Text = strDivision
       Else
-        lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+        lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+        lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
         Me.lblCompany.Visible = True
         Me.lblCompany2.Visible = True
         Me.lblCompany.Text = strCompany

@@ -127,13 +127,13 @@ Partial Public Class rptTELDARASeikyuInvoice
             ' A nonzero line count from Edit_CompanyDivision (width 28) switches to 10-point text.
             ' Otherwise 11 points is used.
             If bytLineCount Then
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
                 lblCompany.Visible = False
                 lblCompany2.Visible = True
                 lblCompany2.Text = strCompany
             Else
-                lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+                lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
                 If Len(strDivision) = 0 Then
                     lblCompany.Visible = False
                     lblCompany2.Visible = True
@@ -149,13 +149,13 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblADDRESS1.Height = ADDRESS_HEIGHT_MED
             Call CommonClass.Edit_CompanyDivision(strCompany, strDivision, 28, bytLineCount)
             If bytLineCount Then
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
                 lblCompany.Visible = False
                 lblCompany2.Visible = True
                 lblCompany2.Text = strDivision
             Else
-                lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+                lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
                 If Len(strCompany) Then
                     lblCompany.Visible = False
                     lblCompany2.Visible = True
@@ -173,15 +173,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             ' With both company and department present, the two labels always stay visible. Only
             ' the font size depends on the line count.
             If bytLineCount Then
-                lblCompany.Font = New Font(lblCompany.Font.FontFamily, 10)
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 10)
+                lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_SMALL_FONT)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_SMALL_FONT)
                 lblCompany.Visible = True
                 lblCompany2.Visible = True
                 lblCompany.Text = strCompany
                 lblCompany2.Text = strDivision
             Else
-                lblCompany.Font = New Font(lblCompany.Font.FontFamily, 11)
-                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, 11)
+                lblCompany.Font = New Font(lblCompany.Font.FontFamily, COMPANY_NORMAL_FONT)
+                lblCompany2.Font = New Font(lblCompany2.Font.FontFamily, COMPANY_NORMAL_FONT)
                 lblCompany.Visible = True
                 lblCompany2.Visible = True
                 lblCompany.Text = strCompany
