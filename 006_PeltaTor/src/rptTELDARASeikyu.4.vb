@@ -291,19 +291,19 @@ Partial Public Class rptTELDARASeikyu
         BarCode5.Height = CmToInch(1.1F)
 
         'V7.0.2-755
-        Dim y2 As Integer
+        Dim intBarCode5Dpi As Integer
         ' The barcode settings follow the printer's horizontal resolution: 1200 dpi and up uses
         ' module 8, 600 uses 4, 400 uses 3, and anything lower uses 2. For example, 8/1200, 4/600
         ' and 2/300 all give a module of 1/150 inch, while 3/400 gives 3/400 inch.
-        y2 = Document.Printer.DefaultPageSettings.PrinterResolution.X
+        intBarCode5Dpi = Document.Printer.DefaultPageSettings.PrinterResolution.X
 
-        If y2 >= 1200 Then
+        If intBarCode5Dpi >= 1200 Then
             BarCode5.Code128.Dpi = 1200
             BarCode5.Code128.ModuleSize = 8
-        ElseIf y2 >= 600 Then
+        ElseIf intBarCode5Dpi >= 600 Then
             BarCode5.Code128.Dpi = 600
             BarCode5.Code128.ModuleSize = 4
-        ElseIf y2 >= 400 Then
+        ElseIf intBarCode5Dpi >= 400 Then
             BarCode5.Code128.Dpi = 400
             BarCode5.Code128.ModuleSize = 3
         Else
@@ -386,7 +386,7 @@ Partial Public Class rptTELDARASeikyu
         Dim arrData() As String
         Dim sLine As String
         Dim typeControl As Type
-        Dim fontSize As System.Drawing.Font
+        Dim oldFont As System.Drawing.Font
         fontTmp = Nothing
 
         fi = New FileInfo(String.Concat(Tortevex.Tsuhan.Common.Common.GetStartupPath(), "\seikyu_form.txt"))
@@ -407,7 +407,7 @@ Partial Public Class rptTELDARASeikyu
         ' Under Resume Next, a short line, a bad number or a missing control skips only the
         ' failing statement, and the loop continues.
         typeControl = Nothing
-        fontSize = Nothing
+        oldFont = Nothing
         Using sr As New StreamReader(String.Concat(Tortevex.Tsuhan.Common.Common.GetStartupPath(), "\seikyu_form.txt"), sjisEnc)
             Do Until sr.EndOfStream
 
@@ -432,8 +432,8 @@ Partial Public Class rptTELDARASeikyu
                     If StringLib.EmptyToZeroI(arrData.ElementAt(1)) > 0 Then
                         ' The current font is read so its family is kept and only the size
                         ' changes.
-                        fontSize = typeControl.InvokeMember("Font", System.Reflection.BindingFlags.GetProperty, Nothing, Me.Detail.Controls(FormName), Nothing)
-                        typeControl.InvokeMember("Font", System.Reflection.BindingFlags.SetProperty, Nothing, Me.Detail.Controls(FormName), New Object() {New System.Drawing.Font(fontSize.FontFamily, Single.Parse(arrData.ElementAt(1)))})
+                        oldFont = typeControl.InvokeMember("Font", System.Reflection.BindingFlags.GetProperty, Nothing, Me.Detail.Controls(FormName), Nothing)
+                        typeControl.InvokeMember("Font", System.Reflection.BindingFlags.SetProperty, Nothing, Me.Detail.Controls(FormName), New Object() {New System.Drawing.Font(oldFont.FontFamily, Single.Parse(arrData.ElementAt(1)))})
                     End If
                 End If
 

@@ -28,8 +28,8 @@ Partial Public Class rptTELDARASeikyu
     Private Sub SetBarCode(strLimitYmd As String)
 
         Dim allCode As StringBuilder
-        Dim nicode, nocode As Integer
-        Dim nisum, nosum, allsum As Integer
+        Dim digitPos, checkDigit As Integer
+        Dim oddSum, evenSum, allsum As Integer
         Dim janDigitStr As String
 
         janDigitStr = "91"
@@ -56,30 +56,30 @@ Partial Public Class rptTELDARASeikyu
 
 
         '奇数桁の数字の集計
-        nisum = 0
-        For nicode = Len(janDigitStr) To 1 Step -1
-            If (nicode Mod 2) <> 0 Then
-                nisum = nisum + EmptyToZeroI(Mid(janDigitStr, nicode, 1))
+        oddSum = 0
+        For digitPos = Len(janDigitStr) To 1 Step -1
+            If (digitPos Mod 2) <> 0 Then
+                oddSum = oddSum + EmptyToZeroI(Mid(janDigitStr, digitPos, 1))
             End If
         Next
-        nisum = nisum * 3
+        oddSum = oddSum * 3
         '偶数桁の数字の集計
-        nosum = 0
-        For nicode = Len(janDigitStr) To 1 Step -1
-            If (nicode Mod 2) = 0 Then
-                nosum = nosum + EmptyToZeroI(Mid(janDigitStr, nicode, 1))
+        evenSum = 0
+        For digitPos = Len(janDigitStr) To 1 Step -1
+            If (digitPos Mod 2) = 0 Then
+                evenSum = evenSum + EmptyToZeroI(Mid(janDigitStr, digitPos, 1))
             End If
         Next
         '偶数桁の数字の集計と奇数桁の集計の*3計
-        allsum = nisum + nosum
+        allsum = oddSum + evenSum
         '下１桁が0なら、0 でなければ１０－下１ケタが検査デジット
         If Val(Right(Format(allsum, ""), 1)) = 0 Then
-            nocode = 0
+            checkDigit = 0
         Else
-            nocode = 10 - EmptyToZeroI(Right(Format(allsum, ""), 1))
+            checkDigit = 10 - EmptyToZeroI(Right(Format(allsum, ""), 1))
         End If
         '検査デジット計算終わり
-        janDigitStr = janDigitStr & Format(nocode, "")
+        janDigitStr = janDigitStr & Format(checkDigit, "")
         ' The check digit weights odd positions, counted from the left, by 3. For example, a sum
         ' of 87 gives 10 - 7 = 3, and a sum of 90 gives 0.
         BarCode5.Text = janDigitStr
