@@ -291,24 +291,24 @@ Public Class PaymentList
         setAll.Owner = Me
         setAll.ShowDialog()
         If setAll.IsCancel Then Return
-        Dim s As String = setAll.SetShiharai
-        Dim d As Date? = setAll.NyuYmd
-        Dim b As Boolean = setAll.IsMailSet
+        Dim shiharai As String = setAll.SetShiharai
+        Dim nyuYmd As Date? = setAll.NyuYmd
+        Dim isMailSet As Boolean = setAll.IsMailSet
         ' 一括入金設定を行う
         For Each c As PaymentListDetail In data.Details
             If c.IsChecked Then
                 ' An empty method from the dialog applies the deposit to every checked row.
                 ' Otherwise only checked rows whose method matches are changed.
-                If String.IsNullOrEmpty(s) OrElse StringLib.CompareText(c.Payment, s) = 0 Then
+                If String.IsNullOrEmpty(shiharai) OrElse StringLib.CompareText(c.Payment, shiharai) = 0 Then
 
                     ' The deposit is set to the full billed amount, so once saved the row no
                     ' longer matches the display query.
                     c.NyuGaku = c.SeiGaku
-                    c.NyuDate = d
-                    c.IsMailSet = b
+                    c.NyuDate = nyuYmd
+                    c.IsMailSet = isMailSet
                     ' Only rows whose method matches the chosen one are unchecked. Rows changed
                     ' with no method chosen are not unchecked by this comparison.
-                    If StringLib.CompareText(c.Payment, s) = 0 Then
+                    If StringLib.CompareText(c.Payment, shiharai) = 0 Then
                         c.IsChecked = False
                     End If
                 End If
@@ -380,11 +380,11 @@ Public Class PaymentList
         End Try
 
         '入金処理が発生した場合、開いている受注詳細画面を更新する
-        Dim v As OrderDetail = CommonClass.GetOrderDetailWindow
-        If v IsNot Nothing Then
-            v.UpdateMailStatus()
-            v.UpdateNyuYmd()
-            v = Nothing
+        Dim detailWindow As OrderDetail = CommonClass.GetOrderDetailWindow
+        If detailWindow IsNot Nothing Then
+            detailWindow.UpdateMailStatus()
+            detailWindow.UpdateNyuYmd()
+            detailWindow = Nothing
         End If
     End Sub
 
@@ -396,8 +396,8 @@ Public Class PaymentList
         filter.Owner = Me
         filter.ShowDialog()
         If filter.IsCancel Then Return
-        Dim s As String = filter.SetShiharai
-        If String.IsNullOrEmpty(s) Then
+        Dim shiharai As String = filter.SetShiharai
+        If String.IsNullOrEmpty(shiharai) Then
             ' フィルタ解除
             Call ReleaseFilter()
         Else
@@ -405,7 +405,7 @@ Public Class PaymentList
             For Each d In data.Details
                 ' Filtering only collapses rows. Hidden rows stay in Details, so select-all, bulk
                 ' deposit and save still reach them.
-                If StringLib.CompareText(d.Payment, s) = 0 Then
+                If StringLib.CompareText(d.Payment, shiharai) = 0 Then
                     d.Visibility = Windows.Visibility.Visible
                 Else
                     d.Visibility = Windows.Visibility.Collapsed

@@ -367,17 +367,17 @@ AND [WK_PRINT].[CLIENT_NAME] = '")
             End If
         End If
 
-        Dim i As New InsertCrLf
+        Dim insCrLf As New InsertCrLf
 
         ' 住所をラベル1行に合わせて改行する
-        i.LineLength = i.GetMaxByteInCtrl(
+        insCrLf.LineLength = insCrLf.GetMaxByteInCtrl(
                                     Me.CurrentPage,
                                     Me.lblAddress,
                                     NullToEmpty(Fields("住所").Value))
 
         ' EditAddress breaks the address at the length GetMaxByteInCtrl found to fit one line
         ' of lblAddress on this page.
-        Me.lblAddress.Text = i.EditAddress(NullToEmpty(Fields("住所").Value))
+        Me.lblAddress.Text = insCrLf.EditAddress(NullToEmpty(Fields("住所").Value))
 
 
         'COMPANY,所属は同じセクションに出なければならないため、
@@ -505,10 +505,10 @@ AND [WK_PRINT].[CLIENT_NAME] = '")
         ' 引数   ( I/ -) ctrl     出力先ラベル
         ' =====================================================================
 
-        Dim i As New InsertCrLf
+        Dim insCrLf As New InsertCrLf
         ' The line length is measured on the label passed in, using company and division
         ' joined.
-        Dim lineLength As Integer = i.GetMaxByteInCtrl(Me.CurrentPage, ctrl, company & division)
+        Dim lineLength As Integer = insCrLf.GetMaxByteInCtrl(Me.CurrentPage, ctrl, company & division)
         Dim smallFont As Byte = 0
 
         Edit_CompanyDivision(company, division, lineLength, smallFont)
