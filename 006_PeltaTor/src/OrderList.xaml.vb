@@ -2210,10 +2210,9 @@ Retry:
     End Sub
 
     Private Sub OrderList_SourceInitialized(sender As Object, e As EventArgs) Handles Me.SourceInitialized
-        Dim wnd As Window = Me
         ' Scaling runs before the placement is restored. SourceInitialized gives a handle before
         ' the window is first shown.
-        CommonClass.WindowScale(wnd)
+        CommonClass.WindowScale(Me)
         RestoreWindowPlacement()
     End Sub
 End Class

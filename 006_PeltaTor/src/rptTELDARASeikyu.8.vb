@@ -150,10 +150,9 @@ ORDER BY
         ' and does not raise an error.
         Using tbl As DataTable = _db.Read(tmpsql)
             If 0 < tbl.Rows.Count Then
-                Dim tmp As Decimal = StringLib.EmptyToZeroD(tbl.Rows(0).Item("RATE").ToString)
                 ' RATE is stored in percent and returned as a fraction, for example 10 becomes
                 ' 0.10.
-                taxRate = tmp / 100
+                taxRate = StringLib.EmptyToZeroD(tbl.Rows(0).Item("RATE").ToString) / 100
             End If
         End Using
 
