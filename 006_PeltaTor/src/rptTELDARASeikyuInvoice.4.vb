@@ -15,7 +15,7 @@ Partial Public Class rptTELDARASeikyuInvoice
 
         Dim dtsDate As Date
         Dim strAll As String
-        Dim decShipDate As Decimal
+        Dim decQty As Decimal
 
         Dim dtList As DataTable
 
@@ -319,18 +319,18 @@ Partial Public Class rptTELDARASeikyuInvoice
             ' The unit is looked up by shop ID and item ID for each filled line.
             lblTani1.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id1.Text)
             lblZoutou1.Text = FieldValueString(Fields("備考1").Value)
-            decShipDate = FieldValueD(Fields("注文数量1").Value)
+            decQty = FieldValueD(Fields("注文数量1").Value)
             ' Shows a quantity with at most two decimals and drops a trailing zero. For example,
             ' 2.5 is formatted with "0.00" as "2.50", the last character is "0", so it prints
             ' "2.5". The value 2.25 prints "2.25", and a whole 1234 prints "1,234".
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo1.Text = (Format(decShipDate, "#,##0.0"))
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo1.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo1.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo1.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo1.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo1.Text = (Format(Int(decQty), "#,##0"))
             End If
             ' The unit price is the line amount divided by the quantity text parsed back from the
             ' label, rounded by "#,##0". For example, 1,000 / 3 prints "333". A zero or empty
@@ -355,15 +355,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             fldItem_gaku2.Visible = True
             lblTani2.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id2.Text)
             lblZoutou2.Text = FieldValueString(Fields("備考2").Value)
-            decShipDate = FieldValueD(Fields("注文数量2").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo2.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量2").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo2.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo2.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo2.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo2.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo2.Text = (Format(Int(decQty), "#,##0"))
             End If
 
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo2.Text & "") <> 0 Then
@@ -386,15 +386,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             fldItem_gaku3.Visible = True
             lblTani3.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id3.Text & "")
             lblZoutou3.Text = FieldValueString(Fields("備考3").Value)
-            decShipDate = FieldValueD(Fields("注文数量3").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo3.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量3").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo3.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo3.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo3.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo3.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo3.Text = (Format(Int(decQty), "#,##0"))
             End If
 
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo3.Text & "") <> 0 Then
@@ -417,15 +417,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             fldItem_gaku4.Visible = True
             lblTani4.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id4.Text & "")
             lblZoutou4.Text = FieldValueString(Fields("備考4").Value)
-            decShipDate = FieldValueD(Fields("注文数量4").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo4.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量4").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo4.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo4.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo4.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo4.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo4.Text = (Format(Int(decQty), "#,##0"))
             End If
 
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo4.Text & "") <> 0 Then
@@ -449,15 +449,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani5.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id5.Text & "")
             lblZoutou5.Text = FieldValueString(Fields("備考5").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量5").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo5.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量5").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo5.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo5.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo5.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo5.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo5.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo5.Text & "") <> 0 Then
                 lblTanka5.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku5.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo5.Text), "#,##0"))
@@ -480,15 +480,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani6.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id6.Text & "")
             lblZoutou6.Text = FieldValueString(Fields("備考6").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量6").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo6.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量6").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo6.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo6.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo6.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo6.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo6.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo6.Text & "") <> 0 Then
                 lblTanka6.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku6.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo6.Text), "#,##0"))
@@ -511,15 +511,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani7.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id7.Text & "")
             lblZoutou7.Text = FieldValueString(Fields("備考7").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量7").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo7.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量7").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo7.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo7.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo7.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo7.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo7.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo7.Text & "") <> 0 Then
                 lblTanka7.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku7.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo7.Text), "#,##0"))
@@ -541,15 +541,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani8.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id8.Text & "")
             lblZoutou8.Text = FieldValueString(Fields("備考8").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量8").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo8.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量8").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo8.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo8.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo8.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo8.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo8.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo8.Text & "") <> 0 Then
                 lblTanka8.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku8.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo8.Text), "#,##0"))
@@ -571,15 +571,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani9.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id9.Text & "")
             lblZoutou9.Text = FieldValueString(Fields("備考9").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量9").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo9.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量9").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo9.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo9.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo9.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo9.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo9.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo9.Text & "") <> 0 Then
                 lblTanka9.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku9.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo9.Text), "#,##0"))
@@ -603,15 +603,15 @@ Partial Public Class rptTELDARASeikyuInvoice
             lblTani10.Text = Seek_TANI(FieldValueString(Fields("ショップID").Value), fldItem_id10.Text & "")
             lblZoutou10.Text = FieldValueString(Fields("備考10").Value)
 
-            decShipDate = FieldValueD(Fields("注文数量10").Value)
-            If Int(decShipDate) <> decShipDate Then
-                If StrComp(Right(Format(decShipDate, "0.00"), 1), "0") = 0 Then
-                    fldItem_suryo10.Text = (Format(decShipDate, "#,##0.0"))
+            decQty = FieldValueD(Fields("注文数量10").Value)
+            If Int(decQty) <> decQty Then
+                If StrComp(Right(Format(decQty, "0.00"), 1), "0") = 0 Then
+                    fldItem_suryo10.Text = (Format(decQty, "#,##0.0"))
                 Else
-                    fldItem_suryo10.Text = (Format(decShipDate, "#,##0.00"))
+                    fldItem_suryo10.Text = (Format(decQty, "#,##0.00"))
                 End If
             Else
-                fldItem_suryo10.Text = (Format(Int(decShipDate), "#,##0"))
+                fldItem_suryo10.Text = (Format(Int(decQty), "#,##0"))
             End If
             If Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo10.Text & "") <> 0 Then
                 lblTanka10.Text = (Format(Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_gaku10.Text & "") / Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(fldItem_suryo10.Text), "#,##0"))
