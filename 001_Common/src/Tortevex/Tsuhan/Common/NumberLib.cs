@@ -26,18 +26,18 @@ namespace Tortevex.Tsuhan.Common
         {
             // Scales so the target digit sits at the ones place; digits 2 gives 100, so 1.235
             // becomes 123.5 before rounding.
-            double scale = Math.Pow(10, digits);
+            decimal scale = (decimal)Math.Pow(10, digits);
             if (decimal.Compare(value, 0) > 0)
             {
                 // The work is done in decimal, so a value exactly on the half is compared exactly
                 // and rounds up.
-                return decimal.Floor(value * (decimal)scale + 0.5m) / (decimal)scale;
+                return decimal.Floor(value * scale + 0.5m) / scale;
             }
             else
             {
                 // Zero and negatives subtract 0.5 then take the ceiling, so halves round away from
                 // zero: -1.5 becomes -2, and 1.5 on the other branch becomes 2.
-                return decimal.Ceiling(value * (decimal)scale - 0.5m) / (decimal)scale;
+                return decimal.Ceiling(value * scale - 0.5m) / scale;
             }
         }
 
@@ -59,16 +59,16 @@ namespace Tortevex.Tsuhan.Common
         /// <returns>digits 桁に丸められた value に等しい小数</returns>
         public static decimal RoundUp(decimal value, int digits)
         {
-            double scale = Math.Pow(10, digits);
+            decimal scale = (decimal)Math.Pow(10, digits);
             if (decimal.Compare(value, 0) > 0)
             {
                 // Rounding up here means away from zero: 1.21 at digits 1 gives 1.3, and -1.21 at
                 // digits 1 gives -1.3.
-                return decimal.Ceiling(value * (decimal)scale) / (decimal)scale;
+                return decimal.Ceiling(value * scale) / scale;
             }
             else
             {
-                return decimal.Floor(value * (decimal)scale) / (decimal)scale;
+                return decimal.Floor(value * scale) / scale;
             }
         }
 
@@ -90,16 +90,16 @@ namespace Tortevex.Tsuhan.Common
         /// <returns>digits 桁に丸められた value に等しい小数</returns>
         public static decimal RoundOff(decimal value, int digits)
         {
-            double scale = Math.Pow(10, digits);
+            decimal scale = (decimal)Math.Pow(10, digits);
             if (decimal.Compare(value, 0) > 0)
             {
                 // Rounding off means toward zero: 1.29 at digits 1 gives 1.2, and -1.29 at
                 // digits 1 gives -1.2.
-                return decimal.Floor(value * (decimal)scale) / (decimal)scale;
+                return decimal.Floor(value * scale) / scale;
             }
             else
             {
-                return decimal.Ceiling(value * (decimal)scale) / (decimal)scale;
+                return decimal.Ceiling(value * scale) / scale;
             }
         }
 
