@@ -8,10 +8,10 @@ Imports System.Data.OleDb
 Public Class Access : Implements IDatabase, IDisposable
 #Region "メンバー定数"
 	''' <summary>
-	''' Date literals written into SQL text are wrapped in this string, the same single quote
-	''' the other providers use.
+	''' Date literals written into SQL text are wrapped in this string, the number sign that
+	''' Access SQL uses for date literals.
 	''' </summary>
-	Private Const DATETIME_ENCLOSURE As String = "'"
+	Private Const DATETIME_ENCLOSURE As String = "#"
 #End Region
 
 #Region "メンバー変数"
@@ -56,8 +56,8 @@ Public Class Access : Implements IDatabase, IDisposable
 
 	''' <summary>
 	''' Setting True begins a transaction and setting False commits it; discarding work goes
-	''' through RollBack instead. Nothing happens while the connection is not open; before Connect
-	''' or after Disconnect there is no connection and the setter throws NullReferenceException.
+	''' through RollBack instead. Nothing happens while the connection is not open, also before
+	''' Connect or after Disconnect, when there is no connection.
 	''' </summary>
 	Public Property Transaction() As Boolean Implements IDatabase.Transaction
 		Get
@@ -65,7 +65,7 @@ Public Class Access : Implements IDatabase, IDisposable
 		End Get
 		Set(ByVal value As Boolean)
 			Try
-				If Not sess.State = ConnectionState.Open Then
+				If sess Is Nothing OrElse Not sess.State = ConnectionState.Open Then
 					Return
 				End If
 
@@ -128,6 +128,7 @@ Public Class Access : Implements IDatabase, IDisposable
 			End Select
 			sess.Dispose()
 			sess = Nothing
+			_transaction = False
 		End If
 
 	End Sub
@@ -201,9 +202,9 @@ Public Class Access : Implements IDatabase, IDisposable
 						Case Database.ParameterTypeKind.Money
 							oleType = OleDb.OleDbType.Currency
 						Case Database.ParameterTypeKind.Float
-							oleType = OleDb.OleDbType.Single
-						Case Database.ParameterTypeKind.Real
 							oleType = OleDb.OleDbType.Double
+						Case Database.ParameterTypeKind.Real
+							oleType = OleDb.OleDbType.Single
 						Case Database.ParameterTypeKind.Datetime
 							oleType = OleDb.OleDbType.[Date]
 						Case Database.ParameterTypeKind.NChar
@@ -277,9 +278,9 @@ Public Class Access : Implements IDatabase, IDisposable
 						Case Database.ParameterTypeKind.Money
 							oleType = OleDb.OleDbType.Currency
 						Case Database.ParameterTypeKind.Float
-							oleType = OleDb.OleDbType.Single
-						Case Database.ParameterTypeKind.Real
 							oleType = OleDb.OleDbType.Double
+						Case Database.ParameterTypeKind.Real
+							oleType = OleDb.OleDbType.Single
 						Case Database.ParameterTypeKind.Datetime
 							oleType = OleDb.OleDbType.[Date]
 						Case Database.ParameterTypeKind.NChar
