@@ -21,7 +21,7 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 	Private tran As SqlTransaction = Nothing
 	Private _connectionString As String = String.Empty
 	Private _transaction As Boolean = False
-	Private _commandTimeout As Integer = Integer.MinValue
+	Private _commandTimeout As Integer = 30
 #End Region
 
 #Region "プロパティ"
@@ -59,7 +59,7 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 		End Get
 		Set(ByVal value As Boolean)
 			Try
-				If Not sess.State = ConnectionState.Open Then
+				If sess Is Nothing OrElse Not sess.State = ConnectionState.Open Then
 					Return
 				End If
 				If value Then
@@ -127,6 +127,7 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 			End Select
 			sess.Dispose()
 			sess = Nothing
+			_transaction = False
 		End If
 
 	End Sub
@@ -359,6 +360,9 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 			' INFORMATION_SCHEMA.TABLES lists both base tables and views, so the result
 			' includes views; column index 2 is TABLE_NAME.
 			sql.CommandText = "SELECT * FROM INFORMATION_SCHEMA.Tables ORDER BY TABLE_NAME"
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 			Using dr As SqlDataReader = sql.ExecuteReader
 
 				Do While dr.Read
@@ -407,6 +411,9 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 			sql.CommandText = "SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.Columns WHERE TABLE_NAME=@tableName ORDER BY COLUMN_NAME"
 			' The table name is bound as a parameter, not joined into the SQL text.
 			sql.Parameters.AddWithValue("@tableName", tableName)
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 			Using dr As SqlDataReader = sql.ExecuteReader
 
 				Do While dr.Read
@@ -433,6 +440,9 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 			' Nothing is bound as an empty string, which matches no column.
 			sql.Parameters.AddWithValue("@tableName", If(tableName, String.Empty))
 			sql.Parameters.AddWithValue("@columnName", If(columnName, String.Empty))
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 
 			' No matching row gives Nothing; CStr makes that an empty string, which falls to
 			' the String default.
@@ -526,9 +536,9 @@ Public Class SqlServer : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			' An unknown name makes ExecuteScalar return Nothing, and ToString then throws
-			' NullReferenceException.
-			Dim result As String = cmd.ExecuteScalar.ToString()
+			' An unknown name makes ExecuteScalar return Nothing, which Convert.ToString turns
+			' into an empty string.
+			Dim result As String = Convert.ToString(cmd.ExecuteScalar())
 			' Only "VIEW" gives True; "BASE TABLE" gives False.
 			Return result.Equals(TYPE_VIEW, StringComparison.CurrentCultureIgnoreCase)
 		End Using
