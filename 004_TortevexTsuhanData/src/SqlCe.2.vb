@@ -76,9 +76,10 @@ Public Class SqlCe
         End Get
         Set(ByVal value As Boolean)
             Try
-                ' The setter does anything only while the session is open; on a closed session the
-                ' flag keeps its old value and no error is raised.
-                If sess.State = ConnectionState.Open Then
+                ' The setter does anything only while the session is open; on a closed session, or
+                ' with none before Connect or after Disconnect, the flag keeps its old value and no
+                ' error is raised.
+                If sess IsNot Nothing AndAlso sess.State = ConnectionState.Open Then
                     If value Then
                         ' 開始
                         If _transaction = False Then
@@ -175,6 +176,7 @@ Public Class SqlCe
             ' is cleared so Disconnect can run twice.
             sess.Dispose()
             sess = Nothing
+            _transaction = False
         End If
     End Sub
 
@@ -459,6 +461,7 @@ Public Class SqlCe
                 .Connection = sess
                 .CommandType = CommandType.Text
                 .CommandText = sql
+                If _transaction Then .Transaction = trans
                 ' SchemaOnly returns column metadata without reading any rows.
                 Dim reader As SqlCeDataReader = .ExecuteReader(CommandBehavior.SchemaOnly)
                 Try
@@ -631,6 +634,7 @@ Public Class SqlCe
             path = sess.DataSource
             sess.Dispose()
             sess = Nothing
+            _transaction = False
         End If
         ' The engine opens the source with the current ConnectionString, so that string must still
         ' hold the old password.
