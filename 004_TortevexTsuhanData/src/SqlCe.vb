@@ -59,7 +59,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 		End Get
 		Set(ByVal value As Boolean)
 			Try
-				If Not sess.State = ConnectionState.Open Then
+				If sess Is Nothing OrElse Not sess.State = ConnectionState.Open Then
 					Return
 				End If
 				If value Then
@@ -127,6 +127,8 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			End Select
 			sess.Dispose()
 			sess = Nothing
+			_transaction = False
+			tran = Nothing
 		End If
 
 	End Sub
@@ -165,7 +167,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			cmd.CommandTimeout = _commandTimeout
+			If _commandTimeout <> Integer.MinValue Then
+				cmd.CommandTimeout = _commandTimeout
+			End If
 			ret = cmd.ExecuteNonQuery
 
 		End Using
@@ -191,7 +195,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			cmd.CommandTimeout = _commandTimeout
+			If _commandTimeout <> Integer.MinValue Then
+				cmd.CommandTimeout = _commandTimeout
+			End If
 			If IsArray(params) AndAlso 0 < params.Length Then
 				' Every ParameterTypeKind member has its own case below, and each parameter is
 				' typed by its own case.
@@ -256,7 +262,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			cmd.CommandTimeout = _commandTimeout
+			If _commandTimeout <> Integer.MinValue Then
+				cmd.CommandTimeout = _commandTimeout
+			End If
 			' The filled table outlives the adapter and command disposed at the end of the
 			' Using blocks.
 			Using adapter As New SqlCeDataAdapter(cmd)
@@ -283,7 +291,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			cmd.CommandTimeout = _commandTimeout
+			If _commandTimeout <> Integer.MinValue Then
+				cmd.CommandTimeout = _commandTimeout
+			End If
 			If IsArray(params) AndAlso 0 < params.Length Then
 				Dim sqlCeType As SqlDbType = SqlDbType.NVarChar
 				For Each p As Database.Parameter In params
@@ -357,6 +367,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 		Using sql As New SqlCeCommand
 			sql.Connection = sess
 			sql.CommandText = "SELECT * FROM INFORMATION_SCHEMA.Tables ORDER BY TABLE_NAME"
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 			Using dr As SqlCeDataReader = sql.ExecuteReader
 
 				' Column index 2 of INFORMATION_SCHEMA.TABLES is TABLE_NAME.
@@ -407,6 +420,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			sql.CommandText = "SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.Columns WHERE TABLE_NAME=@tableName ORDER BY COLUMN_NAME"
 			' The table name is bound as a parameter, not joined into the SQL text.
 			sql.Parameters.AddWithValue("@tableName", tableName)
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 			Using dr As SqlCeDataReader = sql.ExecuteReader
 
 				Do While dr.Read
@@ -434,6 +450,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			' String default.
 			sql.Parameters.AddWithValue("@tableName", If(tableName, String.Empty))
 			sql.Parameters.AddWithValue("@columnName", If(columnName, String.Empty))
+			If _transaction Then
+				sql.Transaction = Me.tran
+			End If
 			Using dr As System.Data.SqlServerCe.SqlCeDataReader = sql.ExecuteReader
 
 				' ExecuteScalar gives Nothing when no column matches; CStr turns that into an
@@ -492,8 +511,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 		Dim sb As New StringBuilder()
 
 		sb.AppendFormat("Data Source={0};" _
-						& "Locale Identifier=1033;" _
-						& "OLE DB Services=-4;", values(0))
+						& "Locale Identifier=1033;", values(0))
 
 		Return sb.ToString()
 
@@ -530,9 +548,9 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			' When no table has that name, ExecuteScalar returns Nothing and ToString throws
-			' NullReferenceException.
-			Dim result As String = cmd.ExecuteScalar.ToString()
+			' When no table has that name, ExecuteScalar returns Nothing, which gives an
+			' empty string.
+			Dim result As String = Convert.ToString(cmd.ExecuteScalar())
 			' Only "VIEW" gives True; a base table gives False.
 			Return result.Equals(TYPE_VIEW, StringComparison.CurrentCultureIgnoreCase)
 		End Using
