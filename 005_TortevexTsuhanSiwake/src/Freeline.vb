@@ -260,8 +260,8 @@ Friend Class Freeline
                     End If
 
                     ' Later unmatched lines are appended to this entry. For a table-bound field
-                    ' this is the original, not the copy.
-                    AnalyzeHit = Hit
+                    ' this is the numbered copy, not the original.
+                    AnalyzeHit = If(String.IsNullOrEmpty(Result.OtherTable), Hit, Me._result.Length - 1)
                     Exit For
                 End If
             Next
