@@ -604,6 +604,9 @@ Class Rakuten
 
         ' soufIndex is one-based; multiSend(0) holds the first recipient.
         sendBody = multiSend(soufIndex - 1)
+        If sendBody Is Nothing Then
+            Exit Sub
+        End If
 
         '先頭の[送付先]見出しを取り除く
         If sendBody.StartsWith("[" & RAKUTEN_ZADDRESS & "]") Then
@@ -989,6 +992,7 @@ Class Rakuten
                 _result(resultIndex).FieldValue = wrappingcomp(1)
             End If
 
+            arr = wrapping.Split(New Char() {CChar(vbLf)}, StringSplitOptions.RemoveEmptyEntries)
             Call DivideSubTtl(arr(UBound(arr)), Tanka, Qty, Kingaku, Bunrui)
 
             findIndex = GetResultIndex("単価", String.Empty, _result)
