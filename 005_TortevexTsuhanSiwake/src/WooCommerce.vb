@@ -486,7 +486,7 @@ Friend Class WooCommerce
                     pPos = pText.IndexOf(PREFIX_HALF_ITEMTOTAL, pPos)
                     ' The amount line is blanked here as well. The loop then sees it as empty, so
                     ' it is never taken as an item line.
-                    If pPos <> -1 AndAlso pIndex < pLines.Length Then
+                    If pPos <> -1 AndAlso pIndex + 1 < pLines.Length Then
                         ' 品目行と金額行を取り出して送り状データから取り除く
                         pDetailInfo.Add(pLines(pIndex) & vbLf & pLines(pIndex + 1))
                         pLines(pIndex) = String.Empty
@@ -594,7 +594,9 @@ Friend Class WooCommerce
                 pOutput = New Result()
                 _result(pResult).Copy(pOutput)
                 ' 単価は切り上げる
-                pOutput.FieldValue = Tortevex.Tsuhan.Common.NumberLib.RoundUp(pItemTotal / pItemQty).ToString
+                If pItemQty <> 0 Then
+                    pOutput.FieldValue = Tortevex.Tsuhan.Common.NumberLib.RoundUp(pItemTotal / pItemQty).ToString
+                End If
                 pOutput.FieldName &= pLoop.ToString
                 pOutput.DestinationNo = 1
                 _result = _result.Concat(New Result() {pOutput}).ToArray()
