@@ -731,6 +731,7 @@ Public Class CSVIndexForRakuten
             f.Close()
         End Using
         s = Nothing
+        If ss Is Nothing Then Exit Sub
         ' i is the zero-based position of the header field. For a three-column header,
         ' GetUpperBound(0) is 2 and i runs 0, 1, 2.
         For i = 0 To ss.GetUpperBound(0)
