@@ -768,6 +768,7 @@ Class CSVIndexForWowma
       ' array becomes the stored index. For example, a header "orderId,itemCode,requestPrice"
       ' gives OrderId = 0, ItemCode = 1 and RequestPrice = 2.
       Dim items() As String = parser.ReadFields()
+      If items Is Nothing Then Return
       Dim item As String = Nothing
       ' Loops over every header cell. Because a cell's position is its index, the order of the
       ' ElseIf branches below does not matter.
