@@ -49,14 +49,18 @@ Friend Class CheckOnlineUpdate
             ' Cache Not Used.
             httpRequest.CachePolicy = New System.Net.Cache.RequestCachePolicy(System.Net.Cache.RequestCacheLevel.NoCacheNoStore)
 
-            Dim httpResponse As HttpWebResponse = httpRequest.GetResponse()
-            Dim responseStream As Stream = httpResponse.GetResponseStream()
+            Dim result As String
+            Using httpResponse As HttpWebResponse = httpRequest.GetResponse()
+                Using responseStream As Stream = httpResponse.GetResponseStream()
 
-            Dim sr As StreamReader = New StreamReader(responseStream, System.Text.Encoding.UTF8)
-            Dim result As String = sr.ReadToEnd()
-            sr.Close()
-            responseStream.Close()
-            httpResponse.Close()
+                    Using sr As StreamReader = New StreamReader(responseStream, System.Text.Encoding.UTF8)
+                        result = sr.ReadToEnd()
+                        sr.Close()
+                        responseStream.Close()
+                        httpResponse.Close()
+                    End Using
+                End Using
+            End Using
 
             CheckVersion(result)
 
