@@ -100,10 +100,10 @@ Public Class ConfirmUpdate
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function GetUpdateFile() As String
-        Dim stream As Stream
+        Dim stream As Stream = Nothing
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse
-        Dim fileStream As FileStream
+        Dim fileStream As FileStream = Nothing
         Dim buff() As Byte
         Dim size As Integer
 
@@ -133,31 +133,38 @@ Public Class ConfirmUpdate
 
         ' レスポンス
         response = CType(request.GetResponse(), HttpWebResponse)
-        ' GetResponse throws a WebException for 4xx and 5xx statuses, so only other responses
-        ' reach this point.
-        stream = response.GetResponseStream()
-
-        ' ファイル取り出し
-        fileStream = New FileStream(updateFile, FileMode.Create, FileAccess.Write)
-        ' Read can return fewer bytes than the buffer holds, so only size bytes are written. A
-        ' return of 0 means end of stream.
-        buff = New Byte(1023) {}
-        size = 0
-        Do
-            size = stream.Read(buff, 0, buff.Length)
-            '読み取り失敗(0バイト)を読み取ったら処理を抜ける
-            If size = 0 Then
-                Exit Do
+        Try
+            ' GetResponse throws a WebException for 4xx and 5xx statuses, so only other responses
+            ' reach this point.
+            If CInt(response.StatusCode) >= 300 Then
+                Throw New InvalidOperationException("更新プログラムの取得に失敗しました。")
             End If
-            '書き込み
-            fileStream.Write(buff, 0, size)
-        Loop
+            stream = response.GetResponseStream()
 
-        ' The file must be closed before msiexec opens it.
-        fileStream.Close()
+            ' ファイル取り出し
+            fileStream = New FileStream(updateFile, FileMode.Create, FileAccess.Write)
+            ' Read can return fewer bytes than the buffer holds, so only size bytes are written. A
+            ' return of 0 means end of stream.
+            buff = New Byte(1023) {}
+            size = 0
+            Do
+                size = stream.Read(buff, 0, buff.Length)
+                '読み取り失敗(0バイト)を読み取ったら処理を抜ける
+                If size = 0 Then
+                    Exit Do
+                End If
+                '書き込み
+                fileStream.Write(buff, 0, size)
+            Loop
 
-        stream.Close()
-        response.Close()
+            ' The file must be closed before msiexec opens it.
+            fileStream.Close()
+
+        Finally
+            If fileStream IsNot Nothing Then fileStream.Close()
+            If stream IsNot Nothing Then stream.Close()
+            response.Close()
+        End Try
 
         ' The temp file is left in place for the installer and is not deleted here.
         Return updateFile
