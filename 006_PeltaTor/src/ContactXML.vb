@@ -149,6 +149,11 @@ Public Class ContactXml
         sw.WriteLine("</ContactXMLItem>")
     End Sub
 
+    Private Shared Function EscapeXml(value As String) As String
+        If String.IsNullOrEmpty(value) Then Return value
+        Return value.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;")
+    End Function
+
     ''' <summary>
     ''' FullName and LastName both receive the whole Name and the same NameA pronunciation.
     ''' </summary>
@@ -160,21 +165,21 @@ Public Class ContactXml
 
         writeString.Append("<FullName")
         If Not String.IsNullOrEmpty(cxr.NameA) Then
-            writeString.AppendFormat(" pronunciation=""{0}"">", cxr.NameA)
+            writeString.AppendFormat(" pronunciation=""{0}"">", EscapeXml(cxr.NameA))
         Else
             writeString.Append(">")
         End If
-        writeString.AppendFormat("{0}</FullName>", cxr.Name)
+        writeString.AppendFormat("{0}</FullName>", EscapeXml(cxr.Name))
         sw.WriteLine(writeString.ToString)
 
         writeString.Length = 0
         writeString.Append("<LastName")
         If Not String.IsNullOrEmpty(cxr.NameA) Then
-            writeString.AppendFormat(" pronunciation=""{0}"">", cxr.NameA)
+            writeString.AppendFormat(" pronunciation=""{0}"">", EscapeXml(cxr.NameA))
         Else
             writeString.Append(">")
         End If
-        writeString.AppendFormat("{0}</LastName>", cxr.Name)
+        writeString.AppendFormat("{0}</LastName>", EscapeXml(cxr.Name))
         sw.WriteLine(writeString.ToString)
 
         sw.WriteLine("</PersonNameItem>")
@@ -199,8 +204,8 @@ Public Class ContactXml
 
         ' Written even when ZIP7 is empty, producing an empty AddressCode when only the address is
         ' present.
-        sw.WriteLine("<AddressCode codeDomain=""ZIP7"">" & cxr.ZIP7 & "</AddressCode>")
-        sw.WriteLine("<FullAddress xml:lang=""ja-JP"">" & cxr.Address & "</FullAddress>")
+        sw.WriteLine("<AddressCode codeDomain=""ZIP7"">" & EscapeXml(cxr.ZIP7) & "</AddressCode>")
+        sw.WriteLine("<FullAddress xml:lang=""ja-JP"">" & EscapeXml(cxr.Address) & "</FullAddress>")
         sw.WriteLine("</AddressItem>")
         sw.WriteLine("</Address>")
     End Sub
@@ -213,10 +218,10 @@ Public Class ContactXml
         sw.WriteLine("<Occupation>")
         sw.WriteLine("<OccupationItem xml:lang=""ja-JP"">")
         If Not String.IsNullOrEmpty(cxr.Company) Then
-            sw.WriteLine("<OrganizationName>" & cxr.Company & "</OrganizationName>")
+            sw.WriteLine("<OrganizationName>" & EscapeXml(cxr.Company) & "</OrganizationName>")
         End If
         If Not String.IsNullOrEmpty(cxr.Department) Then
-            sw.WriteLine("<Department>" & cxr.Department & "</Department>")
+            sw.WriteLine("<Department>" & EscapeXml(cxr.Department) & "</Department>")
         End If
         sw.WriteLine("</OccupationItem>")
         sw.WriteLine("</Occupation>")
@@ -239,19 +244,19 @@ Public Class ContactXml
             Else
                 writeString.Append("Private")
             End If
-            writeString.AppendFormat(""">{0}</PhoneItem>", cxr.Phone)
+            writeString.AppendFormat(""">{0}</PhoneItem>", EscapeXml(cxr.Phone))
             sw.WriteLine(writeString.ToString)
         End If
         If Not String.IsNullOrEmpty(cxr.Phone2) Then
             writeString.Length = 0
             writeString.Append("<PhoneItem phoneDevice=""Unknown"" usage=""Unknown""")
-            writeString.AppendFormat(">{0}</PhoneItem>", cxr.Phone2)
+            writeString.AppendFormat(">{0}</PhoneItem>", EscapeXml(cxr.Phone2))
             sw.WriteLine(writeString.ToString)
         End If
         If Not String.IsNullOrEmpty(cxr.Phone3) Then
             writeString.Length = 0
             writeString.Append("<PhoneItem phoneDevice=""Unknown"" usage=""Unknown""")
-            writeString.AppendFormat(">{0}</PhoneItem>", cxr.Phone3)
+            writeString.AppendFormat(">{0}</PhoneItem>", EscapeXml(cxr.Phone3))
             sw.WriteLine(writeString.ToString)
         End If
 
@@ -267,7 +272,7 @@ Public Class ContactXml
             Else
                 writeString.Append("Private")
             End If
-            writeString.AppendFormat(""">{0}</PhoneItem>", cxr.Fax)
+            writeString.AppendFormat(""">{0}</PhoneItem>", EscapeXml(cxr.Fax))
             sw.WriteLine(writeString.ToString)
         End If
 
@@ -286,7 +291,7 @@ Public Class ContactXml
             Else
                 writeString.Append("Private")
             End If
-            writeString.AppendFormat(""">{0}</EmailItem>", cxr.EMail)
+            writeString.AppendFormat(""">{0}</EmailItem>", EscapeXml(cxr.EMail))
             sw.WriteLine(writeString.ToString)
         End If
         ' Secondary addresses always carry Unknown usage, whatever the company fields hold.
@@ -294,28 +299,28 @@ Public Class ContactXml
             writeString.Length = 0
             writeString.Append("<EmailItem emailDevice=""Unknown"" usage=""")
             writeString.Append("Unknown")
-            writeString.AppendFormat(""">{0}</EmailItem>", cxr.EMail2)
+            writeString.AppendFormat(""">{0}</EmailItem>", EscapeXml(cxr.EMail2))
             sw.WriteLine(writeString.ToString)
         End If
         If Not String.IsNullOrEmpty(cxr.EMail3) Then
             writeString.Length = 0
             writeString.Append("<EmailItem emailDevice=""Unknown"" usage=""")
             writeString.Append("Unknown")
-            writeString.AppendFormat(""">{0}</EmailItem>", cxr.EMail3)
+            writeString.AppendFormat(""">{0}</EmailItem>", EscapeXml(cxr.EMail3))
             sw.WriteLine(writeString.ToString)
         End If
         If Not String.IsNullOrEmpty(cxr.EMail4) Then
             writeString.Length = 0
             writeString.Append("<EmailItem emailDevice=""Unknown"" usage=""")
             writeString.Append("Unknown")
-            writeString.AppendFormat(""">{0}</EmailItem>", cxr.EMail4)
+            writeString.AppendFormat(""">{0}</EmailItem>", EscapeXml(cxr.EMail4))
             sw.WriteLine(writeString.ToString)
         End If
         If Not String.IsNullOrEmpty(cxr.EMail5) Then
             writeString.Length = 0
             writeString.Append("<EmailItem emailDevice=""Unknown"" usage=""")
             writeString.Append("Unknown")
-            writeString.AppendFormat(""">{0}</EmailItem>", cxr.EMail5)
+            writeString.AppendFormat(""">{0}</EmailItem>", EscapeXml(cxr.EMail5))
             sw.WriteLine(writeString.ToString)
         End If
         sw.WriteLine("</Email>")
@@ -328,7 +333,7 @@ Public Class ContactXml
         ' The honorific suffix is written for every named record.
         sw.WriteLine("<ExtensionItem extensionType=""Common"" name=""Suffix"" xml:lang=""ja-JP"">様</ExtensionItem>")
         If Not String.IsNullOrEmpty(cxr.Gender) Then
-            sw.WriteLine("<ExtensionItem extensionType=""Common"" name=""Gender"">" & cxr.Gender & "</ExtensionItem>")
+            sw.WriteLine("<ExtensionItem extensionType=""Common"" name=""Gender"">" & EscapeXml(cxr.Gender) & "</ExtensionItem>")
         End If
         ' Parsed with the current culture. Empty or unparseable text omits the element, and a
         ' parsed value is written as yyyy-MM-dd.
