@@ -363,7 +363,7 @@ L0:
                 ' 連続ハイフンが存在した場合
                 If intHybise <> 0 Then
                     ' 連続したハイフンを１つのハイフンに変更します
-                    value = Left(value, intHybise - 1) & "-" & Space(i - intHybise) & Mid(value, i)
+                    value = Left(value, intHybise - 1) & "-" & Space(i - intHybise - 1) & Mid(value, i)
                     intHybise = 0
                 End If
             End If
