@@ -342,9 +342,10 @@ Public Class CustomerCheck
 
                 ElseIf 0 < dt_niCusNo.Rows.Count Then
                     Dim row As DataRow
-                    ' Each row overwrites _UpdateMode, so the last row read decides the mode. _No
-                    ' and _oldDataCustNo are set only on a full match and are never cleared, so
-                    ' they can come from an earlier row or an earlier call.
+                    Dim matched As Boolean = False
+                    ' A fully matching row decides _UpdateMode; a mismatching row sets it only while
+                    ' no row has fully matched. _No and _oldDataCustNo are set only on a full match
+                    ' and are never cleared, so they can come from an earlier row or an earlier call.
                     For Each row In dt_niCusNo.Rows
                         ' Stored values are normalised with the same helpers as the setters.
                         ' Otherwise spaces or line breaks in existing data would prevent a match.
@@ -364,6 +365,7 @@ Public Class CustomerCheck
                             StringLib.CompareText(jusyo, Me._jusyo) = 0 Then
 
                             Me._No = StringLib.EmptyToZeroI(row("顧客NO").ToString)
+                            matched = True
 
                             If Not (String.IsNullOrEmpty(Me._CustNo)) Then
                                 If String.IsNullOrEmpty(row("顧客番号").ToString) Then
@@ -410,7 +412,7 @@ Public Class CustomerCheck
                                 End If
                             End If
 
-                        Else
+                        ElseIf Not matched Then
                             '一致するものが一つもなかった場合
                             Me._UpdateMode = CustomerUpdateMode.DATA_UPDATE
                         End If
@@ -419,6 +421,7 @@ Public Class CustomerCheck
 
                 ElseIf 0 < dt_hikCusNo.Rows.Count Then
                     Dim row As DataRow
+                    Dim matched As Boolean = False
                     For Each row In dt_hikCusNo.Rows
                         Dim simei As String = Me.RemoveSpaceCrLf(StringLib.NullToEmpty(row("顧客名").ToString))
                         Dim kana As String = Me.RemoveSpaceCrLf(StringLib.NullToEmpty(row("顧客名カナ").ToString))
@@ -429,12 +432,13 @@ Public Class CustomerCheck
 
                         '電話番号,名前,住所,市区町村（郵便番号）,会社名,所属がすべて該当する場合⇒顧客Noを取得
                         If StringLib.CompareText(simei, Me._simei) = 0 AndAlso
-                            StringLib.CompareText(kana, Me._kana) = 0 AndAlso
+                            StringLib.CompareText(kana, If(Me._kbn = 1, kana, Me._kana)) = 0 AndAlso
                             StringLib.CompareText(company, Me._company) = 0 AndAlso
                             StringLib.CompareText(syozoku, Me._division) = 0 AndAlso
                             StringLib.CompareText(yubin, Me._yubin) = 0 AndAlso
                             StringLib.CompareText(jusyo, Me._jusyo) = 0 Then
                             Me._No = StringLib.EmptyToZeroI(row("顧客NO").ToString)
+                            matched = True
                             ' Same decision as the name-and-phone loop, except that with no input
                             ' customer number 区分 is not required to be 0.
                             If Not (String.IsNullOrEmpty(Me._CustNo)) Then
@@ -466,7 +470,7 @@ Public Class CustomerCheck
 
                             End If
 
-                        Else
+                        ElseIf Not matched Then
                             '一致するものが一つもなかった場合
                             Me._UpdateMode = CustomerUpdateMode.DATA_UPDATE
                         End If
