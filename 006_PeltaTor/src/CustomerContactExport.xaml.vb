@@ -140,7 +140,7 @@ WHERE [検索用TEL番号] = '<%= Me._db.Escape(tel) %>'
 	End Sub
 
 	Private Sub cboKbn_SelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs) Handles cboKbn.SelectionChanged
-        If e.AddedItems(0) Is Nothing = True Then
+        If e.AddedItems.Count = 0 OrElse e.AddedItems(0) Is Nothing = True Then
             Me.chkKbn.IsChecked = False
             Exit Sub
         End If
