@@ -160,19 +160,24 @@ FROM [CUSTOMER]
 						' Spaces are kept, so they count toward the byte limits.
 						myReader.TrimWhiteSpace = False
 						While Not myReader.EndOfData
+							Dim lineNo As Long = myReader.LineNumber
 							fields = myReader.ReadFields
+							' LineNumber already points at the next line, so minus one gives the
+							' record just read. After the last record it is -1, and the number taken
+							' before reading is kept.
+							If myReader.LineNumber <> -1 Then
+								lineNo = myReader.LineNumber - 1
+							End If
 							' Only the first record is dropped as a header.
 							If additionalFlg = True Then
 								additionalFlg = False
 								Continue While
 							End If
-							' LineNumber already points at the next line, so minus one gives the
-							' record just read.
-							lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", myReader.LineNumber - 1, fields(ArrayIndex.SIMEI))
+							lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", lineNo, If(fields.Length > ArrayIndex.SIMEI, fields(ArrayIndex.SIMEI), String.Empty))
 							' Lets the counter label repaint while the import runs.
 							Common.DoEvents()
 							isExist = False
-							Select Case CheckImportValue(fields, myReader.LineNumber - 1, isExist)
+							Select Case CheckImportValue(fields, lineNo, isExist)
 								Case ImportCheckReturn.icrErr
 									Throw New ApplicationException
 								Case ImportCheckReturn.icrNoUpdate
