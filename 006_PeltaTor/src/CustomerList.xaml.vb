@@ -140,6 +140,9 @@ Partial Public Class CustomerList
     Private Sub CheckAll(sender As System.Object, e As System.Windows.RoutedEventArgs)
 
         Dim cb As CheckBox = DirectCast(sender, CheckBox)
+        If Me.grdList.DataContext Is Nothing Then
+            Exit Sub
+        End If
         For Each row As DataRow In DirectCast(Me.grdList.DataContext, DataTable).Rows
             If cb.IsChecked = True Then
                 row("ISCHECKED") = True
