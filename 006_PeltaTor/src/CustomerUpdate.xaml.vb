@@ -92,11 +92,12 @@ Public Class CustomerUpdate
         _custCheck.UpdateMode = CustomerCheck.CustomerUpdateMode.NO_OPE
         Me.SetCombo()
         ' Selecting the first entry raises SelectionChanged, which fills the labels. With no
-        ' candidates, update and reverse are disabled because both read the selected item.
+        ' candidates, update, no-update and reverse are disabled because each reads the selected item.
         If 0 < Me.cboSelect.Items.Count Then
             Me.cboSelect.SelectedIndex = 0
         Else
             Me.btnUpdate.IsEnabled = False
+            Me.btnNoUpdate.IsEnabled = False
             Me.btnReverse.IsEnabled = False
         End If
     End Sub
