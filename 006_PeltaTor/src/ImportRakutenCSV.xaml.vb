@@ -1480,7 +1480,7 @@ AND [電子決済受付No] = '<%= _db.Escape(orderid) %>'
 		ret = EmptyToZeroL(orders(tankaIdx))
 
 		If (String.Compare(orders(taxIncludeFlgIdx), "込") <> 0) AndAlso (String.Compare(orders(taxIncludeFlgIdx), "1") <> 0) Then
-			ret = EmptyToZeroL(orders(tankaIdx)) + EmptyToZeroL(orders(zeiIdx))
+			ret = EmptyToZeroL(orders(tankaIdx)) + If(-1 < zeiIdx, EmptyToZeroL(orders(zeiIdx)), 0L)
 		End If
 
 		Return ret
@@ -1495,7 +1495,7 @@ AND [電子決済受付No] = '<%= _db.Escape(orderid) %>'
 
 		retValue = 0
 
-		If (#10/1/2019# <= Date.Parse(AdjustOrderDate(orders(csvIndex.orderdate)))) AndAlso (EmptyToZeroD(orders(index)) = 0.08D) Then
+		If (#10/1/2019# <= Date.Parse(AdjustOrderDate(orders(csvIndex.orderdate)))) AndAlso (-1 < index) AndAlso (EmptyToZeroD(orders(index)) = 0.08D) Then
 			retValue = 1
 		End If
 
