@@ -264,6 +264,7 @@ Partial Public Class ImportYahooCSV
         Dim useCoupon As Integer = 0
 
         Dim strFname As String = FileReverse(txtOrderFile.Text)
+        Try
         Using tParser As TextFieldParser = New TextFieldParser(strFname, System.Text.Encoding.GetEncoding(932))
             tParser.TextFieldType = FieldType.Delimited
             tParser.Delimiters = New String() {","}
@@ -449,6 +450,7 @@ Partial Public Class ImportYahooCSV
             End While
             tParser.Close()
         End Using
+        Finally
 
         ' The file is deleted only when FileReverse returned a different path, so the user's
         ' own CSV is never removed here.
@@ -457,6 +459,7 @@ Partial Public Class ImportYahooCSV
                 File.Delete(strFname)
             End If
         End If
+        End Try
     End Sub
     ''' <summary>
     ''' カラー、サイズを分離指定
@@ -624,7 +627,7 @@ Partial Public Class ImportYahooCSV
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function FileReverse(orgFile As String) As String
-        ' The first line is kept as the header and the remaining lines are written to a
+        ' The first line is kept as the header and the remaining records are written to a
         ' temporary file in reverse order, so ImportData reads the data rows bottom to top.
         ' For example, a file of header, A, B and C becomes header, C, B, A. The file is read
         ' and written as Shift_JIS (code page 932).
@@ -639,6 +642,9 @@ Partial Public Class ImportYahooCSV
         Using sr As StreamReader = New StreamReader(orgFile, System.Text.Encoding.GetEncoding(932))
             While (sr.EndOfStream = False)
                 strLine = sr.ReadLine
+                Do While ((strLine.Length - strLine.Replace("""", "").Length) Mod 2 = 1) AndAlso (sr.EndOfStream = False)
+                    strLine = strLine & vbCrLf & sr.ReadLine
+                Loop
                 j = j + 1
                 ReDim Preserve data_lines(j)
                 data_lines(j) = strLine
