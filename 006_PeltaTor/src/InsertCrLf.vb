@@ -720,7 +720,7 @@ Public Class InsertCrLf
                 ElseIf iPos > LineLength Then
                     Select Case sjisEnc.CheckMultiByteChar(strSimei, LineLength)
                         Case ShiftJis.CharCode.ANK2BYTE
-                            SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength - 2) & vbCrLf & sjisEnc.MidB(strSimei, LineLength)
+                            SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength - 1) & vbCrLf & sjisEnc.MidB(strSimei, LineLength)
                         Case Else
                             SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength) & vbCrLf & sjisEnc.MidB(strSimei, LineLength + 1)
                     End Select
@@ -734,7 +734,7 @@ Public Class InsertCrLf
             If sjisEnc.LenB(strSimei) > LineLength Then
                 Select Case sjisEnc.CheckMultiByteChar(strSimei, LineLength)
                     Case ShiftJis.CharCode.ANK2BYTE
-                        SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength - 2) & vbCrLf & sjisEnc.MidB(strSimei, LineLength)
+                        SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength - 1) & vbCrLf & sjisEnc.MidB(strSimei, LineLength)
                     Case Else
                         SimeiCheck1 = sjisEnc.LeftB(strSimei, LineLength) & vbCrLf & sjisEnc.MidB(strSimei, LineLength + 1)
                 End Select
