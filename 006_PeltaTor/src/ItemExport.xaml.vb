@@ -137,9 +137,11 @@ Public Class ItemExport
             fileType = FileType.ftExcel
         End If
 
-        ' The save dialog's OverwritePrompt has already asked to replace this file.
+        ' The save dialog's OverwritePrompt has already asked to replace this file. The new content
+        ' is written beside it first, so the old file stays until the export has succeeded.
+        Dim writeFile As String = exportFile
         If File.Exists(exportFile) Then
-            File.Delete(exportFile)
+            writeFile = Path.Combine(Path.GetDirectoryName(exportFile), Path.GetRandomFileName() & Path.GetExtension(exportFile))
         End If
 
         ' The shop ID is passed through _db.Escape because it is placed inside a quoted SQL
@@ -156,12 +158,13 @@ Public Class ItemExport
 
         ' Trim strips the indentation and line breaks around the XML literal's text.
         Dim command As String = sql.Value.Trim()
+        Try
         Using dt As DataTable = _db.Read(command)
 
             Select Case fileType
                 Case FileType.ftText
                     '出力
-                    Using sw As StreamWriter = New StreamWriter(exportFile, False, sjisEnc.Encoding)
+                    Using sw As StreamWriter = New StreamWriter(writeFile, False, sjisEnc.Encoding)
                         'ヘッダー
                         If (outputHeader = True) Then
                             ' Header names are written unquoted, while every data field is quoted.
@@ -220,7 +223,7 @@ Public Class ItemExport
 
                 Case FileType.ftExcel
                     Using xls As New AdvanceSoftware.ExcelCreator.Xlsx.XlsxCreator
-                        xls.CreateBook(exportFile, 1, AdvanceSoftware.ExcelCreator.xlsxVersion.ver2007)
+                        xls.CreateBook(writeFile, 1, AdvanceSoftware.ExcelCreator.xlsxVersion.ver2007)
 
                         xls.SheetNo = 0
                         xls.SheetName = "商品"
@@ -279,6 +282,17 @@ Public Class ItemExport
 
             End Select
         End Using
+
+        If (writeFile <> exportFile) Then
+            File.Replace(writeFile, exportFile, Nothing)
+        End If
+        Catch
+            ' The partly written file is removed and the file that was there is kept.
+            If (writeFile <> exportFile) AndAlso File.Exists(writeFile) Then
+                File.Delete(writeFile)
+            End If
+            Throw
+        End Try
 
     End Sub
     ''' <summary>
