@@ -78,9 +78,9 @@ Public Class Kansuji
         ' Len and Mid are 1-based. An empty or Nothing value skips the loop and returns "".
         For i = 1 To Len(value)
             s = Mid(value, i, 1) '1文字づつ判定
-            ' PrevChar is left out here, so 〇 and ０ always test as 0 in this scan and split a run
-            ' rather than join it.
-            aryKan = F_CheckKansuji(s)
+            ' PrevChar is the previous character only while a run is open, so 〇 and ０ join a run
+            ' but never start one.
+            aryKan = F_CheckKansuji(s, If(KanFlag = 1, Mid(value, i - 1, 1), ""))
             If aryKan Then '漢数字だったら
                 CNV = CNV & s
                 KanFlag = 1
@@ -154,19 +154,19 @@ Public Class Kansuji
 
         '億
         If intPos1 <= 5 And intPos1 >= 2 Then
-            OKU = F_Get4Keta(Left(value, intPos1 - 1))
+            OKU = F_Get4Keta(If(intPos < intPos1, Mid(value, intPos + 1, intPos1 - intPos - 1), Left(value, intPos1 - 1)))
         ElseIf intPos1 > 5 Then
             If intPos
                 ' When 兆 is present, the oku group is the text between 兆 and 億.
                 OKU = F_Get4Keta(Mid(value, intPos + 1, intPos1 - intPos - 1))
             Else
-                OKU = F_Get4Keta(Mid(value, intPos1 - 5, intPos1 - 1))
+                OKU = F_Get4Keta(Left(value, intPos1 - 1))
             End If
         End If
 
         '万
         If intPos2 <= 5 And intPos2 >= 2 Then
-            man = F_Get4Keta(Left(value, intPos2 - 1))
+            man = F_Get4Keta(If(Math.Max(intPos, intPos1) < intPos2, Mid(value, Math.Max(intPos, intPos1) + 1, intPos2 - Math.Max(intPos, intPos1) - 1), Left(value, intPos2 - 1)))
         ElseIf intPos2 > 5 Then
             If intPos1
                 ' The man group starts after the nearest higher unit present: 億 first, then 兆.
@@ -174,7 +174,7 @@ Public Class Kansuji
             ElseIf intPos
                 man = F_Get4Keta(Mid(value, intPos + 1, intPos2 - intPos - 1))
             Else
-                man = F_Get4Keta(Mid(value, intPos2 - 5, intPos2 - 1))
+                man = F_Get4Keta(Left(value, intPos2 - 1))
             End If
         End If
 
@@ -624,8 +624,8 @@ Public Class Kansuji
             '零(数字の０)
             Case KANSUJI_ZERO_1, KANSUJI_ZERO_2
                 ' The recursive call gets no PrevChar. So a zero counts only when the character
-                ' before it is a non-zero numeral; a zero after another zero returns 0.
-                If F_CheckKansuji(PrevChar) Then
+                ' before it is a non-zero numeral or another zero.
+                If F_CheckKansuji(PrevChar) = 1 OrElse PrevChar = KANSUJI_ZERO_1 OrElse PrevChar = KANSUJI_ZERO_2 Then
                     Return 1
                 Else
                     Return 0
