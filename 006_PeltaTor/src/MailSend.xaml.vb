@@ -203,7 +203,12 @@ Public Class MailSend
 
 		Select Case _template.DB_OR_CSV
 			Case SendTmpl.DBorCSVKind.DB, SendTmpl.DBorCSVKind.BEFORE_DB, SendTmpl.DBorCSVKind.SINGLE_DB
-				ConnectDB()
+				Try
+					ConnectDB()
+				Catch ex As Exception
+					MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+					Return False
+				End Try
 				Try
 					dbUser.GetPrimaryKeys(_template.SEND_TABLE, keyInfo)
 					Dim _keys As New Text.StringBuilder
@@ -260,6 +265,7 @@ Public Class MailSend
 				GetCSVExcelHeader()         ' ヘッダ取得
 
 				Dim _recVal As String = String.Empty	' 差込信フィールドの値
+				Try
 				Using csvData As FileIO.TextFieldParser = GetCSVParser()
 					If csvData.EndOfData = False Then
 						If _template.CSV_TOUT <> 0 Then
@@ -302,6 +308,9 @@ Public Class MailSend
 					Loop
 					csvData.Close()
 				End Using   ' csvData
+				Catch ex As Exception
+					MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+				End Try
 
 			Case SendTmpl.DBorCSVKind.EXCEL
 				Try
@@ -367,8 +376,8 @@ Public Class MailSend
 							CreateMessageFile(_idx, _buff.Item("TO").ToString, _body, _subject, _attachFile)
 						End If
 					Next
-				Catch
-					Throw
+				Catch ex As Exception
+					MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
 				Finally
 					CloseXlsx()
 				End Try
@@ -1135,6 +1144,7 @@ CheckIfPhraseExit:
 
 		SmtpLogin(sc)
 
+		Try
 		msgIdx = 0
 		sentCount = 0
 		mail = Nothing
@@ -1175,7 +1185,9 @@ CheckIfPhraseExit:
 		Next
 
 		DisplayProcessMesssage(_account.ACCOUNT_ID & ":" & _account.SMTP_SERVER & " 切断中・・・")
-		sc.Logout()
+		Finally
+			sc.Logout()
+		End Try
 	End Sub
 
 	Private Sub Pop3Login()
