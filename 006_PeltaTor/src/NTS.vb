@@ -88,6 +88,9 @@ Public Class NTS
             If IO.File.Exists(ProgDir & "\" & APP_STATUS_FILE) Then
                 IO.File.Delete(ProgDir & "\" & APP_STATUS_FILE)
             End If
+            If IO.File.Exists(ProgDir & "\" & APP_STATUS_TEXT_FILE) Then
+                IO.File.Delete(ProgDir & "\" & APP_STATUS_TEXT_FILE)
+            End If
 
             SetCycle(Cycle)
             SetZKeyin()
