@@ -45,6 +45,10 @@ Friend Class NumberTextBoxBehavior
         Select Case e.Key
             Case Key.D0 To Key.D9, Key.NumPad0 To Key.NumPad9
                 ' 0-9の数値を許可
+                If (Keyboard.Modifiers And ModifierKeys.Shift) = ModifierKeys.Shift Then
+                    e.Handled = True
+                    Return
+                End If
             Case Key.Return, Key.Tab, Key.Back, Key.Delete
                 ' Enter/Tab/BackSpace/Delete
             Case Else
