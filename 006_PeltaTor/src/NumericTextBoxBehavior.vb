@@ -98,6 +98,7 @@ Friend Class NumericTextBoxBehavior
         Select Case e.Key
             Case Key.D0 To Key.D9, Key.NumPad0 To Key.NumPad9
                 ' 0-9の数値を許可
+                If e.Key <= Key.D9 AndAlso (Keyboard.Modifiers And ModifierKeys.Shift) = ModifierKeys.Shift Then e.Handled = True
             Case Key.Subtract, Key.OemMinus
                 ' マイナス値かチェック
                 If 0 <= GetMinValue(Me) Then
