@@ -793,7 +793,7 @@ Partial Public Class OrderDetail
 							soufFunoID = Cst.No
 						Case CustomerCheck.CustomerUpdateMode.DATA_UPDATE
 							Dim oc As Cursor = Me.Cursor
-							Me.Cursor = Cursors.Wait
+							Me.Cursor = Cursors.Arrow
 							Cst.SelectFormCaption = "届け先情報"
 							Cst.SelectFormLabel = simei & " 様の更新先を指定して下さい。"
 							Cst.Kbn = 1
