@@ -65,14 +65,14 @@ Partial Public Class OrderDetail
 					[請求額] = [請求額] + <%= StringLib.EmptyToZeroD(txtSeiGaku.Text) %>
 					,[入金額] = [入金額] + <%= StringLib.EmptyToZeroD(txtNyu_gaku.Text) %>
 					,[最終請求日] = CASE WHEN [最終請求日] IS NULL THEN
-						'<%= _db.Escape(txtSei_date.Text) %>'
+						<%= If(String.IsNullOrEmpty(txtSei_date.Text), "null", "'" & _db.Escape(txtSei_date.Text) & "'") %>
 					WHEN CONVERT(NVARCHAR, [最終請求日], 111) &lt; '<%= _db.Escape(txtSei_date.Text) %>' THEN
 						'<%= _db.Escape(txtSei_date.Text) %>'
 					ELSE
 						[最終請求日]
 					END
 					,[最終入金日] = CASE WHEN [最終入金日] IS NULL THEN
-						'<%= _db.Escape(txtNyu_date.Text) %>'
+						<%= If(String.IsNullOrEmpty(txtNyu_date.Text), "null", "'" & _db.Escape(txtNyu_date.Text) & "'") %>
 					WHEN CONVERT(NVARCHAR, [最終入金日], 111) &lt; '<%= _db.Escape(txtNyu_date.Text) %>' THEN
 						'<%= _db.Escape(txtNyu_date.Text) %>'
 					ELSE
@@ -287,8 +287,8 @@ Partial Public Class OrderDetail
     ''' <returns>どこのフィールドか返します。[1-5: EMAIL1-5] [0: なし]</returns>
     Private Function GetUpdateEmailField(ByVal cusNo As Integer, ByVal eMail As String, ByVal prevEMail As String) As Integer
         ' The order here differs from the TEL version: prevEMail is matched before eMail.
-        ' Empty-slot filling and the fallback cover only EMAIL to EMAIL3, so EMAIL4 and EMAIL5 are
-        ' returned only on a match.
+        ' Empty-slot filling covers EMAIL to EMAIL5, and the fallback overwrites EMAIL when all are
+        ' filled.
         Dim ret As Integer = 0
 
         '顧客を取得
@@ -339,6 +339,10 @@ Partial Public Class OrderDetail
                     ElseIf String.IsNullOrEmpty(.Item("EMAIL3").ToString()) Then
                         '3番目の項目が空なら更新する
                         ret = 3
+                    ElseIf String.IsNullOrEmpty(.Item("EMAIL4").ToString()) Then
+                        ret = 4
+                    ElseIf String.IsNullOrEmpty(.Item("EMAIL5").ToString()) Then
+                        ret = 5
                     Else
                         '全部アサインされていた場合は上書き
                         ret = 1
