@@ -89,7 +89,7 @@ Partial Public Class OrderDetail
             End If
         Next
 
-        If tabSoufu.SelectedIndex <> 0 Then
+        If tabSoufu.SelectedIndex >= 0 Then
             For i As Integer = 0 To Me.grdDetail.Items.Count - 1
                 ' The DataGrid's new-row placeholder is a NamedObject rather than a Detail, so it
                 ' must be skipped before the CType cast.
@@ -309,6 +309,7 @@ Partial Public Class OrderDetail
         Me.txtSCompany.Text = Me.RemoveNeedlessChar(Me.txtSCompany.Text)
         Me.txtSDivision.Text = Me.RemoveNeedlessChar(Me.txtSDivision.Text)
         Me.txtSSimei.Text = Me.RemoveNeedlessChar(Me.txtSSimei.Text)
+        Me.txtSKana.Text = Me.RemoveNeedlessChar(Me.txtSKana.Text)
         Me.txtSYubin.Text = Me.RemoveNeedlessChar(Me.txtSYubin.Text)
         Me.txtSTel.Text = Me.RemoveNeedlessChar(Me.txtSTel.Text)
         Me.txtCustomer_id.Text = Me.RemoveNeedlessChar(Me.txtCustomer_id.Text)
@@ -383,6 +384,9 @@ Partial Public Class OrderDetail
 
             txtID.Text = id.ToString()
 
+            'データが更新されたのでフラグを変更
+            Me.isDirtyData = False
+
         Catch ex As Exception
             Me._db.RollBack()
             MessageBoxEx.Show(Me, ex.Message, Title, MessageBoxButton.OK, MessageBoxImage.Error)
@@ -391,9 +395,6 @@ Partial Public Class OrderDetail
         Finally
             Me.Cursor = curCursor
         End Try
-
-        'データが更新されたのでフラグを変更
-        Me.isDirtyData = False
 
         'メイン画面のリストをデータが出るように更新
         Me._listWindow.AutoSearch(Me)
