@@ -93,8 +93,8 @@ Public Partial Class OrderDetailSerachCus
     Private _customerData As DataTable = Nothing        '取得データを保持するテーブル(顧客)
     Private _detailData As DataTable = Nothing          '取得データを保持するテーブル(明細)
     ''' <summary>
-    ''' Stays Nothing until a confirm with a selected customer. Closing with the close button does
-    ''' not reset it.
+    ''' Stays Nothing until a confirm with a selected customer reads all its checked lines. Closing
+    ''' with the close button does not reset it.
     ''' </summary>
     Public ReadOnly Property ResultData As OrderDetailSerachCus.Result
         Get
@@ -163,8 +163,7 @@ Public Partial Class OrderDetailSerachCus
         Try
 
             ' _result is assigned before the detail reads. If one of those reads fails, the
-            ' message is shown, the window stays open, and ResultData keeps this partly filled
-            ' object.
+            ' message is shown, the window stays open, and ResultData is reset to Nothing.
             _result = New Result()
 
             _result.CustNo = StringLib.NullToEmpty(dtrv(CustomerDataColumn.CUSTNO).ToString())
@@ -233,6 +232,7 @@ Public Partial Class OrderDetailSerachCus
             Next
 
         Catch ex As Exception
+            _result = Nothing
             MessageBoxEx.Show(Me, ex.Message, Title, MessageBoxButton.OK, MessageBoxImage.Error)
             Return
 
