@@ -1782,8 +1782,11 @@ RETRY:          dlg = New EntryDBPassword()
 
             Me.Cursor = Cursors.Wait
             DBDisconnect()
-            File.Copy(CommonClass.DataFilePath, filename, True)
-            DBConnect()
+            Try
+                File.Copy(CommonClass.DataFilePath, filename, True)
+            Finally
+                DBConnect()
+            End Try
 
             MessageBoxEx.Show(Me, "終了しました。", "データの退避", MessageBoxButton.OK, MessageBoxImage.Information)
         Catch ex As Exception
@@ -1852,10 +1855,13 @@ RETRY:          dlg = New EntryDBPassword()
 
             ' The connection must be closed before the open data file is copied and replaced.
             DBDisconnect()
-            File.Copy(CommonClass.DataFilePath, CommonClass.DataFilePath + ".back", True)
-            File.Copy(filename, CommonClass.DataFilePath, True)
-            ' If the restored file has another password, DBConnect prompts for it again.
-            DBConnect()
+            Try
+                File.Copy(CommonClass.DataFilePath, CommonClass.DataFilePath + ".back", True)
+                File.Copy(filename, CommonClass.DataFilePath, True)
+            Finally
+                ' If the restored file has another password, DBConnect prompts for it again.
+                DBConnect()
+            End Try
 
             ' ワーク系クリア
             Dim sb As New System.Text.StringBuilder
