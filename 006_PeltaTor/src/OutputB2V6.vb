@@ -807,7 +807,7 @@ Friend Class OutputB2V6
             End If
 
             If index > -1 Then
-                startHour = StringLib.ValI(value.Substring(2, index))
+                startHour = StringLib.ValI(value.Substring(2, index - 2))
                 ' An "AM" after the separator is skipped by starting three characters past it.
                 If value.Substring(index + 1).StartsWith("AM") Then
                     endHour = StringLib.ValI(value.Substring(index + 3))
@@ -827,7 +827,7 @@ Friend Class OutputB2V6
             End If
 
             If index > -1 Then
-                startHour = StringLib.ValI(value.Substring(2, index))
+                startHour = StringLib.ValI(value.Substring(2, index - 2))
                 If value.Substring(index + 1).StartsWith("PM") Then
                     endHour = StringLib.ValI(value.Substring(index + 3))
                 Else
