@@ -190,7 +190,7 @@ Public Class PaymentConvini
                         ' 69-76, store 77-92. A data line shorter than 93 characters throws.
                         ' The outer Catch then shows the message, and the grid keeps its
                         ' previous contents because DataContext is set only after the loop.
-                        If buf(0) = "2"c Then   ' データ行
+                        If 0 < buf.Length AndAlso buf(0) = "2"c Then   ' データ行
 
                             isRecord = True
                             rowData = dispTable.NewRow()
