@@ -362,11 +362,15 @@ Public Class PaymentList
                     sql.AppendFormat(" WHERE [ID] = {0}", td.ID)
                     '処理実行
                     _db.Execute(sql.ToString)
-                    td.IsDirty = False
                 End If
             Next
 
             _db.Transaction = False
+
+            ' コミット後に差分フラグをクリア
+            For Each savedRow In data.Details
+                savedRow.IsDirty = False
+            Next
 
             MessageBoxEx.Show(Me, "登録しました。", Title, MessageBoxButton.OK, MessageBoxImage.Information)
 
