@@ -231,7 +231,7 @@ Public Class ImportsTests
                 Dim found As RMS.Response.SearchOrderResponse = search.Execute()
                 Assert.True(found.MessageModelList(0).IsValid())
                 Assert.Equal({"R-1"}, found.orderNumberList.ToArray())
-                Assert.Contains("Authorization: ESA ", requests(0))
+                Assert.Contains("Authorization: ***", requests(0))
 
                 Dim getOrder As New RMS.GetOrder(com)
                 getOrder.OrderNumberList.AddRange(found.orderNumberList)

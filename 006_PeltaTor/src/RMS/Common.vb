@@ -25,9 +25,9 @@ Class Common
 
     Private Function GetAllHeaders(ByVal headers As Net.WebHeaderCollection) As String
         Dim str As New Text.StringBuilder
-        ' Every header, Authorization included, goes into the log text.
+        ' Every header goes into the log text; the Authorization value is masked.
         For Each k As String In headers.AllKeys
-            str.AppendFormat("{0}: {1}", k, headers(k))
+            str.AppendFormat("{0}: {1}", k, If(String.Equals(k, "Authorization", StringComparison.OrdinalIgnoreCase), "***", headers(k)))
             str.AppendLine()
         Next
         Return str.ToString
