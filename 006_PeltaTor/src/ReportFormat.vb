@@ -537,18 +537,19 @@ Public Class RptFmtMaker
 
                 row = rows(index)
 
+                ' Rows with an empty section are written under the OrgSectionName heading.
+                If String.IsNullOrEmpty(row.Section) Then
+                    row.Section = rptConstant.OrgSectionName
+                End If
+
                 ' Rows must arrive grouped by section. A new section block opens whenever the
                 ' section differs from the previous row's, so a section that appears again later
                 ' is written twice.
-                If StringLib.CompareText(row.Section, prevSectionName) <> 0 Then
+                If firstTime OrElse StringLib.CompareText(row.Section, prevSectionName) <> 0 Then
                     If firstTime = False Then
                         dest = dest & rptConstant.SectionEnd & vbCrLf
                     End If
                     firstTime = False
-                    ' Rows with an empty section are written under the OrgSectionName heading.
-                    If String.IsNullOrEmpty(row.Section) Then
-                        row.Section = rptConstant.OrgSectionName
-                    End If
                     dest &= rptConstant.SectionNameStart & row.Section & rptConstant.SectionNameEnd & vbCrLf
                     prevSectionName = row.Section
                 End If
