@@ -116,12 +116,12 @@ Public Class ReportLib
                         colValue = NullToEmpty(dt.Rows(0).Item(colName).ToString)
                         templateFormatBuff.Append(FieldFormat(colValue, templateFormat))
                     End If
+                    cursor = templateFormatBuff.Length
                     templateFormatBuff.Append(body.Substring(endNo + REPLACE_BODY_TAG_END.Length))
                     body = templateFormatBuff.ToString()
 
-                    ' Scanning resumes where the tag began, so substituted text is scanned again
+                    ' Scanning resumes after the substituted text, so it is not scanned again
                     ' for tags.
-                    cursor = startNo
                     Array.Clear(templateFormat, 0, templateFormat.Length)
                 Else
                     ' An opening tag with no closing tag is left as is, and scanning moves past it
@@ -421,9 +421,11 @@ Public Class ReportLib
                     End If
                 End If
 
-                ' A CRLF directly after "?>" is not kept as part of the body.
+                ' A CRLF directly after "?>" is not kept as part of the body, unless the removal already
+                ' starts at the CRLF before the tag, which this one then stands for.
                 If StrComp(Mid(template, fo + Len(BODY_FIELD_IF_TAG_MID), 2), vbCrLf, CompareMethod.Binary) = 0 Then
                     fo = fo + 2
+                    If st <> comd Then th = Mid(th, 3)
                 End If
 
                 comd = InStrRev(template, vbCrLf, iff, CompareMethod.Binary)

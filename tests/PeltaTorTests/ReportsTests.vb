@@ -96,4 +96,18 @@ Public Class ReportsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ConditionOnItsOwnLineAddsNoBlankLineBeforeTheBody()
+        Dim dt As New DataTable
+        dt.Columns.Add("支払方法", GetType(String))
+        dt.Rows.Add("代金引換")
+        Dim body As String = "拝啓" & vbCrLf & "<?IF 支払方法 == '代金引換'?>" & vbCrLf & "代引手数料がかかります。" & vbCrLf & "<?ENDIF?>"
+        Call New ReportLib().ReplaceBody(body, dt)
+        Assert.Equal("拝啓" & vbCrLf & "代引手数料がかかります。" & vbCrLf, body)
+        ' An indented condition drops the line break before it, and the one after it takes its place.
+        body = "拝啓" & vbCrLf & "  <?IF 支払方法 == '代金引換'?>" & vbCrLf & "代引手数料がかかります。" & vbCrLf & "<?ENDIF?>"
+        Call New ReportLib().ReplaceBody(body, dt)
+        Assert.Equal("拝啓" & vbCrLf & "代引手数料がかかります。" & vbCrLf, body)
+    End Sub
+
 End Class
