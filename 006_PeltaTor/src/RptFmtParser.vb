@@ -238,7 +238,7 @@ Public Class RptFmtParser
       ' The value runs up to the matching closing tag, built from the start tag, the end
       ' indicator, the same title and the end tag. Attribute tags are matched case-sensitively
       ' here, unlike section and field tags.
-      tmpPos2 = InStr(tmpPos1 + 1, field, m_Constant.AttributeStart + m_Constant.EndTagIndicate + title + m_Constant.AttributeEnd, CompareMethod.Binary)
+      tmpPos2 = InStr(tmpPos1, field, m_Constant.AttributeStart + m_Constant.EndTagIndicate + title + m_Constant.AttributeEnd, CompareMethod.Binary)
       If tmpPos2 <> 0 Then
         value = Mid(field, tmpPos1, tmpPos2 - tmpPos1)
         position = tmpPos2 + 1
