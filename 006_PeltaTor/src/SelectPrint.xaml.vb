@@ -267,10 +267,10 @@ Partial Public Class SelectPrint
             End Select
             Dim chkDistinct As Boolean = False
             ' Duplicate removal needs a label report, the distinct option, and a source table
-            ' other than CUSTOMER. This comparison is case-sensitive.
+            ' other than CUSTOMER. This comparison ignores case.
             If dbRep.Lbl_rpt <> 0 AndAlso _
                     printOption.IsDistinct = True AndAlso _
-                    String.Compare(dbRep.Other_tbl_name, "CUSTOMER") <> 0 Then
+                    String.Compare(dbRep.Other_tbl_name, "CUSTOMER", True) <> 0 Then
                 chkDistinct = True
             End If
 
@@ -298,12 +298,6 @@ Partial Public Class SelectPrint
                                 & vbLf & StringLib.NullToEmpty(oneRow("氏名").ToString)) = True Then
                             Continue For
                         End If
-                        ' The key is registered before the ID/SOUF_NO check and the carrier filter
-                        ' run. A row dropped by those later steps still blocks later rows that
-                        ' share its phone and name.
-                        sqlCheck.Add(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
-                                & vbLf & StringLib.NullToEmpty(oneRow("氏名").ToString))
-
                     End If
 
                     If flgSyuyYMD = True Then
@@ -363,6 +357,13 @@ Partial Public Class SelectPrint
                             End Select
                         End If
 
+                    End If
+
+                    ' The key is registered only after the ID/SOUF_NO check and the carrier filter
+                    ' have kept the row.
+                    If chkDistinct = True Then
+                        sqlCheck.Add(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
+                                & vbLf & StringLib.NullToEmpty(oneRow("氏名").ToString))
                     End If
 
                     ' Rows go to the customer table only when Other_tbl_name is CUSTOMER, ignoring
