@@ -37,6 +37,7 @@ Partial Public Class SetteiLoginDetail
         If Not String.IsNullOrEmpty(_userName) Then
             'ユーザー情報を表示する
             DisplayData(_userName)
+            txtUserName.Tag = txtUserName.Text
             'パスワードボックスにフォーカスを設定する
             System.Windows.Input.Keyboard.Focus(txtPasswd)
         End If
@@ -150,10 +151,11 @@ Partial Public Class SetteiLoginDetail
             xcSQL.Add(vbLf + "WHERE [ENABLED] = 1")
             xcSQL.Add(vbLf + "AND [PERMISSION] = ")
             xcSQL.Add(3)    '管理者
+            xcSQL.Add(vbLf + "AND [USER_NAME] <> @USER_NAME")
             Dim strSQL As String = xcSQL.Value.Trim()
 
             'SQL実行
-            Using dt As DataTable = _db.Read(strSQL)
+            Using dt As DataTable = _db.Read(strSQL, {New Database.Parameter("@USER_NAME", Database.ParameterTypeKind.NVarchar, txtUserName.Text)})
                 If 0 = dt.Rows.Count Then
                     MessageBoxEx.Show(Me, "有効な管理者権限を持つユーザーを登録して下さい。", Title, MessageBoxButton.OK, MessageBoxImage.Warning)
                     Return False
