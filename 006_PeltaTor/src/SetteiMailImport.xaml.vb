@@ -228,10 +228,10 @@ RenameLoop:
                                             GoTo RenameLoop
                                         End If
 
-                                        ' Dictionary.Add throws if the same source name is renamed
-                                        ' a second time in one file, and that aborts and rolls
-                                        ' back the whole import.
-                                        fmt_rename.Add(fields(1), fmtName)
+                                        ' If the same source name is renamed a second time in one
+                                        ' file, the newer name replaces the earlier entry, so the
+                                        ' FD rows that follow use the newer name.
+                                        fmt_rename(fields(1)) = fmtName
                                         fields(1) = fmtName
                                         import = True
 
