@@ -64,7 +64,7 @@ Partial Public Class SetteiReportFormat
 
             Me.cboReport.ItemsSource = Me.reports
         Catch ex As Exception
-            ' 例外は無視
+            MessageBoxEx.Show(Me, ex.Message, Title, MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
     End Sub
