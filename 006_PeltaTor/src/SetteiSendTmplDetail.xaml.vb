@@ -926,12 +926,12 @@ Partial Public Class SetteiSendTmplDetail
                         Case 5
                             optInputSQLServer.IsChecked = True
                             ' For SQL Server, SEND_DATA holds the server and database joined by
-                            ' COMP_DB_NAME_SEPARATOR, split at the first backslash. For example,
+                            ' COMP_DB_NAME_SEPARATOR, split at the last backslash. For example,
                             ' HOST\SALES gives server HOST and database SALES. Without a backslash
                             ' the whole text becomes the database name and the server box is left
                             ' empty.
                             Dim ss As String = StringLib.NullToEmpty(dr("SEND_DATA").ToString())
-                            Dim posi As Integer = ss.IndexOf(COMP_DB_NAME_SEPARATOR)
+                            Dim posi As Integer = ss.LastIndexOf(COMP_DB_NAME_SEPARATOR)
 
                             If -1 < posi Then
                                 txtSQLServerName.Text = ss.Substring(0, posi)
@@ -1196,9 +1196,9 @@ Partial Public Class SetteiSendTmplDetail
                 Keyboard.Focus(cboExcelTable)
                 Return False
             End If
-            ' Start and end values are required only in automatic mode; chkExcelAuto_Checked fills
+            ' Start and end values are required only in manual mode, where the user enters
             ' them.
-            If chkExcelAuto.IsChecked = True Then
+            If chkExcelAuto.IsChecked = False Then
                 If String.IsNullOrEmpty(txtExcelStart.Text) = True Then
                     tabInput.IsSelected = True
                     MessageBoxEx.Show(Me, "開始値を入力して下さい。", Me.Title, , MessageBoxImage.Warning)
@@ -1471,13 +1471,17 @@ Partial Public Class SetteiSendTmplDetail
             If System.IO.File.Exists(txtExcelPath.Text) Then
                 If String.Compare(txtExcelPath.Text, txtExcelPath.Tag) <> 0 Then
                     Dim fld As String = cboExcelTable.SelectedItem
-                    Dim tbl As List(Of String) = CommonClass.GetSheetName(xlsx, txtExcelPath.Text)
-                    cboExcelTable.ItemsSource = tbl
-                    If String.IsNullOrEmpty(fld) = False Then
-                        If tbl.Contains(fld) Then
-                            cboExcelTable.SelectedValue = fld
+                    Try
+                        Dim tbl As List(Of String) = CommonClass.GetSheetName(xlsx, txtExcelPath.Text)
+                        cboExcelTable.ItemsSource = tbl
+                        If String.IsNullOrEmpty(fld) = False Then
+                            If tbl.Contains(fld) Then
+                                cboExcelTable.SelectedValue = fld
+                            End If
                         End If
-                    End If
+                    Catch ex As Exception
+                        MessageBoxEx.Show(Me, ex.Message, Me.Title, , MessageBoxImage.Error)
+                    End Try
                 End If
             End If
         End If
