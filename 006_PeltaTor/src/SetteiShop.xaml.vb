@@ -128,10 +128,10 @@ Public Class SetteiShop
             Me._paymentData = Nothing
         End If
         Me.MakePaymentData()
-        Me.grdPayment.DataContext = Me._paymentData
         ' Resetting Tag to -1 stops UpdateGrdPayment from writing the edit boxes into a row of the
         ' freshly built table.
         Me.grdPayment.Tag = -1
+        Me.grdPayment.DataContext = Me._paymentData
         Me.ClearPayment()
 
         If (Me._tantoData IsNot Nothing) Then
@@ -924,6 +924,7 @@ Public Class SetteiShop
         Dim ret As MessageBoxResult = MessageBoxEx.Show(Me, "支払方法の" + (Me.grdPayment.SelectedIndex + 1).ToString() + "行目を削除しますか？", _
                                                         Me.Title, MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No)
         If (ret <> MessageBoxResult.Yes) Then Exit Sub
+        Me.grdPayment.Tag = -1
         Me._paymentData.Rows.RemoveAt(Me.grdPayment.SelectedIndex)
     End Sub
 
