@@ -496,7 +496,7 @@ Public Partial Class SetteiSiwakeDetail
 
         Me.Cursor = Cursors.Wait
 
-        cboSQLTable.Items.Clear()
+        cboSQLTable.ItemsSource = Nothing
 
         Try
             Dim db As New Database(Database.DataTypeKind.SQLServer)
@@ -659,10 +659,16 @@ Public Partial Class SetteiSiwakeDetail
         ' blank.
         _columnNames.Insert(0, String.Empty)
 
-        ' Any mapping not found in the new column list is cleared. With only the blank entry
-        ' present, every mapping is cleared.
+        ' Any mapping not found in its own table's column list is cleared. With only the blank
+        ' entry present, every destination-table mapping is cleared.
         For Each value As SetteiSiwakeDetailField In data.Fields
-            If String.IsNullOrEmpty(value.DbItemName) = False AndAlso Me._columnNames.Contains(value.DbItemName) = False Then
+            Dim names As List(Of String) = Me._columnNames
+            If String.Compare(value.OtherTable, "CHUMON_D", True) = 0 Then
+                names = Me._chumondNames
+            ElseIf String.Compare(value.OtherTable, "CHUMON_Z", True) = 0 Then
+                names = Me._chumonzNames
+            End If
+            If String.IsNullOrEmpty(value.DbItemName) = False AndAlso names.Contains(value.DbItemName) = False Then
                 value.DbItemName = String.Empty
             End If
         Next
@@ -788,12 +794,12 @@ Public Partial Class SetteiSiwakeDetail
                             Case 5
                                 optOutputSQLServer.IsChecked = True
                                 ' DB_PATH holds the server and database joined by
-                                ' COMP_DB_NAME_SEPARATOR. The split is at the first separator, so
+                                ' COMP_DB_NAME_SEPARATOR. The split is at the last separator, so
                                 ' "HOST\ORDERS" gives server "HOST" and database "ORDERS", and any
-                                ' later separator stays in the database name. With no separator,
+                                ' earlier separator stays in the server name. With no separator,
                                 ' the whole value is the database name and the server is blank.
                                 Dim tmp As String = StringLib.NullToEmpty(.Item("DB_PATH").ToString())
-                                Dim pos As Integer = tmp.IndexOf(COMP_DB_NAME_SEPARATOR)
+                                Dim pos As Integer = tmp.LastIndexOf(COMP_DB_NAME_SEPARATOR)
                                 If -1 < pos Then
                                     txtSQLServerName.Text = tmp.Substring(0, pos)
                                     txtSQLDbName.Text = tmp.Substring(pos + 1)
@@ -976,7 +982,7 @@ Public Partial Class SetteiSiwakeDetail
                     siwake.OVERWRITE = Convert.ToByte(If(chkTsuhanDuplicate.IsChecked = True, 1, 0))
                 Case OutputKind.SQLServer
                     siwake.DB_OR_CSV = Tortevex.Tsuhan.Data.Siwake.DBorCSVKind.SQLServer
-                    ' Loading splits DB_PATH again at the first COMP_DB_NAME_SEPARATOR.
+                    ' Loading splits DB_PATH again at the last COMP_DB_NAME_SEPARATOR.
                     siwake.DB_PATH = Me.txtSQLServerName.Text & COMP_DB_NAME_SEPARATOR & Me.txtSQLDbName.Text
                     siwake.TBL_NAME = CType(Me.cboSQLTable.SelectedValue, String)
             End Select
@@ -1017,7 +1023,7 @@ Public Partial Class SetteiSiwakeDetail
                 siwake.SPLITC_CRLF = False
             End If
 
-            Dim results As Tortevex.Tsuhan.Siwake.Result() = Nothing
+            Dim results As Tortevex.Tsuhan.Siwake.Result() = New Tortevex.Tsuhan.Siwake.Result() {}
             Dim idx As Integer = -1
             ' Only rows with an output name are sent, so the blank padding rows never reach
             ' Validation. The array grows by one per mapped row.
@@ -1834,7 +1840,7 @@ Public Partial Class SetteiSiwakeDetail
 
             SetTableName(OutputKind.Access)
 
-            If String.IsNullOrEmpty(selectedValue) = False Then
+            If String.IsNullOrEmpty(selectedValue) = False AndAlso cboMDBTable.ItemsSource IsNot Nothing Then
                 If CType(cboMDBTable.ItemsSource, List(Of String)).Contains(selectedValue) Then
                     cboMDBTable.SelectedValue = selectedValue
                 End If
@@ -1859,15 +1865,19 @@ Public Partial Class SetteiSiwakeDetail
                 If String.Compare(txtExcelPath.Text, CType(txtExcelPath.Tag, String)) <> 0 Then
                     Dim selectedValue As String = CType(cboExcelTable.SelectedItem, String)
 
-                    Dim sheets As List(Of String) = CommonClass.GetSheetName(xlsx, txtExcelPath.Text)
+                    Try
+                        Dim sheets As List(Of String) = CommonClass.GetSheetName(xlsx, txtExcelPath.Text)
 
-                    cboExcelTable.ItemsSource = sheets
+                        cboExcelTable.ItemsSource = sheets
 
-                    If String.IsNullOrEmpty(selectedValue) = False Then
-                        If sheets.Contains(selectedValue) Then
-                            cboExcelTable.SelectedValue = selectedValue
+                        If String.IsNullOrEmpty(selectedValue) = False Then
+                            If sheets.Contains(selectedValue) Then
+                                cboExcelTable.SelectedValue = selectedValue
+                            End If
                         End If
-                    End If
+                    Catch ex As Exception
+                        MessageBoxEx.Show(Me, ex.Message, Me.Title, MessageBoxButton.OK, MessageBoxImage.Error)
+                    End Try
                 End If
             End If
         End If
