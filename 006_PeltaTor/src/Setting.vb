@@ -254,6 +254,8 @@ Public Class Setting
       Case REGKEY.RegPrevTemplate
         retKey = REG_KEY_PREVTEMPLATE
 
+      Case REGKEY.RegRDbPath
+        retKey = REG_KEY_REPORT_MDB
       Case REGKEY.BackUpPath
         retKey = REG_KEY_BACKUP_PATH
 
@@ -458,6 +460,8 @@ Public Class Setting
           ' The key name is a literal rather than one of the constants above.
           retKey = "UserKey"
 
+      Case REGKEY.RegReportFormat
+        retKey = REG_KEY_REPORTFORMAT
       Case REGKEY.RegSiwakeSkipOverflowMsg
         retKey = REG_KEY_SIWAKE_SKIPOVERFLOWFIELD
 
