@@ -327,8 +327,10 @@ Partial Public Class SettingPrint
             ' For example, Paper_type 1 disables "use printer setting".
             If dbRep.Paper_type = 1 Then
                 optPaperTypeNormal.IsEnabled = False
+                optPaperTypeCustom.IsEnabled = True
             Else
                 optPaperTypeCustom.IsEnabled = False
+                optPaperTypeNormal.IsEnabled = True
             End If
         Else
             optPaperTypeNormal.IsEnabled = True
@@ -613,11 +615,11 @@ Partial Public Class SettingPrint
 
             sb.AppendFormat(",PAPER_SIZE_NAME = '{0}'", _db.Escape(If(cboPaperSize.SelectedIndex = -1, String.Empty, CType(cboPaperSize.SelectedItem, PaperBinSize).Name)))
 
-            ' Converts the box text with EmptyToZeroI and multiplies by 10 to get the stored unit.
+            ' Converts the box text with EmptyToZeroD and multiplies by 10 to get the stored unit.
             ' For example, "12" is saved as 120.
-            sb.AppendFormat(",MARGIN_LEFT = {0}", (StringLib.EmptyToZeroI(txtLeftMargin.Text) * 10).ToString())
+            sb.AppendFormat(",MARGIN_LEFT = {0}", CInt(StringLib.EmptyToZeroD(txtLeftMargin.Text) * 10).ToString())
 
-            sb.AppendFormat(",MARGIN_TOP = {0}", (StringLib.EmptyToZeroI(txtTopMargin.Text) * 10).ToString())
+            sb.AppendFormat(",MARGIN_TOP = {0}", CInt(StringLib.EmptyToZeroD(txtTopMargin.Text) * 10).ToString())
 
             ' FLD_TXTn is written only for fields whose label is shown. Other columns keep their
             ' database values.
