@@ -152,7 +152,7 @@ Public Class ZeiInfo
         sSql.Append(" FROM [TAX]")
         sSql.Append(" WHERE [REDUCEDKBN] = 1")
         Using dt As DataTable = _db.Read(sSql.ToString)
-            If 0 < dt.Rows.Count Then
+            If 0 < dt.Rows.Count AndAlso Not dt.Rows(0).IsNull(0) Then
                 _reducedStartDate = CDate(dt.Rows(0).Item(0))
             End If
         End Using
