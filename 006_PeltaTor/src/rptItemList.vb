@@ -83,11 +83,14 @@ Public Partial Class rptItemList
         '用紙サイズの設定
         frm.FormConfig(Me, frm.FormFileName(dbRep.Report_no))
 
-        mDefItemNameFont = fldItemMei.Font.Clone()
-        ' The small font keeps the designer's family and style and is 2 points smaller, e.g. 9pt
-        ' becomes 7pt. Both fonts are built once per run so Detail_Format can switch between them.
-        mSmallItemNameFont = New Font(mDefItemNameFont.FontFamily _
-                    , mDefItemNameFont.Size - 2, mDefItemNameFont.Style)
+        If mDefItemNameFont Is Nothing Then
+            mDefItemNameFont = fldItemMei.Font.Clone()
+            ' The small font keeps the designer's family and style and is 2 points smaller, e.g. 9pt
+            ' becomes 7pt. Both fonts are built on the first run and reused so Detail_Format can
+            ' switch between them.
+            mSmallItemNameFont = New Font(mDefItemNameFont.FontFamily _
+                        , mDefItemNameFont.Size - 2, mDefItemNameFont.Style)
+        End If
 
     End Sub
 
