@@ -341,7 +341,7 @@ AND [WK_PRINT].[CLIENT_NAME] = '")
         ' stays at 3, so later records never do. Skipped calls still run the rest of this
         ' method and still advance labelPosition.
         If labelSkipCount < Me.printOption.LabelStartPosition Then
-            Me.LayoutAction = GrapeCity.ActiveReports.LayoutAction.NextRecord
+            Me.LayoutAction = GrapeCity.ActiveReports.LayoutAction.MoveLayout
             labelSkipCount = labelSkipCount + 1
         End If
 

@@ -13,6 +13,7 @@ namespace GrapeCity.ActiveReports
 {
     public enum LayoutAction
     {
+        MoveLayout,
         NextRecord
     }
 
