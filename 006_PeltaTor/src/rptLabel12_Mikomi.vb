@@ -124,7 +124,7 @@ Partial Public Class rptLabel12_Mikomi
         End If
         labelPosition += 1
         If labelSkipCount < printOption.LabelStartPosition Then
-            Me.LayoutAction = GrapeCity.ActiveReports.LayoutAction.NextRecord
+            Me.LayoutAction = GrapeCity.ActiveReports.LayoutAction.MoveLayout
             labelSkipCount += 1
         End If
         If labelPosition - 6 > 0 Then
