@@ -651,7 +651,7 @@ Partial Public Class rptList
         Me.Label25.Left = 8.267717!
         Me.Label25.Name = "Label25"
         Me.Label25.Style = ""
-        Me.Label25.Text = "配達希望日"
+        Me.Label25.Text = "配達希望時間帯"
         Me.Label25.Top = 1.338583!
         Me.Label25.Width = 1.0!
         '
