@@ -76,14 +76,14 @@ Partial Public Class rptList
             Exit Sub
         End If
 
-        Dim hashTotals As Hashtable
+        Dim hashTotals As System.Collections.Specialized.OrderedDictionary
         Dim de As DictionaryEntry
         de = Nothing
 
         Dim old As Integer
         old = -1
 
-        hashTotals = New Hashtable
+        hashTotals = New System.Collections.Specialized.OrderedDictionary
         Dim qd As XElement
         qd = <SQL>
 				SELECT
@@ -101,7 +101,7 @@ Partial Public Class rptList
         Using dt As DataTable = _db.Read(sql)
             For Each dr As DataRow In dt.Rows
                 ' Each enabled method is seeded with zero so it is listed even without orders.
-                ' METHOD must be unique per shop, because Hashtable.Add throws on a duplicate key.
+                ' METHOD must be unique per shop, because Add throws on a duplicate key.
                 hashTotals.Add(StringLib.NullToEmpty(dr("METHOD").ToString), 0D)
             Next
         End Using
@@ -144,7 +144,7 @@ Partial Public Class rptList
                         ' Orders with no payment method are totalled under 未指定.
                         sPayMethod = "未指定"
                     End If
-                    If hashTotals.ContainsKey(sPayMethod) Then
+                    If hashTotals.Contains(sPayMethod) Then
                         hashTotals(sPayMethod) = DirectCast(hashTotals(sPayMethod), Decimal) + StringLib.EmptyToZeroD(dr("請求額").ToString)
                     Else
                         hashTotals.Add(sPayMethod, StringLib.EmptyToZeroD(dr("請求額").ToString))
