@@ -34,16 +34,16 @@ Partial Public Class rptNouhin
         If NullToZeroI(Me.Fields("ZEIRATE1KIN").Value) + NullToZeroI(Me.Fields("ZEIRATE1ZEI").Value) <> 0 Then
             result.AppendFormat("{0:0.##}%対象 {1:#,##0}円", NullToZeroD(Me.Fields("ZEIRATE1").Value), NullToZeroI(Me.Fields("ZEIRATE1KIN").Value))
         End If
-        If 0 < result.Length Then
-            result.Append(" ")
-        End If
         If NullToZeroI(Me.Fields("ZEIRATE2KIN").Value) + NullToZeroI(Me.Fields("ZEIRATE2ZEI").Value) <> 0 Then
+            If 0 < result.Length Then
+                result.Append(" ")
+            End If
             result.AppendFormat("{0:0.##}%対象 {1:#,##0}円", NullToZeroD(Me.Fields("ZEIRATE2").Value), NullToZeroI(Me.Fields("ZEIRATE2KIN").Value))
         End If
-        If 0 < result.Length Then
-            result.Append(" ")
-        End If
         If NullToZeroI(Me.Fields("ZEIRATE3KIN").Value) + NullToZeroI(Me.Fields("ZEIRATE3ZEI").Value) <> 0 Then
+            If 0 < result.Length Then
+                result.Append(" ")
+            End If
             result.AppendFormat("旧{0:0.##}%対象 {1:#,##0}円", NullToZeroD(Me.Fields("ZEIRATE3").Value), NullToZeroI(Me.Fields("ZEIRATE3KIN").Value))
         End If
         ' Only the taxable amounts of rates 2 and 3 are checked, so when both are zero any rate-1
