@@ -306,7 +306,7 @@ Partial Public Class rptNouhinInvoice
                         lblCompany2_2.Visible = True
                     End If
 
-                    lblCompany2_2.Text = SS6_Str
+                    lblCompany2_2.Text = SS6_Str & "　様"
 
                 End If
             End If
@@ -614,15 +614,16 @@ Partial Public Class rptNouhinInvoice
             End If
 
         Else   	'０以外の場合
+            Dim strTax As String = fldTAX.Text
             If Go_Bint = True Then
             Else
                 fldTAX.Text = ""
                 lblTAX2.Text = ""
             End If
             If Go2_Bint = True Then
-                ' Copy 2 takes its tax from copy 1's field, which has already been blanked above
-                ' when copy 1 is not on its last page.
-                lblTAX2.Text = fldTAX.Text
+                ' Copy 2 takes its tax from copy 1's field text as read before it was blanked
+                ' above.
+                lblTAX2.Text = strTax
             Else
                 lblTAX2.Text = ""
             End If
