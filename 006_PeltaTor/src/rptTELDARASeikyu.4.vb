@@ -247,7 +247,7 @@ Partial Public Class rptTELDARASeikyu
         If mbytNoshiDisp = 0 Then
             For i As Integer = 1 To 10
                 Me.Detail.Controls("fldNoshi" & Format(i)).Visible = False
-                Me.Detail.Controls("fldItem_name" & Format(i)).Width = Me.Detail.Controls("fldItem_name" & Format(i)).Width + Me.Detail.Controls("fldNoshi" & Format(i)).Left + Me.Detail.Controls("fldNoshi" & Format(i)).Width
+                Me.Detail.Controls("fldItem_name" & Format(i)).Width = Me.Detail.Controls("fldNoshi" & Format(i)).Left + Me.Detail.Controls("fldNoshi" & Format(i)).Width - Me.Detail.Controls("fldItem_name" & Format(i)).Left
             Next
         End If
 
