@@ -193,6 +193,8 @@ Partial Public Class rptTELDARASeikyu
     If UBound(strs) = 0 Then
       If Len(strs(0)) Then
         Me.lblName1.Text = strs(0) & "　様"
+      Else
+        Me.lblName1.Text = String.Empty
       End If
       If insCrLf.IsSmallFont Then
         lblName1.Font = New Font(lblName1.Font.FontFamily, 9)
