@@ -128,8 +128,12 @@ Partial Public Class rptTELDARASeikyuInvoice
         '数字で始まっていない場合は最初のスペースをスキップ
         If IsNumeric(StrConv(Microsoft.VisualBasic.Left(strKoza, 1), vbNarrow)) = False Then
             i = InStr(1, strKoza, Space(1), 1)
-            strTiku = Microsoft.VisualBasic.Left(strKoza, i - 1)
-            strKoza = Microsoft.VisualBasic.Mid(strKoza, i + 1)
+            If i <> 0 Then
+                strTiku = Microsoft.VisualBasic.Left(strKoza, i - 1)
+                strKoza = Microsoft.VisualBasic.Mid(strKoza, i + 1)
+            Else
+                strTiku = ""
+            End If
         Else
             strTiku = ""
         End If
@@ -283,13 +287,13 @@ Partial Public Class rptTELDARASeikyuInvoice
         '熨斗表示しない場合は商品名を大きくして熨斗を消す
         If mbytNoshiDisp = 0 Then
             ' Ten detail rows are assumed, named with suffixes 1–10. When gift-wrap is hidden,
-            ' each item name is widened by the gift-wrap field's Left plus Width.
+            ' each item name is widened to end at the gift-wrap field's right edge.
             For i = 1 To 10
                 Me.Detail.Controls("fldNoshi" & Format(i, "")).Visible = False
                 Me.Detail.Controls("fldItem_name" & Format(i, "")).Width _
-                    = Me.Detail.Controls("fldItem_name" & Format(i, "")).Width _
-                    + Me.Detail.Controls("fldNoshi" & Format(i, "")).Left _
-                    + Me.Detail.Controls("fldNoshi" & Format(i, "")).Width
+                    = Me.Detail.Controls("fldNoshi" & Format(i, "")).Left _
+                    + Me.Detail.Controls("fldNoshi" & Format(i, "")).Width _
+                    - Me.Detail.Controls("fldItem_name" & Format(i, "")).Left
             Next i
         End If
 
