@@ -197,10 +197,12 @@ Partial Public Class rptTELDARASeikyuInvoice
         Dim sName() As String = Split(strName, vbCrLf)
         ' A name that fits one line gets the honorific and a font size chosen from
         ' insCrLf.IsSmallFont. A wrapped name is printed unwrapped in one label. An empty
-        ' single-line name leaves lblName1.Text unchanged.
+        ' single-line name clears lblName1.Text.
         If UBound(sName) = 0 Then
             If Len(sName(0)) Then
                 lblName1.Text = sName(0) & "　様"
+            Else
+                lblName1.Text = String.Empty
             End If
             If insCrLf.IsSmallFont Then
                 lblName1.Font = New Font(lblName1.Font.FontFamily, 9)
