@@ -82,7 +82,7 @@ Partial Public Class rptTELDARASeikyuInvoice
     ''' <returns></returns>
     ''' <remarks>データセットの項目値の変換にのみ使用する</remarks>
     Private Function FieldValueI(ByVal obj As Object) As Integer
-        Return Tortevex.Tsuhan.Common.StringLib.EmptyToZeroI(CStr(obj))
+        Return Tortevex.Tsuhan.Common.StringLib.EmptyToZeroI(Convert.ToString(obj))
     End Function
 
     ''' <summary>
@@ -102,7 +102,7 @@ Partial Public Class rptTELDARASeikyuInvoice
     ''' <returns></returns>
     ''' <remarks>データセットの項目値の変換にのみ使用する</remarks>
     Private Function FieldValueD(ByVal obj As Object) As Decimal
-        Return Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(CStr(obj))
+        Return Tortevex.Tsuhan.Common.StringLib.EmptyToZeroD(Convert.ToString(obj))
     End Function
     ''' <summary>
     ''' 消費税率の取得
