@@ -171,7 +171,7 @@ Partial Class rptUriage
         Me.lblTitle.Style = "font-family: ＭＳ 明朝; font-size: 14.25pt; text-align: center"
         Me.lblTitle.Text = "売上集計表"
         Me.lblTitle.Top = 0.07846241!
-        Me.lblTitle.Width = 10.70769!
+        Me.lblTitle.Width = 7.125498!
         '
         'Line1
         '
@@ -392,7 +392,7 @@ Partial Class rptUriage
         Me.PageSettings.PaperHeight = 11.69291!
         Me.PageSettings.PaperKind = System.Drawing.Printing.PaperKind.A4
         Me.PageSettings.PaperWidth = 8.267716!
-        Me.PrintWidth = 10.87364!
+        Me.PrintWidth = 8.267716!
         Me.Sections.Add(Me.ReportHeader1)
         Me.Sections.Add(Me.PageHeader)
         Me.Sections.Add(Me.Detail)
