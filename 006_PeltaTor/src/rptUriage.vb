@@ -205,10 +205,10 @@ Public Class rptUriage
     sbWhere.AppendFormat(" WHERE [出荷日] >= '{0}'", _db.Escape(Me.printOption._uriageList.FromDate.Value.ToString("yyyy/MM/dd")))
     sbWhere.AppendFormat(" AND [出荷日] <= '{0}'", _db.Escape(Me.printOption._uriageList.ToDate.Value.ToString("yyyy/MM/dd")))
     If Me.printOption._uriageList.FromId.HasValue Then
-      sbWhere.AppendFormat(" AND [ID] >= {0}", Me.printOption._uriageList.FromId.Value)
+      sbWhere.AppendFormat(" AND [CHUMON].[ID] >= {0}", Me.printOption._uriageList.FromId.Value)
     End If
     If Me.printOption._uriageList.ToId.HasValue Then
-      sbWhere.AppendFormat(" AND [ID] <= {0}", Me.printOption._uriageList.ToId.Value)
+      sbWhere.AppendFormat(" AND [CHUMON].[ID] <= {0}", Me.printOption._uriageList.ToId.Value)
     End If
     If Not String.IsNullOrEmpty(Me.printOption._uriageList.Payment) Then
       ' IsNoDaibiki turns the payment filter into an exclusion of that method.
