@@ -118,6 +118,7 @@ Public Class Access
                 End If
                 sess.Close()
         End Select
+        _transaction = False
         sess.Dispose()
         sess = Nothing
     End Sub
@@ -197,9 +198,9 @@ Public Class Access
                         Case Database.ParameterTypeKind.Money
                             type = OleDbType.Currency
                         Case Database.ParameterTypeKind.Float
-                            type = OleDbType.Single
-                        Case Database.ParameterTypeKind.Real
                             type = OleDbType.Double
+                        Case Database.ParameterTypeKind.Real
+                            type = OleDbType.Single
                         Case Database.ParameterTypeKind.Datetime
                             type = OleDbType.Date
                         Case Database.ParameterTypeKind.NChar
@@ -292,9 +293,9 @@ Public Class Access
                         Case Database.ParameterTypeKind.Money
                             type = OleDbType.Currency
                         Case Database.ParameterTypeKind.Float
-                            type = OleDbType.Single
-                        Case Database.ParameterTypeKind.Real
                             type = OleDbType.Double
+                        Case Database.ParameterTypeKind.Real
+                            type = OleDbType.Single
                         Case Database.ParameterTypeKind.Datetime
                             type = OleDbType.Date
                         Case Database.ParameterTypeKind.NChar
