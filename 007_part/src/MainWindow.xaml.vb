@@ -566,6 +566,7 @@ Class MainWindow
 		<top>48.7</top>
 	</field>
 	<field=fldITEM_GAKU1>
+		<title>金額1</title>
 		<visible>1</visible>
 		<fontname>ＭＳ Ｐ明朝</fontname>
 		<fontsize>11</fontsize>
