@@ -151,6 +151,8 @@ Public Class Setting
                 SubKey = REG_KEY_PREVSIWAKE
             Case REGKEY.RegPrevTemplate
                 SubKey = REG_KEY_PREVTEMPLATE
+            Case REGKEY.RegRDbPath
+                SubKey = REG_KEY_REPORT_MDB
             Case REGKEY.BackUpPath
                 SubKey = REG_KEY_BACKUP_PATH
             Case REGKEY.RegUidlPath
