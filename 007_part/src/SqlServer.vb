@@ -69,10 +69,10 @@ Public Class SqlServer
     ''' <remarks></remarks>
     Public Property Transaction As Boolean Implements IDatabase.Transaction
         Set(value As Boolean)
-            ' Connect must have run first, since sess.State is read here. While the connection is
-            ' not open, the value is ignored and _transaction keeps its old value.
+            ' While the connection is not open, also before Connect or after Disconnect, the value
+            ' is ignored and _transaction keeps its old value.
             Try
-                If sess.State = ConnectionState.Open Then
+                If sess IsNot Nothing AndAlso sess.State = ConnectionState.Open Then
                     If value Then
                         ' Setting True again while a transaction is open does not start a second
                         ' one.
@@ -140,6 +140,7 @@ Public Class SqlServer
             End Select
             sess.Dispose()
             sess = Nothing
+            _transaction = False
         End If
     End Sub
 
@@ -422,6 +423,9 @@ Public Class SqlServer
             cmd.Connection = sess
             cmd.CommandType = CommandType.Text
             cmd.CommandText = sql
+            If _transaction Then
+                cmd.Transaction = trans
+            End If
 
             ' SchemaOnly returns column metadata without reading any rows.
             Using reader As SqlDataReader = cmd.ExecuteReader(CommandBehavior.SchemaOnly)
