@@ -122,7 +122,7 @@ Public Class StringLib
         ' Nothing throws here. An empty string returns True. A minus sign returns False.
         If -1 < value.IndexOf("."c) Then
             '小数点が存在の場合
-            If value.IndexOf("."c) = 0 Then
+            If value.IndexOf("."c) = 0 OrElse value.IndexOf("."c) <> value.LastIndexOf("."c) OrElse value.LastIndexOf("."c) = value.Length - 1 Then
                 Return False
             End If
             For Each f As Char In value
