@@ -54,6 +54,30 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub TransactionBeginsAgainOnTheSameObjectAfterDisconnectDroppedAnOpenOne()
+        Dim db As Database = TestDatabase.CreateDatabase()
+        Try
+            db.Execute(KeyTable)
+            db.Transaction = True
+            db.Execute("INSERT INTO [T_KEY]([NAME]) VALUES('left open')")
+            db.Disconnect()
+            ' With no connection the setter does nothing.
+            db.Transaction = True
+
+            db.Connect()
+            db.Transaction = True
+            db.Execute("INSERT INTO [T_KEY]([NAME]) VALUES('committed')")
+            db.Transaction = False
+
+            Dim dt As DataTable = db.Read("SELECT [NAME] FROM [T_KEY]")
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal("committed", dt.Rows(0)("NAME").ToString())
+        Finally
+            db.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ParametersOfEachKindTheCallersUseAreWrittenAndRead()
         Dim db As Database = TestDatabase.CreateDatabase()
         Try
