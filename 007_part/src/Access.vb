@@ -9,7 +9,7 @@ Public Class Access
 
     '------------------------------------------------------
     '日付型を文字列で表現する場合に付与する文字列
-    Private Const DATETIME_ENCLOSURE As String = "'"
+    Private Const DATETIME_ENCLOSURE As String = "#"
 
     ''' <summary>
     ''' trans is meaningful only while _transaction is True, and every command is bound to it only
@@ -61,11 +61,11 @@ Public Class Access
             Return _transaction
         End Get
         Set(ByVal value As Boolean)
-            ' Nothing happens unless the connection is open, and _transaction keeps its old value
-            ' in that case. Setting True twice starts only one transaction, and setting False
-            ' commits it.
+            ' Nothing happens unless the connection is open, also before Connect or after
+            ' Disconnect, and _transaction keeps its old value in that case. Setting True twice
+            ' starts only one transaction, and setting False commits it.
             Try
-                If sess.State = ConnectionState.Open Then
+                If sess IsNot Nothing AndAlso sess.State = ConnectionState.Open Then
                     If value = True Then
                         If _transaction = False Then
                             trans = sess.BeginTransaction()
