@@ -214,8 +214,7 @@ Public Class Database
 
 	''' <summary>
 	''' True begins a transaction and False commits it; use RollBack to discard the work.
-	''' Ignored while the connection is not open; before Connect or after Disconnect there is no
-	''' connection and setting it throws NullReferenceException.
+	''' Ignored while the connection is not open, also before Connect or after Disconnect.
 	''' </summary>
 	Public Property Transaction() As Boolean
 		Get
