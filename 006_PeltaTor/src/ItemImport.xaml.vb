@@ -265,6 +265,7 @@ Public Class ItemImport
                     Case FileType.ftText
                         If Parser.EndOfData = True Then Exit While
 
+                        lineNo = Parser.LineNumber
                         fields = Parser.ReadFields()
 
                         'ヘッダーを飛ばす
@@ -274,8 +275,10 @@ Public Class ItemImport
                         End If
 
                         'カウンター表示
-                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", Parser.LineNumber - 1, fields(ArrayIndex.ITEM_ID))
-                        lineNo = Parser.LineNumber - 1
+                        ' LineNumber is -1 after the last record; the number taken before reading
+                        ' is kept then.
+                        If Parser.LineNumber <> -1 Then lineNo = Parser.LineNumber - 1
+                        lblCounter.Content = String.Format("{0}行目({1})取り込み中・・・", lineNo, fields(ArrayIndex.ITEM_ID))
 
                     Case FileType.ftExcel
                         If maxY < startY Then Exit While
