@@ -668,11 +668,12 @@ Class CSVIndexForYahoo
             ' "Total" and its index stays -1.
             p.TrimWhiteSpace = False
             ' Only the first record is read, which is the title row; data rows are left to
-            ' later steps. If the file holds no records, ReadFields returns Nothing and the
-            ' loop below throws a NullReferenceException at GetUpperBound.
+            ' later steps. If the file holds no records, ReadFields returns Nothing and every
+            ' header index stays -1.
             fieldLine = p.ReadFields()
             p.Close()
         End Using
+        If fieldLine Is Nothing Then Exit Sub
 
         '内容の余分な"を取り除く
         For index = 0 To fieldLine.GetUpperBound(0) Step 1
@@ -982,10 +983,11 @@ Class CSVIndexForYahoo
             p.HasFieldsEnclosedInQuotes = True
             p.TrimWhiteSpace = False
             ' Only the title row of the detail file is read. An empty file makes ReadFields
-            ' return Nothing, and GetUpperBound in the loop then throws.
+            ' return Nothing, and every detail index stays -1.
             fieldLine = p.ReadFields()
             p.Close()
         End Using
+        If fieldLine Is Nothing Then Exit Sub
 
         '内容の余分な"を取り除く
         For index = 0 To fieldLine.GetUpperBound(0) Step 1
