@@ -414,6 +414,7 @@ Class TSVIndexForAmazon
     Public Sub Parse(ByVal header As String)
         ' Clears first so that positions from an earlier header never carry over into this one.
         Clear()
+        If header Is Nothing Then Return
         ' Pass the header without its line ending. A trailing CR stays on the last field, and that
         ' column then stays -1.
         Dim items() As String = header.Split({CChar(FIELD_SEPARATOR)})
