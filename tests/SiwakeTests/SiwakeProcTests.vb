@@ -66,6 +66,19 @@ Public Class SiwakeProcTests
     End Sub
 
     <Fact>
+    Public Sub FreelineItemKeepsItsContinuationLines()
+        AddField(1, "お名前：", "氏名")
+        AddField(2, "商品名：", "ITEM_MEI", multiline:=1, otherTable:="CHUMON_D")
+        AddField(3, "数量：", "ITEM_QTY", itemType:=2, otherTable:="CHUMON_D")
+        AddMail("ご注文", "お名前：山田太郎" & vbCrLf & "商品名：お茶" & vbCrLf & "緑茶 100g" & vbCrLf & "数量：2" & vbCrLf)
+
+        Run(10, "")
+
+        Dim item As DataRow = _db.Read("SELECT * FROM [CHUMON_D]").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"お茶" & vbCrLf & "緑茶 100g", "2"}, {item("ITEM_MEI").ToString(), Number(item("ITEM_QTY"))})
+    End Sub
+
+    <Fact>
     Public Sub PatternMatchesBecomeNumberedItems()
         AddField(1, "お名前：", "氏名")
         AddField(2, "商品", "ITEM_ID", otherTable:="CHUMON_D")
