@@ -136,6 +136,59 @@ Public Class SiwakeProcTests
     End Sub
 
     <Fact>
+    Public Sub RakutenWrappingGetsItsOwnAmounts()
+        AddField(1, "合計", "請求額", itemType:=2)
+        AddField(2, "商品ID", "ITEM_ID", otherTable:="CHUMON_D")
+        AddField(3, "単価", "ITEM_TANKA", itemType:=2, otherTable:="CHUMON_D")
+        AddField(4, "注文数量", "ITEM_QTY", itemType:=2, otherTable:="CHUMON_D")
+        AddMail("【楽天市場】注文確認", String.Join(vbCrLf, {
+            "[受注番号] 123-456",
+            "[送付先]",
+            "  送付一郎(ｿｳﾌ) 様",
+            "  〒0201234 送付住所5-6",
+            "  (TEL)0398765432",
+            "[商品]",
+            "津通錠(TSU27065)",
+            "価格 3000(円)x2(個)=6000(円)",
+            "[ラッピング]",
+            "(包装紙A)",
+            "価格 300(円)x1(個)=300(円)",
+            New String("*"c, 69),
+            "小計 6300(円)",
+            "合計 6300(円)",
+            New String("-"c, 69),
+            ""}))
+
+        Run(9, "")
+
+        Dim items As DataRowCollection = _db.Read("SELECT * FROM [CHUMON_D] ORDER BY [ITEM_NO]").Rows
+        Assert.Equal(2, items.Count)
+        Assert.Equal({"TSU27065", "3000", "2"}, {items(0)("ITEM_ID").ToString(), Number(items(0)("ITEM_TANKA")), Number(items(0)("ITEM_QTY"))})
+        Assert.Equal({"ラッピング", "300", "1"}, {items(1)("ITEM_ID").ToString(), Number(items(1)("ITEM_TANKA")), Number(items(1)("ITEM_QTY"))})
+    End Sub
+
+    <Fact>
+    Public Sub RakutenMailWithoutRecipientIsSorted()
+        AddField(1, "合計", "請求額", itemType:=2)
+        AddField(2, "商品ID", "ITEM_ID", otherTable:="CHUMON_D")
+        AddMail("【楽天市場】注文確認", String.Join(vbCrLf, {
+            "[受注番号] 123-456",
+            "[商品]",
+            "津通錠(TSU27065)",
+            "価格 3000(円)x2(個)=6000(円)",
+            New String("*"c, 69),
+            "小計 6000(円)",
+            "合計 6000(円)",
+            New String("-"c, 69),
+            ""}))
+
+        Run(9, "")
+
+        Assert.Equal("6000", Number(_db.Read("SELECT [請求額] FROM [CHUMON]").Rows.Cast(Of DataRow).Single()(0)))
+        Assert.Equal("TSU27065", _db.Read("SELECT [ITEM_ID] FROM [CHUMON_D]").Rows.Cast(Of DataRow).Single()(0).ToString())
+    End Sub
+
+    <Fact>
     Public Sub WooCommerceMailFillsOrderDestinationAndItems()
         AddField(1, "受注日", "受注日")
         AddField(2, "氏名", "氏名")
