@@ -240,6 +240,24 @@ Public Class SiwakeProcTests
     End Sub
 
     <Fact>
+    Public Sub WooCommerceUnitPriceWithoutQuantityFieldIsSkipped()
+        AddField(1, "受注日", "受注日")
+        AddField(2, "商品名", "ITEM_MEI", otherTable:="CHUMON_D")
+        AddField(3, "単価", "ITEM_TANKA", itemType:=2, otherTable:="CHUMON_D")
+        AddMail("新しい注文", String.Join(vbCrLf, {
+            "新しい注文:#1835",
+            "[注文 #1835] (2018年10月14日 09:40)",
+            "Tea (#T45) X 3 =",
+            "1,500円",
+            ""}))
+
+        Run(12, "")
+
+        Dim item As DataRow = _db.Read("SELECT * FROM [CHUMON_D]").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"Tea", ""}, {item("ITEM_MEI").ToString(), Number(item("ITEM_TANKA"))})
+    End Sub
+
+    <Fact>
     Public Sub CsvDestinationGetsHeaderOnceAndOneLinePerMail()
         AddField(1, "氏名", "NAME")
         AddField(2, "金額", "PRICE", itemType:=2)
