@@ -197,6 +197,27 @@ Public Class ImportsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EmptyFilesLeaveTheHeaderIndexesInvalid()
+        Dim empty As String = WriteFile(String.Empty)
+        Dim rakuten As New CSVIndexForRakuten
+        rakuten.Parse(empty)
+        Assert.False(rakuten.IsValid)
+        Dim wowma As New CSVIndexForWowma
+        wowma.Parse(empty)
+        Assert.False(wowma.IsValid)
+        Dim yahoo As New CSVIndexForYahoo
+        yahoo.ParseHeader(empty)
+        yahoo.ParseDetail(empty)
+        Assert.False(yahoo.IsHeaderValid OrElse yahoo.IsDetailValid)
+        Dim amazon As New TSVIndexForAmazon
+        Using reader As New StreamReader(empty, Sjis)
+            amazon.Parse(reader.ReadLine())
+        End Using
+        Assert.False(amazon.IsValid)
+        File.Delete(empty)
+    End Sub
+
     ''' <summary>
     ''' searchOrder and getOrder through RMS/*.vb against the loopback stand-in the settings point at, then
     ''' updateOrderShipping with the order's basket, recorded by the stand-in; an unknown order number comes
