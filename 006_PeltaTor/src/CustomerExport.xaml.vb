@@ -98,10 +98,11 @@ Public Class CustomerExport
         If exportFileName.EndsWith(".xlsx", True, System.Globalization.CultureInfo.CurrentCulture) Then
             ftExport = FileType.ftExcel
         End If
-        ' The dialog has already asked before overwriting, so an existing file is removed without
-        ' asking again.
+        ' The dialog has already asked before overwriting. The new content is written beside the
+        ' existing file first, so that file stays until the export has succeeded.
+        Dim writeFile As String = exportFileName
         If IO.File.Exists(exportFileName) Then
-            IO.File.Delete(exportFileName)
+            writeFile = Path.Combine(Path.GetDirectoryName(exportFileName), Path.GetRandomFileName() & Path.GetExtension(exportFileName))
         End If
         ' The SQL is held in an XML literal. Its Value carries the surrounding tabs and newlines,
         ' which Trim removes.
@@ -114,11 +115,12 @@ ORDER BY
 							</SQL>
 
         Dim sql As String = XMLSelectNode.Value.Trim()
+        Try
         Using dt As DataTable = _db.Read(sql)
             Select Case ftExport
                 Case FileType.ftText
                     ' Text output is Shift-JIS. Passing False for append starts the file empty.
-                    Using sw As StreamWriter = New StreamWriter(exportFileName, False, sjisEnc.Encoding)
+                    Using sw As StreamWriter = New StreamWriter(writeFile, False, sjisEnc.Encoding)
                         ' The header labels must stay in the same order and number (22) as the
                         ' fields written for each row below.
                         If hFlag Then
@@ -187,7 +189,7 @@ ORDER BY
                 Case FileType.ftExcel
                     Using xls As XlsxCreator = New XlsxCreator
                         ' The book has one sheet, addressed as index 0.
-                        xls.CreateBook(exportFileName, 1, AdvanceSoftware.ExcelCreator.xlsxVersion.ver2007)
+                        xls.CreateBook(writeFile, 1, AdvanceSoftware.ExcelCreator.xlsxVersion.ver2007)
                         xls.SheetNo = 0
                         xls.SheetName = "顧客"
                         ' This starts at -1 so the first row written is row 0. With a header, data
@@ -251,6 +253,17 @@ ORDER BY
                     End Using
             End Select
         End Using
+
+        If (writeFile <> exportFileName) Then
+            File.Replace(writeFile, exportFileName, Nothing)
+        End If
+        Catch
+            ' The partly written file is removed and the file that was there is kept.
+            If (writeFile <> exportFileName) AndAlso File.Exists(writeFile) Then
+                File.Delete(writeFile)
+            End If
+            Throw
+        End Try
     End Sub
     ''' <summary>
     ''' Returns the chosen path, or an empty string when the user cancels or the dialog fails.
