@@ -144,11 +144,13 @@ Public Class OrderExport
 				fType = FileType.ftExcel
 			End If
 
-			'既存のファイルがあれば削除する
+			' 既存のファイルがあれば、その横に書いてから置き換える（失敗しても既存のファイルは残る）
+			Dim writeFile As String = fName
 			If File.Exists(fName) Then
-				File.Delete(fName)
+				writeFile = Path.Combine(Path.GetDirectoryName(fName), Path.GetRandomFileName() & Path.GetExtension(fName))
 			End If
 
+			Try
 			Using t As DataTable = dt.Copy
 				'商品数量
 				Dim maxItemNo As Integer = 0
@@ -157,7 +159,7 @@ Public Class OrderExport
 				Select Case fType
 					Case FileType.ftText
 						'テキスト出力
-						Using w As New StreamWriter(fName, False, sjisEnc.Encoding)
+						Using w As New StreamWriter(writeFile, False, sjisEnc.Encoding)
 							'見出し出力
 							If isHeader Then
 								sb.Append("""ID""")	'ID
@@ -323,7 +325,7 @@ Public Class OrderExport
 					Case FileType.ftExcel
 						'エクセル出力
 						Using c As New XlsxCreator()
-							c.CreateBook(fName, 1, xlsxVersion.ver2007)
+							c.CreateBook(writeFile, 1, xlsxVersion.ver2007)
 							c.SheetNo = 0
 							c.SheetName = "注文"
 							Dim r As Integer = -1
@@ -633,6 +635,17 @@ Public Class OrderExport
 						End Using
 				End Select
 			End Using
+
+			If (writeFile <> fName) Then
+				File.Replace(writeFile, fName, Nothing)
+			End If
+			Catch
+				' 書きかけのファイルを削除し、既存のファイルは残す
+				If (writeFile <> fName) AndAlso File.Exists(writeFile) Then
+					File.Delete(writeFile)
+				End If
+				Throw
+			End Try
 
 			' 出力した注文は「未抽出のみ」の対象から外れる
 			For Each row As DataRow In dt.Rows
