@@ -14,4 +14,16 @@ Public Class KansujiTests
         Assert.Equal("緑町", k.F_ReplaceKansuji("緑町"))
     End Sub
 
+    <Fact>
+    Public Sub ZerosAndUnitGroupsAreRead()
+        Dim k As New Kansuji
+        ' 〇 inside a run is a numeral, also right after another 〇.
+        Assert.Equal("2005年", k.F_ReplaceKansuji("二〇〇五年"))
+        ' A unit's group starts after the next higher unit, or at the start when there is none.
+        Assert.Equal("1000200000000", k.F_Kansuji2Suji("一兆二億"))
+        Assert.Equal("100020000", k.F_Kansuji2Suji("一億二万"))
+        Assert.Equal("234000000000", k.F_Kansuji2Suji("二千三百四十億"))
+        Assert.Equal("23400000", k.F_Kansuji2Suji("二千三百四十万"))
+    End Sub
+
 End Class
