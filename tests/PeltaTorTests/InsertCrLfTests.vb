@@ -13,4 +13,14 @@ Public Class InsertCrLfTests
         Assert.Equal({"三重県四日市市", "諏訪町１番５号", "四日市市役所本庁舎総", "務課"}, Split(result, vbCrLf))
     End Sub
 
+    <Fact>
+    Public Sub LongNameIsBrokenWithoutLosingACharacter()
+        Dim crlf As New InsertCrLf
+        crlf.LineLength = 20
+        ' Byte 20 starts 理, so the cut falls before it and 管 (bytes 18-19) stays on the first line.
+        Assert.Equal({"ABCフーズ販売店舗管", "理部"}, Split(crlf.EditName("ABCフーズ販売店舗管理部"), vbCrLf))
+        ' The same cut when the company word lies past LineLength.
+        Assert.Equal({"ABCフーズ販売店舗管", "理株式会社"}, Split(crlf.EditName("ABCフーズ販売店舗管理株式会社"), vbCrLf))
+    End Sub
+
 End Class
