@@ -329,11 +329,12 @@ Public Class ShipmentPlanList
                         sql.AppendFormat(" WHERE [ID] = {0}", det.ID)
                         sql.AppendFormat(" AND [ITEM_DESTNO] = {0}", det.SoufuNo)
                         .Execute(sql.ToString())
-
-                        det.IsDirty = False
                     End If
                 Next
                 .Transaction = False
+                For Each det As ShipmentPlanListDetail In data.Details
+                    det.IsDirty = False
+                Next
             End With
 
         Catch ex As Exception
