@@ -145,15 +145,14 @@ Partial Public Class OrderDetail
         For Each row As DataRow In detailData.Rows
             '他タブは参照のみ
             If String.IsNullOrEmpty(row.Item("商品ID").ToString) Then Continue For
-            ' As in CalcChumonT, lines of the selected tab come from the grid, and only when that
-            ' tab is not 0.
+            ' As in CalcChumonT, lines of the selected tab come from the grid.
             If StringLib.EmptyToZeroI(row.Item("送付先").ToString) = tabSoufu.SelectedIndex Then Continue For
             Select Case StringLib.EmptyToZeroI(row.Item("軽減区分").ToString)
                 Case 2   '軽減区分=2
                     Return True
             End Select
         Next
-        If tabSoufu.SelectedIndex <> 0 Then
+        If tabSoufu.SelectedIndex >= 0 Then
             'カレントタブのデータも確認
             Dim detail As Detail = Nothing
             For i As Integer = 0 To grdDetail.Items.Count - 1
@@ -276,9 +275,8 @@ Partial Public Class OrderDetail
         For Each row As DataRow In detailData.Rows
             '他タブは参照のみ
             If String.IsNullOrEmpty(row.Item("商品ID").ToString) Then Continue For
-            ' Lines of the selected tab are skipped here. For any tab other than 0 they are read
-            ' from the grid below instead, so the totals reflect edits not yet written back to
-            ' detailData.
+            ' Lines of the selected tab are skipped here and read from the grid below instead, so the
+            ' totals reflect edits not yet written back to detailData.
             If StringLib.EmptyToZeroI(row.Item("送付先").ToString) = tabSoufu.SelectedIndex Then Continue For
             SjKin = StringLib.EmptyToZeroL(row.Item("金額").ToString)
             KindZei = StringLib.EmptyToZeroI(row.Item("軽減区分").ToString)
@@ -311,7 +309,7 @@ Partial Public Class OrderDetail
             End If
         Next
 
-        If tabSoufu.SelectedIndex <> 0 Then
+        If tabSoufu.SelectedIndex >= 0 Then
             'カレントタブのデータも確認
             Dim detail As Detail = Nothing
             For i As Integer = 0 To grdDetail.Items.Count - 1
