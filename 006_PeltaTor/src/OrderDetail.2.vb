@@ -79,8 +79,7 @@ Partial Public Class OrderDetail
         For Each dr As DataRow In detailData.Rows
             If Not String.IsNullOrEmpty(dr("商品ID").ToString) Then
                 ' Rows of the destination shown in the tab are skipped here, because the grid
-                ' holds their current edits. The grid rows are added below only when the tab is
-                ' not 0.
+                ' holds their current edits. The grid rows are added below.
                 If StringLib.EmptyToZeroI(dr("送付先").ToString) <> tabSoufu.SelectedIndex Then '表示中の送付先は除外
                     kin = StringLib.EmptyToZeroL(dr("金額").ToString)
                     keigenKbn = StringLib.EmptyToZeroI(dr("軽減区分").ToString)
@@ -120,7 +119,7 @@ Partial Public Class OrderDetail
         Next
 
         '詳細で表示中の送付先
-        If 0 <> tabSoufu.SelectedIndex Then
+        If 0 <= tabSoufu.SelectedIndex Then
 
             Dim dt As Detail = Nothing
             For i As Integer = 0 To grdDetail.Items.Count - 1
