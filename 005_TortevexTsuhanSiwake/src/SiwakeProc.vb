@@ -206,10 +206,10 @@ Partial Public Class SiwakeProc
                 Case DBorCSVKind.SQLServer
                     Dim strServer As String = String.Empty
                     Dim strDBName As String = String.Empty
-                    ' DB_PATH is split at the first backslash only. "SRV\SHOP" gives server
+                    ' DB_PATH is split at the last backslash only. "SRV\SHOP" gives server
                     ' "SRV" and database "SHOP". With no backslash the whole path is the
                     ' database name and the server is left empty.
-                    Dim backslashIndex As Integer = DB_PATH.IndexOf("\"c)
+                    Dim backslashIndex As Integer = DB_PATH.LastIndexOf("\"c)
                     If -1 < backslashIndex Then
                         strServer = DB_PATH.Substring(0, backslashIndex)
                         strDBName = DB_PATH.Substring(backslashIndex + 1)
