@@ -97,6 +97,18 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub ValueHoldingItsOwnTagIsInsertedOnce()
+        ' A memo that quotes the template tag of its own column.
+        Dim dt As New DataTable
+        dt.Columns.Add("備考", GetType(String))
+        dt.Rows.Add("<@備考@>の欄")
+        Dim body As String = "備考: <@備考@>"
+        Dim replaced As Boolean = Threading.Tasks.Task.Run(Sub() Call New ReportLib().ReplaceBody(body, dt)).Wait(10000)
+        Assert.True(replaced)
+        Assert.Equal("備考: <@備考@>の欄", body)
+    End Sub
+
+    <Fact>
     Public Sub ConditionOnItsOwnLineAddsNoBlankLineBeforeTheBody()
         Dim dt As New DataTable
         dt.Columns.Add("支払方法", GetType(String))
