@@ -63,6 +63,32 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub EmptyAttributeKeepsTheFieldsLaterAttributes()
+        Dim text As String =
+            "<name=納品書A4>" & vbCrLf & vbCrLf &
+            "<section=Detail>" & vbCrLf &
+            vbTab & "<field=lblMemo>" & vbCrLf &
+            vbTab & vbTab & "<text></text>" & vbCrLf &
+            vbTab & vbTab & "<visible>0</visible>" & vbCrLf &
+            vbTab & vbTab & "<top>3.75</top>" & vbCrLf &
+            vbTab & "</field>" & vbCrLf &
+            "</section>" & vbCrLf
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".itrf")
+        File.WriteAllText(path, text, New ShiftJis().Encoding)
+        Try
+            Dim parser As New RptFmtParser
+            parser.fileName = path
+            Dim rows() As RptFmtRow = Nothing
+            Assert.Equal(0, parser.Parse(rows))
+            Assert.Equal(String.Empty, rows(0).Text)
+            Assert.False(rows(0).Visible)
+            Assert.Equal(3.75F, rows(0).Top)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MissingFormatFileGivesNoRows()
         Dim parser As New RptFmtParser
         Dim rows() As RptFmtRow = Nothing
