@@ -89,6 +89,33 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub RowsWithoutSectionAreWrittenUnderOneOwnItemsSection()
+        ' Rows added in the format settings grid have no section.
+        Dim first As New RptFmtRow With {.Name = "lblA", .Text = "A"}
+        Dim second As New RptFmtRow With {.Name = "lblB", .Text = "B"}
+        Dim written As String = Nothing
+        Call New RptFmtMaker().Make("納品書A4", {first, second}, written)
+        Assert.Equal(
+            "<name=納品書A4>" & vbCrLf & vbCrLf &
+            "<section=【独自項目】>" & vbCrLf &
+            vbTab & "<field=lblA>" & vbCrLf &
+            vbTab & vbTab & "<text>A</text>" & vbCrLf &
+            vbTab & vbTab & "<visible>1</visible>" & vbCrLf &
+            vbTab & vbTab & "<fontsize>9</fontsize>" & vbCrLf &
+            vbTab & vbTab & "<left>0</left>" & vbCrLf &
+            vbTab & vbTab & "<top>0</top>" & vbCrLf &
+            vbTab & "</field>" & vbCrLf &
+            vbTab & "<field=lblB>" & vbCrLf &
+            vbTab & vbTab & "<text>B</text>" & vbCrLf &
+            vbTab & vbTab & "<visible>1</visible>" & vbCrLf &
+            vbTab & vbTab & "<fontsize>9</fontsize>" & vbCrLf &
+            vbTab & vbTab & "<left>0</left>" & vbCrLf &
+            vbTab & vbTab & "<top>0</top>" & vbCrLf &
+            vbTab & "</field>" & vbCrLf &
+            "</section>" & vbCrLf, written)
+    End Sub
+
+    <Fact>
     Public Sub MissingFormatFileGivesNoRows()
         Dim parser As New RptFmtParser
         Dim rows() As RptFmtRow = Nothing
