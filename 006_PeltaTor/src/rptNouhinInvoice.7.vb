@@ -19,16 +19,16 @@ Partial Public Class rptNouhinInvoice
                                 NullToZeroI(Fields("ZEIRATE1KIN").Value),
                                 NullToZeroI(Fields("ZEIRATE1ZEI").Value))
         End If
-        If 0 < sbWord.Length Then sbWord.Append(" ")
         If NullToZeroI(Fields("ZEIRATE2KIN").Value) + NullToZeroI(Fields("ZEIRATE2ZEI").Value) <> 0 Then
+            If 0 < sbWord.Length Then sbWord.Append(" ")
             sbWord.AppendFormat("{0:0.##}%対象 {1:#,##0}円(消費税 {2:#,##0}円)",
                                 NullToZeroD(Fields("ZEIRATE2").Value),
                                 NullToZeroI(Fields("ZEIRATE2KIN").Value),
                                 NullToZeroI(Fields("ZEIRATE2ZEI").Value))
         End If
 
-        If 0 < sbWord.Length Then sbWord.Append(" ")
         If NullToZeroI(Fields("ZEIRATE3KIN").Value) + NullToZeroI(Fields("ZEIRATE3ZEI").Value) <> 0 Then
+            If 0 < sbWord.Length Then sbWord.Append(" ")
             ' The third rate is marked 旧 (old rate).
             sbWord.AppendFormat("旧{0:0.##}%対象 {1:#,##0}円(消費税 {2:#,##0}円)",
                                 NullToZeroD(Fields("ZEIRATE3").Value),
