@@ -191,15 +191,13 @@ ORDER BY
             builder.AppendFormat("{0:0.##}%対象 {1:#,##0}円(消費税 {2:#,##0}円)", rate1, kin1, zei1)
         End If
 
-        If 0 < builder.Length Then builder.Append(" ")
-
         If (0 <> kin2 OrElse 0 <> zei2) Then
+            If 0 < builder.Length Then builder.Append(" ")
             builder.AppendFormat("{0:0.##}%対象 {1:#,##0}円(消費税 {2:#,##0}円)", rate2, kin2, zei2)
         End If
 
-        If 0 < builder.Length Then builder.Append(" ")
-
         If (0 <> kin3 OrElse 0 <> zei3) Then
+            If 0 < builder.Length Then builder.Append(" ")
             ' The third bucket is labelled 旧 to mark the old rate. It is formatted the same way as
             ' the other two buckets.
             builder.AppendFormat("旧{0:0.##}%対象 {1:#,##0}円(消費税 {2:#,##0}円)", rate3, kin3, zei3)
