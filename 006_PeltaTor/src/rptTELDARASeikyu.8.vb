@@ -248,21 +248,17 @@ ORDER BY
             sb.AppendFormat("{0:0.##}%対象 {1:#,##0}円", zr1, zr1_kin)
         End If
 
-        ' A space is added whenever text has already been built, regardless of whether the next
-        ' rate line follows.
-        If 0 < sb.Length Then
-            sb.Append(" ")
-        End If
-
         If zr2_kin <> 0 OrElse zr2_zei <> 0 Then
+            If 0 < sb.Length Then
+                sb.Append(" ")
+            End If
             sb.AppendFormat("{0:0.##}%対象 {1:#,##0}円", zr2, zr2_kin)
         End If
 
-        If 0 < sb.Length Then
-            sb.Append(" ")
-        End If
-
         If zr3_kin <> 0 OrElse zr3_zei <> 0 Then
+            If 0 < sb.Length Then
+                sb.Append(" ")
+            End If
             ' The third rate is labelled 旧 (old rate).
             sb.AppendFormat("旧{0:0.##}%対象 {1:#,##0}円", zr3, zr3_kin)
         End If
