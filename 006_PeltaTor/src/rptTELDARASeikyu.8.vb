@@ -97,7 +97,7 @@ Partial Public Class rptTELDARASeikyu
     Private Function FieldValueI(ByVal obj As Object) As Integer
         ' The field value is cast to String first, so a numeric field is converted through its
         ' string form.
-        Return StringLib.EmptyToZeroI(CType(obj, String))
+        Return StringLib.EmptyToZeroI(Convert.ToString(obj))
     End Function
 
     ''' <summary>
@@ -117,7 +117,7 @@ Partial Public Class rptTELDARASeikyu
     ''' <returns>変換した数値</returns>
     ''' <remarks></remarks>
     Private Function FieldValueD(ByVal obj As Object) As Decimal
-        Return StringLib.EmptyToZeroD(CType(obj, String))
+        Return StringLib.EmptyToZeroD(Convert.ToString(obj))
     End Function
 
     ''' <summary>
