@@ -641,6 +641,7 @@ Partial Public Class rptNouhin
                 lblMask2_3.Visible = True
             End If
         Else
+            Dim strTax As String = fldTAX.Text
 
             If w_blnMaxPage = True Then
 
@@ -652,8 +653,8 @@ Partial Public Class rptNouhin
             'ページ２分割目
             If w_blnMaxPage_Sei = True Then
                 ' On the last billing page, slips two and three take the tax text from the first
-                ' slip's tax field.
-                lblTAX2.Text = fldTAX.Text
+                ' slip's tax field, as read before it was blanked above.
+                lblTAX2.Text = strTax
             Else
                 lblTAX2.Text = ""
             End If
