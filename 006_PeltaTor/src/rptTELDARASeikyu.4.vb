@@ -118,8 +118,12 @@ Partial Public Class rptTELDARASeikyu
             strTiku = ""
         Else
             intpos = InStr(1, strKokyaku, Space(1))
-            strTiku = Left(strKokyaku, intpos - 1)
-            strKokyaku = Mid(strKokyaku, intpos + 1)
+            If intpos <> 0 Then
+                strTiku = Left(strKokyaku, intpos - 1)
+                strKokyaku = Mid(strKokyaku, intpos + 1)
+            Else
+                strTiku = ""
+            End If
         End If
 
         '口座番号 
