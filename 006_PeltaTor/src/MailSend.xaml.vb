@@ -1481,7 +1481,7 @@ CheckIfPhraseExit:
 			Case SendTmpl.DBorCSVKind.SINGLE_DB
 				Dim server As String = String.Empty
 				Dim dbName As String = String.Empty
-				Dim pos As Integer = _template.SEND_DATA.IndexOf("\"c)
+				Dim pos As Integer = _template.SEND_DATA.LastIndexOf("\"c)
 				If -1 < pos Then
 					server = _template.SEND_DATA.Substring(0, pos)
 					dbName = _template.SEND_DATA.Substring(pos + 1)

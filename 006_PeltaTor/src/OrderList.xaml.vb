@@ -1364,10 +1364,10 @@ RETRY:          dlg = New EntryDBPassword()
             Case SendTmpl.DBorCSVKind.Network
                 Dim strServerName As String = String.Empty
                 Dim strDatabaseName As String = String.Empty
-                ' Network SEND_DATA is split at the first backslash. "SRV\DB" gives server "SRV"
+                ' Network SEND_DATA is split at the last backslash. "SRV\DB" gives server "SRV"
                 ' and database "DB", and text with no backslash is all database name with an empty
                 ' server.
-                Dim tmp As Integer = _template.SEND_DATA.IndexOf("\"c)
+                Dim tmp As Integer = _template.SEND_DATA.LastIndexOf("\"c)
                 If -1 < tmp Then
                     strServerName = _template.SEND_DATA.Substring(0, tmp)
                     strDatabaseName = _template.SEND_DATA.Substring(tmp + 1)
