@@ -580,9 +580,9 @@ ReplaceBodyLoop:
 						appendValue = FieldFormat(csvTable(GetFieldNumber(wkFieldName)), _formats)
 						wkStart &= appendValue
 				End Select
+				_pos = wkStart.Length
 				wkStart &= body.Substring(ePos + "@>".Length)
 				body = wkStart
-				_pos = sPos
 				Array.Clear(_formats, 0, _formats.Length)
 			Else
 				_pos = sPos + 1
