@@ -23,6 +23,8 @@ public class StringLibTests
         Assert.True(StringLib.IsNumeric(""));
         Assert.True(StringLib.IsNumeric("12.5"));
         Assert.False(StringLib.IsNumeric(".5"));
+        Assert.False(StringLib.IsNumeric("1.2.3"));
+        Assert.False(StringLib.IsNumeric("12."));
         Assert.False(StringLib.IsNumeric("-1"));
         Assert.False(StringLib.IsNumeric("１２"));
     }

@@ -143,7 +143,7 @@ namespace Tortevex.Tsuhan.Common
             if (-1 < value.IndexOf('.'))
             {
                 //小数点が存在の場合
-                if (value.IndexOf('.') == 0)
+                if (value.IndexOf('.') == 0 || value.IndexOf('.') != value.LastIndexOf('.') || value.LastIndexOf('.') == value.Length - 1)
                 {
                     return false;
                 }
