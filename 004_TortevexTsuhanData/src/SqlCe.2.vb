@@ -641,8 +641,7 @@ Public Class SqlCe
         Using engine As New SqlCeEngine(ConnectionString)
             ' This call also overwrites _dataSource; ConnectionString is not updated to the new
             ' password.
-            Dim _con As String = MakeConnectionString(path, password)
-            engine.Compact(_con)
+            engine.Compact(MakeConnectionString(path, password))
         End Using
     End Sub
 
