@@ -516,9 +516,9 @@ Public Class SqlServer
     Public Function IsView(tableName As String) As Boolean Implements IDatabase.IsView
         ' Any name not among the base tables returns True. This includes a name that does not
         ' exist, or one that differs only in case, since Contains is case-sensitive.
-        Dim lists As New List(Of String)
-        GetTables(lists)
-        If lists.Contains(tableName) Then
+        Dim tables As New List(Of String)
+        GetTables(tables)
+        If tables.Contains(tableName) Then
             Return False
         End If
         Return True
