@@ -417,7 +417,7 @@ Public Class SqlServer
 			SELECT
 				*
 			FROM [<%= EscapeIdentifier(tableName) %>]
-		 </SQL>.Value.Trim.Replace(Chr(9), " ")
+		 </SQL>.Value.Trim.Replace(ControlChars.Tab, " ")
 
         Using cmd As New SqlCommand()
             cmd.Connection = sess
@@ -473,7 +473,7 @@ Public Class SqlServer
 			SELECT
 				*
 			FROM [<%= EscapeIdentifier(tableName) %>]
-		 </SQL>.Value.Trim.Replace(Chr(9), " ")
+		 </SQL>.Value.Trim.Replace(ControlChars.Tab, " ")
 
         Using cmd As New SqlCommand()
             cmd.Connection = sess
@@ -536,7 +536,7 @@ Public Class SqlServer
 			SELECT
 				*
 			FROM [<%= EscapeIdentifier(tableName) %>]
-		 </SQL>.Value.Trim.Replace(Chr(9), " ")
+		 </SQL>.Value.Trim.Replace(ControlChars.Tab, " ")
 
         Using cmd As New SqlCommand()
             cmd.Connection = sess
