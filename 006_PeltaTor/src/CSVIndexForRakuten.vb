@@ -709,46 +709,46 @@ Public Class CSVIndexForRakuten
         ' never keeps indexes from an earlier file. If opening or reading throws, every index
         ' is already -1 and IsValid reports False.
         Clear()
-        Dim s As String = Nothing
-        Dim ss() As String = Nothing
+        Dim header As String = Nothing
+        Dim headers() As String = Nothing
         Dim i As Integer
         ' Code page 932 is the Windows Japanese Shift-JIS encoding. Reading the file with
         ' another encoding would garble the Japanese header names, so none of the Case labels
         ' below would match.
-        Using f As New Microsoft.VisualBasic.FileIO.TextFieldParser(file, System.Text.Encoding.GetEncoding(932))
-            f.TextFieldType = FileIO.FieldType.Delimited
+        Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(file, System.Text.Encoding.GetEncoding(932))
+            parser.TextFieldType = FileIO.FieldType.Delimited
             ' Only a comma separates fields. A header name inside quotes may contain a comma
             ' and still counts as one field.
-            f.Delimiters = New String() {","}
-            f.HasFieldsEnclosedInQuotes = True
+            parser.Delimiters = New String() {","}
+            parser.HasFieldsEnclosedInQuotes = True
             ' Spaces around a header are kept. A header must therefore equal a Case label
             ' character for character, spaces included.
-            f.TrimWhiteSpace = False
+            parser.TrimWhiteSpace = False
             ' Only the first record is read, and it is taken as the header row. Data rows are
             ' left untouched here. Because quoted fields may hold line breaks, this first
             ' record can span more than one physical line.
-            ss = f.ReadFields()
-            f.Close()
+            headers = parser.ReadFields()
+            parser.Close()
         End Using
-        s = Nothing
-        If ss Is Nothing Then Exit Sub
+        header = Nothing
+        If headers Is Nothing Then Exit Sub
         ' i is the zero-based position of the header field. For a three-column header,
         ' GetUpperBound(0) is 2 and i runs 0, 1, 2.
-        For i = 0 To ss.GetUpperBound(0)
-            s = ss(i)
+        For i = 0 To headers.GetUpperBound(0)
+            header = headers(i)
             ' With HasFieldsEnclosedInQuotes set, the parser already removes a field's own
             ' enclosing quotes and turns doubled quotes into single ones. This strips one
             ' further pair only when the value still starts and ends with a double quote. For
             ' example, a header written as """注文日""" arrives as "注文日" and is reduced to 注文日 so
             ' it can match.
-            If s.StartsWith("""") AndAlso s.EndsWith("""") Then
-                s = s.Substring(1, s.Length - 2)
+            If header.StartsWith("""") AndAlso header.EndsWith("""") Then
+                header = header.Substring(1, header.Length - 2)
             End If
             ' Only the whole header text is compared, and each match overwrites the field. If
             ' two columns match the same Case, say 受注番号 in column 0 and 注文番号 in column 5, the
             ' later one wins and orderno ends up 5. A header with extra words or stray spaces
             ' matches nothing, and its index stays -1.
-            Select Case s
+            Select Case header
                 Case "受注番号", "注文番号"
                     _orderno = i
                 ' Either header fills recno. If a file had both, the one further right wins.
