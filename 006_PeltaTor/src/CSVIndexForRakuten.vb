@@ -730,7 +730,6 @@ Public Class CSVIndexForRakuten
             headers = parser.ReadFields()
             parser.Close()
         End Using
-        header = Nothing
         If headers Is Nothing Then Exit Sub
         ' i is the zero-based position of the header field. For a three-column header,
         ' GetUpperBound(0) is 2 and i runs 0, 1, 2.
