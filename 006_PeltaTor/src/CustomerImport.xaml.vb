@@ -243,21 +243,21 @@ FROM [CUSTOMER]
 #Region " ファイル取込 "
 	Private Function GetImportFileName() As String
 		Try
-			Dim sfd As New OpenFileDialog
-			sfd.InitialDirectory = GetFolderPath(SpecialFolder.DesktopDirectory)
-			sfd.FileName = String.Empty
+			Dim ofd As New OpenFileDialog
+			ofd.InitialDirectory = GetFolderPath(SpecialFolder.DesktopDirectory)
+			ofd.FileName = String.Empty
 			' FilterIndex is 1-based, so the CSV filter is preselected.
-			sfd.FilterIndex = 3
-			sfd.Filter = "ﾃｷｽﾄﾌｧｲﾙ (*.txt) |*.txt|MS Excelﾌｧｲﾙ (*.xlsx) |*.xlsx|CSVﾌｧｲﾙ (*.csv) |*.csv|全てのﾌｧｲﾙ (*.*) |*.*"
-			sfd.CheckFileExists = True
-			sfd.Multiselect = False
-			sfd.ReadOnlyChecked = False
-			sfd.RestoreDirectory = True
-			sfd.ShowReadOnly = False
-			sfd.ValidateNames = True
-			sfd.Title = "顧客情報取込"
-			If sfd.ShowDialog(Me) = True Then
-				Return sfd.FileName
+			ofd.FilterIndex = 3
+			ofd.Filter = "ﾃｷｽﾄﾌｧｲﾙ (*.txt) |*.txt|MS Excelﾌｧｲﾙ (*.xlsx) |*.xlsx|CSVﾌｧｲﾙ (*.csv) |*.csv|全てのﾌｧｲﾙ (*.*) |*.*"
+			ofd.CheckFileExists = True
+			ofd.Multiselect = False
+			ofd.ReadOnlyChecked = False
+			ofd.RestoreDirectory = True
+			ofd.ShowReadOnly = False
+			ofd.ValidateNames = True
+			ofd.Title = "顧客情報取込"
+			If ofd.ShowDialog(Me) = True Then
+				Return ofd.FileName
 			End If
 		Catch exp As Exception
 			MessageBoxEx.Show(Me, exp.Message, Title, MessageBoxButton.OK, MessageBoxImage.Hand)
