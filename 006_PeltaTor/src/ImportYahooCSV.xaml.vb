@@ -241,7 +241,7 @@ Partial Public Class ImportYahooCSV
 
         ' The shop is loaded once per import and supplies the fallback tax class for every
         ' line.
-        Dim _shopdata As Shop = New Shop(_db, CType(cboShopId.SelectedValue, String))
+        Dim currentShop As Shop = New Shop(_db, CType(cboShopId.SelectedValue, String))
 
         Dim sql As String = String.Empty
         Dim sqlChumonD As String = String.Empty
@@ -404,7 +404,7 @@ Partial Public Class ImportYahooCSV
                                     chumondParams(ChumonDParamIndex.ItemTax).Value = nTaxKbn
                                 Else
                                     'デフォルトはSHOPの税区分にする
-                                    chumondParams(ChumonDParamIndex.ItemTax).Value = _shopdata.Tax_div
+                                    chumondParams(ChumonDParamIndex.ItemTax).Value = currentShop.Tax_div
                                 End If
 
                                 _db.Execute(sqlChumonD, chumondParams)
@@ -425,7 +425,7 @@ Partial Public Class ImportYahooCSV
                         chumondParams(ChumonDParamIndex.ItemTanka).Value = StringLib.EmptyToZeroI(aChumonCSV(csvIndex.hGiftWrap))
                         chumondParams(ChumonDParamIndex.ItemQty).Value = 1
                         chumondParams(ChumonDParamIndex.ItemPrice).Value = StringLib.EmptyToZeroI(aChumonCSV(csvIndex.hGiftWrap))
-                        chumondParams(ChumonDParamIndex.ItemTax).Value = _shopdata.Tax_div
+                        chumondParams(ChumonDParamIndex.ItemTax).Value = currentShop.Tax_div
                         chumondParams(ChumonDParamIndex.DestNo).Value = 1
                         _db.Execute(sqlChumonD, chumondParams)
                     End If
@@ -442,7 +442,7 @@ Partial Public Class ImportYahooCSV
                         chumondParams(ChumonDParamIndex.ItemTanka).Value = StringLib.EmptyToZeroI(aChumonCSV(csvIndex.hDiscount))
                         chumondParams(ChumonDParamIndex.ItemQty).Value = 1
                         chumondParams(ChumonDParamIndex.ItemPrice).Value = StringLib.EmptyToZeroI(aChumonCSV(csvIndex.hDiscount))
-                        chumondParams(ChumonDParamIndex.ItemTax).Value = _shopdata.Tax_div
+                        chumondParams(ChumonDParamIndex.ItemTax).Value = currentShop.Tax_div
                         chumondParams(ChumonDParamIndex.DestNo).Value = 1
                         _db.Execute(sqlChumonD, chumondParams)
                     End If
