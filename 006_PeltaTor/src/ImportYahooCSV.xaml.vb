@@ -631,7 +631,6 @@ Partial Public Class ImportYahooCSV
         ' temporary file in reverse order, so ImportData reads the data rows bottom to top.
         ' For example, a file of header, A, B and C becomes header, C, B, A. The file is read
         ' and written as Shift_JIS (code page 932).
-        Dim retFile As String = orgFile
         Dim i As Integer, j As Integer
 
         Dim tmpFileName As String = System.IO.Path.GetTempFileName()
@@ -654,7 +653,7 @@ Partial Public Class ImportYahooCSV
 
         ' An empty file returns the original path rather than a temporary file, and the
         ' cleanup after the import relies on that difference.
-        If j = -1 Then Return retFile
+        If j = -1 Then Return orgFile
 
         Using sw As StreamWriter = New StreamWriter(tmpFileName, False, System.Text.Encoding.GetEncoding(932))
             sw.WriteLine(data_lines(0))
@@ -665,8 +664,7 @@ Partial Public Class ImportYahooCSV
             sw.Close()
         End Using
 
-        retFile = tmpFileName
-        Return retFile
+        Return tmpFileName
     End Function
 
 #End Region
