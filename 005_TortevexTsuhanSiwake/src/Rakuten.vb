@@ -600,7 +600,6 @@ Class Rakuten
         Dim braIndex As Integer = 0
         Dim ketIndex As Integer = 0
         Dim resultIndex As Integer = 0
-        Dim columnCopyIndex As Integer = 0
 
         ' soufIndex is one-based; multiSend(0) holds the first recipient.
         sendBody = multiSend(soufIndex - 1)
