@@ -765,7 +765,7 @@ Class Rakuten
 
         '複数送付先対応
         Dim resultIndex As Integer
-        Dim arrmodoshi() As String = Nothing
+        Dim itemBlocks() As String = Nothing
         Dim findIndex As Integer
         Dim ItemName As String = String.Empty
         Dim ItemId As String = String.Empty
@@ -809,7 +809,7 @@ Class Rakuten
             Exit Sub
         End If
 
-        arrmodoshi = Nothing
+        itemBlocks = Nothing
         arr = Nothing
         ItemName = String.Empty
         ItemId = String.Empty
@@ -832,17 +832,17 @@ Class Rakuten
 
         ' Item blocks are split at text ending in ten dashes and an LF; empty pieces are skipped
         ' below.
-        arrmodoshi = Split(BodyTemp, "----------" & vbLf)
+        itemBlocks = Split(BodyTemp, "----------" & vbLf)
         findIndex = -1
         resultIndex = -1
 
         '複数送付先対応
-        For j = LBound(arrmodoshi) To UBound(arrmodoshi)
-            If Len(arrmodoshi(j)) = 0 Then
+        For j = LBound(itemBlocks) To UBound(itemBlocks)
+            If Len(itemBlocks(j)) = 0 Then
             Else
                 ' Blank lines are dropped, so arr(0) is the name line and arr(UBound(arr)) is the
                 ' line read for price; lines between are variations.
-                arr = arrmodoshi(j).Split(New Char() {CChar(vbLf)}, StringSplitOptions.RemoveEmptyEntries)
+                arr = itemBlocks(j).Split(New Char() {CChar(vbLf)}, StringSplitOptions.RemoveEmptyEntries)
 
                 Call DivideItemNameId(arr(0), ItemName, ItemId)
 
