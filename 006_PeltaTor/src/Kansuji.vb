@@ -66,7 +66,7 @@ Public Class Kansuji
     ''' <remarks></remarks>
     Public Function F_ReplaceKansuji(ByVal value As String) As String
         Dim i As Integer
-        Dim aryKan As Integer
+        Dim isKansuji As Integer
         Dim s As String
         Dim CNV As String = String.Empty
         Dim RETCode As String = String.Empty
@@ -80,8 +80,8 @@ Public Class Kansuji
             s = Mid(value, i, 1) '1文字づつ判定
             ' PrevChar is the previous character only while a run is open, so 〇 and ０ join a run
             ' but never start one.
-            aryKan = F_CheckKansuji(s, If(KanFlag = 1, Mid(value, i - 1, 1), ""))
-            If aryKan Then '漢数字だったら
+            isKansuji = F_CheckKansuji(s, If(KanFlag = 1, Mid(value, i - 1, 1), ""))
+            If isKansuji Then '漢数字だったら
                 CNV = CNV & s
                 KanFlag = 1
                 '連続しない場合
@@ -660,7 +660,7 @@ Public Class Kansuji
         Dim intInStr As Integer '漢数字ゼロの存在する位置を指す(左から数えて何番目にあるか)
         Dim inti As Long
         Dim j As Integer
-        Dim aryKan As Integer
+        Dim isKansuji As Integer
         Dim ZeroKBN As String
 
         ZeroKBN = "〇"
@@ -681,11 +681,11 @@ Public Class Kansuji
                 '捜した位置の次から
                 For j = intInStr + 1 To Len(value)
                     '単位を捜す
-                    aryKan = F_CheckKansuji(Mid(value, j, 1), Mid(value, j - 1, 1))
+                    isKansuji = F_CheckKansuji(Mid(value, j, 1), Mid(value, j - 1, 1))
                     ' bytCount is the number of numerals from the zero to the end of its run, and
                     ' it gives the zero's place value. For example, 五〇三 counts 2, so 〇 becomes 百
                     ' and the text reads 五百三 = 503.
-                    If aryKan Then
+                    If isKansuji Then
                         bytCount = bytCount + 1
                     Else
                         '区切っている単位が見つかったら
