@@ -344,9 +344,9 @@ L0:
     Private Function F_HyphenBuild(ByVal value As String) As String
 
         ' ハイフン作成開始位置
-        Dim intHybise As Integer
+        Dim intHyphenStart As Integer
 
-        intHybise = 0
+        intHyphenStart = 0
         Dim i As Integer
 
         For i = 1 To Len(value)
@@ -355,16 +355,16 @@ L0:
                 ' 次の文字もハイフンの場合
                 If Mid(value, i + 1, 1) = "-" Then
                     ' ハイフン始まり　＝　０か？
-                    If intHybise = 0 Then
-                        intHybise = i
+                    If intHyphenStart = 0 Then
+                        intHyphenStart = i
                     End If
                 End If
             Else
                 ' 連続ハイフンが存在した場合
-                If intHybise <> 0 Then
+                If intHyphenStart <> 0 Then
                     ' 連続したハイフンを１つのハイフンに変更します
-                    value = Left(value, intHybise - 1) & "-" & Space(i - intHybise - 1) & Mid(value, i)
-                    intHybise = 0
+                    value = Left(value, intHyphenStart - 1) & "-" & Space(i - intHyphenStart - 1) & Mid(value, i)
+                    intHyphenStart = 0
                 End If
             End If
         Next i
