@@ -178,7 +178,7 @@ Public Class PaymentConvini
                     Dim buf As String = String.Empty
                     Dim id As Long = 0
 
-                    Dim sbKingaku As New System.Text.StringBuilder()
+                    Dim sbYmd As New System.Text.StringBuilder()
 
                     While Not sr.EndOfStream
 
@@ -225,11 +225,11 @@ Public Class PaymentConvini
                             rowData(ListColumnName.KINGAKU) = StringLib.EmptyToZeroD(buf.Substring(52, 6))
 
                             ' 収納日
-                            sbKingaku.Length = 0
+                            sbYmd.Length = 0
                             ' yyyyMMdd at positions 3-10 becomes "yyyy/MM/dd", e.g. "20240115"
                             ' becomes "2024/01/15".
-                            sbKingaku.AppendFormat("{0}/{1}/{2}", buf.Substring(3, 4), buf.Substring(7, 2), buf.Substring(9, 2))
-                            rowData(ListColumnName.SYUNOYMD) = sbKingaku.ToString
+                            sbYmd.AppendFormat("{0}/{1}/{2}", buf.Substring(3, 4), buf.Substring(7, 2), buf.Substring(9, 2))
+                            rowData(ListColumnName.SYUNOYMD) = sbYmd.ToString
 
                             ' 支払期限
                             If String.Compare(buf.Substring(45, 6), "999999") <> 0 Then
@@ -244,9 +244,9 @@ Public Class PaymentConvini
                             If String.Compare(buf.Substring(69, 8), "00000000") <> 0 Then
                                 ' An all-zero expected deposit date means none and is shown
                                 ' empty; it is also passed to SetResult as an empty NyuYmd.
-                                sbKingaku.Length = 0
-                                sbKingaku.AppendFormat("{0}/{1}/{2}", buf.Substring(69, 4), buf.Substring(73, 2), buf.Substring(75, 2))
-                                rowData(ListColumnName.NYUYOYMD) = sbKingaku.ToString
+                                sbYmd.Length = 0
+                                sbYmd.AppendFormat("{0}/{1}/{2}", buf.Substring(69, 4), buf.Substring(73, 2), buf.Substring(75, 2))
+                                rowData(ListColumnName.NYUYOYMD) = sbYmd.ToString
                             Else
                                 rowData(ListColumnName.NYUYOYMD) = String.Empty
                             End If
