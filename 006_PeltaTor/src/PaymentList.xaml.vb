@@ -474,9 +474,9 @@ Public Class PaymentList
             For Each r In result
                 ' One query is run per result ID. IDs with no matching order are skipped without a
                 ' message.
-                Using dr As DataTable = _db.Read(sql.ToString & r.ID.ToString)
-                    If 0 < dr.Rows.Count Then
-                        Dim ddr As DataRow = dr.Rows.Item(0)
+                Using dt As DataTable = _db.Read(sql.ToString & r.ID.ToString)
+                    If 0 < dt.Rows.Count Then
+                        Dim ddr As DataRow = dt.Rows.Item(0)
                         tmp = New PaymentListDetail
                         ' Rows from the convenience check come pre-checked, paid in full,
                         ' mail-flagged and dirty, so the next save writes them without further
