@@ -526,8 +526,7 @@ Public Partial Class OrderDetailSerachCus
         For Each row As DataRow In DirectCast(grdDetail.DataContext, DataTable).Rows
             ' IsChecked is nullable; only True checks every row, and both False and Nothing clear
             ' them all.
-            Dim retchk As Boolean? = (checkval.IsChecked = True)
-            If (retchk) Then
+            If checkval.IsChecked = True Then
                 row("ISCHECKED") = True
             Else
                 row("ISCHECKED") = False
