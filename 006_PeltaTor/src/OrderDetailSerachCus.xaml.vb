@@ -522,11 +522,11 @@ Public Partial Class OrderDetailSerachCus
     Private Sub CheckAll(sender As Object, e As System.Windows.RoutedEventArgs)
 
 
-        Dim checkval = DirectCast(sender, CheckBox)
+        Dim chkAll = DirectCast(sender, CheckBox)
         For Each row As DataRow In DirectCast(grdDetail.DataContext, DataTable).Rows
             ' IsChecked is nullable; only True checks every row, and both False and Nothing clear
             ' them all.
-            If checkval.IsChecked = True Then
+            If chkAll.IsChecked = True Then
                 row("ISCHECKED") = True
             Else
                 row("ISCHECKED") = False
