@@ -69,7 +69,6 @@ optFormatCSV.Checked, optFormatXML.Checked
         Dim oldCursor As Cursor = Me.Cursor
         Me.Cursor = Cursors.Wait
         Try
-            Me.Cursor = Cursors.Wait
             If Me.optFormatCSV.IsChecked = True Then
                 OutputCSV()
             ElseIf Me.optFormatXML.IsChecked = True Then
