@@ -383,7 +383,7 @@ RETRY:          dlg = New EntryDBPassword()
                 dlg = Nothing
             End While
         Else
-            _db = New Database(0)
+            _db = New Database(Database.DataTypeKind.SqlServer)
             _db.ConnectionString = l_ConnectString
             _db.Connect()
         End If
@@ -1354,7 +1354,7 @@ RETRY:          dlg = New EntryDBPassword()
         Select Case _template.DB_OR_CSV
             ' Compact sources open the file named in SEND_DATA as their own connection.
             Case SendTmpl.DBorCSVKind.Sqlce
-                dbUser = New Database(2)
+                dbUser = New Database(Database.DataTypeKind.Access)
                 dbUser.ConnectionString = dbUser.MakeConnectionString(_template.SEND_DATA)
                 dbUser.Connect()
             Case SendTmpl.DBorCSVKind.BEFORE_DB
@@ -1375,7 +1375,7 @@ RETRY:          dlg = New EntryDBPassword()
                     strDatabaseName = _template.SEND_DATA
                 End If
 
-                dbUser = New Database(0)
+                dbUser = New Database(Database.DataTypeKind.SqlServer)
                 dbUser.ConnectionString = dbUser.MakeConnectionString(strServerName, strDatabaseName, _template.USER, _template.PASS)
                 dbUser.Connect()
         End Select
@@ -1905,7 +1905,7 @@ RETRY:          dlg = New EntryDBPassword()
         Dim dbUser As Database = Nothing
         While True
             Try
-                dbUser = New Database(1)
+                dbUser = New Database(Database.DataTypeKind.SqlCe)
                 dbUser.ConnectionString = dbUser.MakeConnectionString(fileName, GetDBPassword())
                 dbUser.Connect()
 
