@@ -284,14 +284,14 @@ Partial Public Class OrderList
 
                 ' The API settings parent is hidden only when none of its child items is still
                 ' visible.
-                Dim l_partnerm As Boolean = False
+                Dim l_anyItemVisible As Boolean = False
                 For Each l_mnuItem As MenuItem In mnuSetteiAPICooperation.Items
                     If l_mnuItem.Visibility = Windows.Visibility.Visible Then
-                        l_partnerm = True
+                        l_anyItemVisible = True
                         Exit For
                     End If
                 Next
-                If Not l_partnerm Then
+                If Not l_anyItemVisible Then
                     mnuSetteiAPICooperation.Visibility = Windows.Visibility.Collapsed
                 End If
         End Select
@@ -1232,7 +1232,7 @@ RETRY:          dlg = New EntryDBPassword()
         Dim mailSend As MailSend = Nothing
         Dim template As SendTmpl = Nothing
         Dim dbUser As Database = Nothing
-        Dim l_Not As Boolean = False
+        Dim l_hasUnsent As Boolean = False
         Dim l_cur As System.Windows.Input.Cursor = Me.Cursor
 
         Me.Cursor = System.Windows.Input.Cursors.Wait
@@ -1240,7 +1240,7 @@ RETRY:          dlg = New EntryDBPassword()
             Using dt As DataTable = _db.Read(l_SQL)
 
                 For Each dr As DataRow In dt.Rows
-                    l_Not = False
+                    l_hasUnsent = False
                     mailSend = New MailSend(_db)
                     mailSend.TempalteId = StringLib.NullToEmpty(dr("TEMPLATE_ID").ToString)
                     mailSend.GetTemplate()
@@ -1254,7 +1254,7 @@ RETRY:          dlg = New EntryDBPassword()
                             Try
                                 Using dt1 As DataTable = dbUser.Read(mailSend.MakeGetDataSQL())
                                     If 0 < dt1.Rows.Count Then
-                                        l_Not = True
+                                        l_hasUnsent = True
                                     End If
                                 End Using
                             Catch
@@ -1278,7 +1278,7 @@ RETRY:          dlg = New EntryDBPassword()
                                         ' Stops at the first matching record, because one is
                                         ' enough to warn.
                                         If (mailSend.CSVExcelMatch) Then
-                                            l_Not = True
+                                            l_hasUnsent = True
                                             Exit While
                                         End If
                                     End While
@@ -1318,7 +1318,7 @@ RETRY:          dlg = New EntryDBPassword()
                                         mailSend.csvTable(j) = mailSend.xlsx.Pos(j, i).Str
                                     Next
                                     If (mailSend.CSVExcelMatch()) Then
-                                        l_Not = True
+                                        l_hasUnsent = True
                                         Exit For
                                     End If
                                 Next
@@ -1330,7 +1330,7 @@ RETRY:          dlg = New EntryDBPassword()
                             End Try
                     End Select
 
-                    If l_Not Then
+                    If l_hasUnsent Then
                         If MessageBoxEx.Show(Me, "未送信のテンプレート(" + template.TEMPLATE_ID + ")があります。終了しますか？", Me.Title, MessageBoxButton.YesNo, MessageBoxImage.Question) <> MessageBoxResult.Yes Then
                             mailSend.Owner = Me
                             mailSend.ShowDialog()
