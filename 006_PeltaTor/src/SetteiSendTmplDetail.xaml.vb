@@ -930,15 +930,15 @@ Partial Public Class SetteiSendTmplDetail
                             ' HOST\SALES gives server HOST and database SALES. Without a backslash
                             ' the whole text becomes the database name and the server box is left
                             ' empty.
-                            Dim ss As String = StringLib.NullToEmpty(dr("SEND_DATA").ToString())
-                            Dim posi As Integer = ss.LastIndexOf(COMP_DB_NAME_SEPARATOR)
+                            Dim sendData As String = StringLib.NullToEmpty(dr("SEND_DATA").ToString())
+                            Dim posi As Integer = sendData.LastIndexOf(COMP_DB_NAME_SEPARATOR)
 
                             If -1 < posi Then
-                                txtSQLServerName.Text = ss.Substring(0, posi)
-                                txtSQLDbName.Text = ss.Substring(posi + 1)
+                                txtSQLServerName.Text = sendData.Substring(0, posi)
+                                txtSQLDbName.Text = sendData.Substring(posi + 1)
                             Else
                                 txtSQLServerName.Clear()
-                                txtSQLDbName.Text = ss
+                                txtSQLDbName.Text = sendData
                             End If
 
                             txtSQLUserName.Text = StringLib.NullToEmpty(dr("USER").ToString)

@@ -798,14 +798,14 @@ Public Partial Class SetteiSiwakeDetail
                                 ' "HOST\ORDERS" gives server "HOST" and database "ORDERS", and any
                                 ' earlier separator stays in the server name. With no separator,
                                 ' the whole value is the database name and the server is blank.
-                                Dim tmp As String = StringLib.NullToEmpty(.Item("DB_PATH").ToString())
-                                Dim pos As Integer = tmp.LastIndexOf(COMP_DB_NAME_SEPARATOR)
+                                Dim dbPath As String = StringLib.NullToEmpty(.Item("DB_PATH").ToString())
+                                Dim pos As Integer = dbPath.LastIndexOf(COMP_DB_NAME_SEPARATOR)
                                 If -1 < pos Then
-                                    txtSQLServerName.Text = tmp.Substring(0, pos)
-                                    txtSQLDbName.Text = tmp.Substring(pos + 1)
+                                    txtSQLServerName.Text = dbPath.Substring(0, pos)
+                                    txtSQLDbName.Text = dbPath.Substring(pos + 1)
                                 Else
                                     txtSQLServerName.Clear()
-                                    txtSQLDbName.Text = tmp
+                                    txtSQLDbName.Text = dbPath
                                 End If
                                 txtSQLUserName.Text = StringLib.NullToEmpty(.Item("USER").ToString())
                                 txtSQLPasswd.Password = StringLib.NullToEmpty(.Item("PASS").ToString())
