@@ -279,8 +279,8 @@ Partial Public Class SelectPrint
             listData.Rows.Clear()
             customerData.Rows.Clear()
 
-            Dim sqlCheck As New System.Collections.Generic.List(Of String)
-            Dim sqlID As New System.Collections.Generic.List(Of String)
+            Dim distinctKeys As New System.Collections.Generic.List(Of String)
+            Dim idKeys As New System.Collections.Generic.List(Of String)
 
             ' printOption.SQL must return every column read below, such as 検索用電話番号, 氏名, ID,
             ' SOUF_NO and SYUYMD. A missing column throws, the error message is shown, and no rows
@@ -294,7 +294,7 @@ Partial Public Class SelectPrint
                         ' Duplicate removal keys on the search phone number and the name, joined
                         ' by a line feed, so "12"+"3" and "1"+"23" stay distinct. The first row in
                         ' SQL order wins and later rows with the same key are dropped.
-                        If sqlCheck.Contains(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
+                        If distinctKeys.Contains(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
                                 & vbLf & StringLib.NullToEmpty(oneRow("氏名").ToString)) = True Then
                             Continue For
                         End If
@@ -304,10 +304,10 @@ Partial Public Class SelectPrint
                         ' For the reports that keep delivery columns, each ID and destination
                         ' number pair is listed once. The key is the two values as integers joined
                         ' by "/", for example ID 1234 with SOUF_NO 2 gives "1234/2".
-                        If sqlID.Contains(StringLib.EmptyToZeroI(oneRow("ID").ToString).ToString & "/" & StringLib.EmptyToZeroI(oneRow("SOUF_NO").ToString).ToString) = True Then
+                        If idKeys.Contains(StringLib.EmptyToZeroI(oneRow("ID").ToString).ToString & "/" & StringLib.EmptyToZeroI(oneRow("SOUF_NO").ToString).ToString) = True Then
                             Continue For
                         End If
-                        sqlID.Add(StringLib.EmptyToZeroI(oneRow("ID").ToString).ToString & "/" & StringLib.EmptyToZeroI(oneRow("SOUF_NO").ToString).ToString)
+                        idKeys.Add(StringLib.EmptyToZeroI(oneRow("ID").ToString).ToString & "/" & StringLib.EmptyToZeroI(oneRow("SOUF_NO").ToString).ToString)
                     End If
 
                     ' The carrier filter applies only when the option is set and the result has a
@@ -362,7 +362,7 @@ Partial Public Class SelectPrint
                     ' The key is registered only after the ID/SOUF_NO check and the carrier filter
                     ' have kept the row.
                     If chkDistinct = True Then
-                        sqlCheck.Add(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
+                        distinctKeys.Add(StringLib.NullToEmpty(oneRow("検索用電話番号").ToString) _
                                 & vbLf & StringLib.NullToEmpty(oneRow("氏名").ToString))
                     End If
 
