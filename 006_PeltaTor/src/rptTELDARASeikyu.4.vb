@@ -32,14 +32,14 @@ Partial Public Class rptTELDARASeikyu
         printOption = opt
     End Sub
 
-    'V7.0.3-525 コンストラクタ追加 
+    'コンストラクタ追加 
     Public Sub New(ByRef db As Tortevex.Tsuhan.Data.Database)
 
         ' The designer controls must exist before anything below touches them.
         Me.InitializeComponent()
 
         Me._db = db
-        'V7.0.3-525 zeiInfo初期化
+        'zeiInfo初期化
         Me._zeiInfo = New ZeiInfo(db)
 
     End Sub
@@ -79,7 +79,7 @@ Partial Public Class rptTELDARASeikyu
         sqlWk.Add(_db.Escape(Tortevex.Tsuhan.Common.Common.GetComputerName))
         sqlWk.Add("'" + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + "ORDER BY" + vbLf)
-        sqlWk.Add(vbTab + vbTab + vbTab + vbTab + vbTab + "[ID]" + vbLf)  'V5.3-648 顧客名が表示されないを修正（念のため）
+        sqlWk.Add(vbTab + vbTab + vbTab + vbTab + vbTab + "[ID]" + vbLf)  '顧客名が表示されないを修正（念のため）
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + vbTab + ",[ORD]" + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab)
 
@@ -105,7 +105,6 @@ Partial Public Class rptTELDARASeikyu
         Dim strKozaCheck As String
         Dim intpos2 As Integer
 
-        'V4.0-450
         Dim strYuseiKyoka As String
 
 
@@ -130,7 +129,7 @@ Partial Public Class rptTELDARASeikyu
         intpos = InStr(1, strKokyaku, Space(1))
         If intpos <> 0 Then
             strKozaNo = Left(strKokyaku, intpos - 1)
-            'V4.3-1358 振込先口座番号の所の「‐」をはずす。
+            '振込先口座番号の所の「‐」をはずす。
             strKozaNo = Replace(strKozaNo, "-", "", 1, -1, CompareMethod.Binary)
         Else
             strKozaNo = Replace(strKokyaku, "-", "", 1, -1, CompareMethod.Binary)
@@ -221,17 +220,14 @@ Partial Public Class rptTELDARASeikyu
             intpos2 = InStr(intpos + 1, dbRep.Fld_txt4, Space(1))
             If intpos2 <> 0 Then
                 mstrRiyoCd = Mid(dbRep.Fld_txt4, intpos + 1, intpos2 - intpos - 1)
-                'V4.0-2285
                 mintLimitAddDay = StringLib.EmptyToZeroI(Mid(dbRep.Fld_txt4, intpos2 + 1))
             Else
                 mstrRiyoCd = "00000"
-                'V4.0-2285
                 mintLimitAddDay = 99
             End If
         Else
             mstrTeldaraCd = "00000"
             mstrRiyoCd = "00000"
-            'V4.0-2285
             mintLimitAddDay = 99
         End If
 
@@ -242,12 +238,11 @@ Partial Public Class rptTELDARASeikyu
         Else
             strYuseiKyoka = ""
         End If
-        'V4.0-450
         lblYuseiKyoka.Text = strYuseiKyoka
         lblTiku.Text = strTiku
 
 
-        'V7.0.0-17 のしを表示にする場合のフィールドロケーション変更処理
+        'のしを表示にする場合のフィールドロケーション変更処理
         If mbytNoshiDisp = 0 Then
             For i As Integer = 1 To 10
                 Me.Detail.Controls("fldNoshi" & Format(i)).Visible = False
@@ -255,7 +250,7 @@ Partial Public Class rptTELDARASeikyu
             Next
         End If
 
-        'V7.0-29 デフォルトフォントサイズより小さい場合のフォント作成
+        'デフォルトフォントサイズより小さい場合のフォント作成
         If mintCfgFontSize <> -1 Then
             Dim labelFontDetail As New System.Drawing.Font(lblItem_no1.Font.FontFamily, mintCfgFontSize)
             Dim textFontDetailItem_id As New System.Drawing.Font(fldItem_id1.Font.FontFamily, mintCfgFontSize)
@@ -266,7 +261,7 @@ Partial Public Class rptTELDARASeikyu
             Dim labelFontDetailTanka As New System.Drawing.Font(lblTanka1.Font.FontFamily, mintCfgFontSize)
             Dim textFontDetailItem_gaku As New System.Drawing.Font(fldItem_gaku1.Font.FontFamily, mintCfgFontSize)
             Dim labelFontDetailZoutou As New System.Drawing.Font(lblZoutou1.Font.FontFamily, mintCfgFontSize)
-            'V4.3-1806 PDF出力時14ptで出力されるのを修正
+            'PDF出力時14ptで出力されるのを修正
             For i As Integer = 1 To 10
                 CType(Me.Detail.Controls("lblItem_no" & Format(i)), SectionReportModel.Label).Font = labelFontDetail
                 CType(Me.Detail.Controls("fldItem_id" & Format(i)), SectionReportModel.TextBox).Font = textFontDetailItem_id
@@ -287,14 +282,13 @@ Partial Public Class rptTELDARASeikyu
             fldSek_gaku.Font = New System.Drawing.Font(fldSek_gaku.Font.FontFamily, CSng(mintCfgFontSize))
         End If
 
-        'V4.3-1358 振込票のみ紙ドットがおかしくなるので属性を変更
-        'V4.3-1326 フォームconfigのフォーム位置調整が適用されないビットマップチェンジ前にやる必要あり
+        '振込票のみ紙ドットがおかしくなるので属性を変更
+        'フォームconfigのフォーム位置調整が適用されないビットマップチェンジ前にやる必要あり
         FormConfig()
 
         ' The barcode height is fixed at 1.1 cm, converted to inches.
         BarCode5.Height = CmToInch(1.1F)
 
-        'V7.0.2-755
         Dim intBarCode5Dpi As Integer
         ' The barcode settings follow the printer's horizontal resolution: 1200 dpi and up uses
         ' module 8, 600 uses 4, 400 uses 3, and anything lower uses 2. For example, 8/1200, 4/600
@@ -330,14 +324,13 @@ Partial Public Class rptTELDARASeikyu
     ''' </summary>
     Private Sub CheckConfig()
 
-        'V7.0.0-17 のしを表示するかしないかを設定する
+        'のしを表示するかしないかを設定する
         mbytNoshiDisp = 1
 
-        'V7.0-15 フォントサイズコンフィグ対応
+        'フォントサイズコンフィグ対応
         mintCfgFontSize = -1
 
         mbytNoCSDisp = 0
-        'V7.0-1190
         If System.IO.File.Exists(Tortevex.Tsuhan.Common.Common.GetStartupPath() & "\tp_config.txt") = False Then
             Return
         End If
@@ -359,7 +352,6 @@ Partial Public Class rptTELDARASeikyu
 
                     ElseIf StrComp(Left(strLine, Len("NOCSDISP=")), "NOCSDISP=", CompareMethod.Text) = 0 Then
 
-                        'V5.2.0-62
                         mbytNoCSDisp = StringLib.EmptyToZeroB(Mid(strLine, Len("NOCSDISP=") + 1))
 
                     End If
@@ -382,7 +374,6 @@ Partial Public Class rptTELDARASeikyu
 
         Dim fi As FileInfo
 
-        'V4.3-1332
         mbytFormConfigExist = 0
 
         Dim fontTmp As System.Drawing.Font
@@ -402,11 +393,9 @@ Partial Public Class rptTELDARASeikyu
         ' The flag is set as soon as the file exists, even if no line applies.
         mbytFormConfigExist = 1
 
-        'V4.3-1330
         'フォントなどいじるのでデフォルトフォントサイズを戻す
         mintCfgFontSize = 1
 
-        'V4.2-1326
         On Error Resume Next
         ' Under Resume Next, a short line, a bad number or a missing control skips only the
         ' failing statement, and the loop continues.
@@ -430,7 +419,7 @@ Partial Public Class rptTELDARASeikyu
                     Continue Do
                 End If
 
-                'V4.3-1450 item(iとしているが。）はPPクラスのフォント属性が無い。
+                'item(iとしているが。）はPPクラスのフォント属性が無い。
                 If Not typeControl.GetProperty("Font") Is Nothing Then
 
                     If StringLib.EmptyToZeroI(arrData.ElementAt(1)) > 0 Then
@@ -525,9 +514,8 @@ Partial Public Class rptTELDARASeikyu
         Dim dbItem As DataTable
         Dim strTani As String = String.Empty
 
-        'V3.3-520 単位を変更
-        'V3.3-647
-        'V3.3-653 単位の未取得も可
+        '単位を変更
+        '単位の未取得も可
         Dim l As XNamespace = XNamespace.Get("")
         Dim n As XName = l.GetName("SQL")
         Dim sqlItem As New XElement(n)
@@ -571,8 +559,7 @@ Partial Public Class rptTELDARASeikyu
         Dim n As XName = l.GetName("SQL")
 
         'クレコム件数
-        'V3.3-652 売上IDではなく、受け渡しIDに変更
-        'V3.3-465
+        '売上IDではなく、受け渡しIDに変更
         cnt = 0
         Dim sqlWk As New XElement(n)
         sqlWk.Add(vbLf + vbTab + vbTab + vbTab + vbTab)
@@ -581,11 +568,10 @@ Partial Public Class rptTELDARASeikyu
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + "FROM [PRINTED]" + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + "WHERE [ID] = " + CStr(ID) + vbLf)
         sqlWk.Add(vbTab + vbTab + vbTab + vbTab + " AND [REPORT_NO] = " + CStr(Report.ReportNo.CNSSEIKYU_NO))
-        'V3.3-465
 
         Dim sqlWks As String = sqlWk.Value.Trim.Replace(vbTab, " ")
 
-        'V3.4-653 件数は0件でよい。
+        '件数は0件でよい。
         'SQL実行
         dbCnt = _db.Read(sqlWks)
         Using dbCnt
