@@ -187,12 +187,12 @@ Partial Public Class rptTELDARASeikyu
     ' The name is wrapped at 26 characters. If it fits on one line it gets the honorific and a
     ' font chosen by IsSmallFont; otherwise the unwrapped name is printed.
     insCrLf.LineLength = 26
-    Dim wk As String = insCrLf.EditName(FieldValueString(Fields("氏名").Value))
+    Dim strName As String = insCrLf.EditName(FieldValueString(Fields("氏名").Value))
 
-    Dim strs() As String = Split(wk, vbCrLf)
-    If UBound(strs) = 0 Then
-      If Len(strs(0)) Then
-        Me.lblName1.Text = strs(0) & "　様"
+    Dim sName() As String = Split(strName, vbCrLf)
+    If UBound(sName) = 0 Then
+      If Len(sName(0)) Then
+        Me.lblName1.Text = sName(0) & "　様"
       Else
         Me.lblName1.Text = String.Empty
       End If
@@ -206,7 +206,7 @@ Partial Public Class rptTELDARASeikyu
       Me.lblName1.Text = FieldValueString(Fields("氏名").Value) & "　様"
 
     End If
-    strs = Nothing
+    sName = Nothing
 
     ' The second and third name labels show company plus department when either one exists,
     ' otherwise the customer's name. When mbytFormConfigExist is nonzero, the text prints
