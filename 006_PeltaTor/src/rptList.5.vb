@@ -76,14 +76,14 @@ Partial Public Class rptList
             Exit Sub
         End If
 
-        Dim hashTotals As System.Collections.Specialized.OrderedDictionary
+        Dim methodTotals As System.Collections.Specialized.OrderedDictionary
         Dim de As DictionaryEntry
         de = Nothing
 
         Dim old As Integer
         old = -1
 
-        hashTotals = New System.Collections.Specialized.OrderedDictionary
+        methodTotals = New System.Collections.Specialized.OrderedDictionary
         Dim qd As XElement
         qd = <SQL>
 				SELECT
@@ -102,7 +102,7 @@ Partial Public Class rptList
             For Each dr As DataRow In dt.Rows
                 ' Each enabled method is seeded with zero so it is listed even without orders.
                 ' METHOD must be unique per shop, because Add throws on a duplicate key.
-                hashTotals.Add(StringLib.NullToEmpty(dr("METHOD").ToString), 0D)
+                methodTotals.Add(StringLib.NullToEmpty(dr("METHOD").ToString), 0D)
             Next
         End Using
 
@@ -144,10 +144,10 @@ Partial Public Class rptList
                         ' Orders with no payment method are totalled under 未指定.
                         sPayMethod = "未指定"
                     End If
-                    If hashTotals.Contains(sPayMethod) Then
-                        hashTotals(sPayMethod) = DirectCast(hashTotals(sPayMethod), Decimal) + StringLib.EmptyToZeroD(dr("請求額").ToString)
+                    If methodTotals.Contains(sPayMethod) Then
+                        methodTotals(sPayMethod) = DirectCast(methodTotals(sPayMethod), Decimal) + StringLib.EmptyToZeroD(dr("請求額").ToString)
                     Else
-                        hashTotals.Add(sPayMethod, StringLib.EmptyToZeroD(dr("請求額").ToString))
+                        methodTotals.Add(sPayMethod, StringLib.EmptyToZeroD(dr("請求額").ToString))
                     End If
 
                 End If
@@ -169,14 +169,14 @@ Partial Public Class rptList
         strMaxLen = 0
         Dim len As Integer
         len = 0
-        For Each key As String In hashTotals.Keys
+        For Each key As String In methodTotals.Keys
             len = sjisLength(key)
             If strMaxLen < len Then
                 strMaxLen = len
             End If
         Next
         Dim sb As New System.Text.StringBuilder()
-        For Each de In hashTotals
+        For Each de In methodTotals
             len = sjisLength(DirectCast(de.Key, String))
             ' Keys are always followed by at least one space. Amounts are right-aligned to 9
             ' characters, e.g. "1,234,567".
