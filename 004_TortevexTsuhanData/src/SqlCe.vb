@@ -21,7 +21,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 	Private tran As SqlCeTransaction = Nothing
 	Private _connectionString As String = String.Empty
 	Private _transaction As Boolean = False
-	Private _commandTimeout As Integer = Integer.MinValue
+	Private _commandTimeout As Integer = 0
 #End Region
 
 #Region "プロパティ"
@@ -167,9 +167,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			If _commandTimeout <> Integer.MinValue Then
-				cmd.CommandTimeout = _commandTimeout
-			End If
+			cmd.CommandTimeout = _commandTimeout
 			ret = cmd.ExecuteNonQuery
 
 		End Using
@@ -195,9 +193,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			If _commandTimeout <> Integer.MinValue Then
-				cmd.CommandTimeout = _commandTimeout
-			End If
+			cmd.CommandTimeout = _commandTimeout
 			If IsArray(params) AndAlso 0 < params.Length Then
 				' Every ParameterTypeKind member has its own case below, and each parameter is
 				' typed by its own case.
@@ -262,9 +258,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			If _commandTimeout <> Integer.MinValue Then
-				cmd.CommandTimeout = _commandTimeout
-			End If
+			cmd.CommandTimeout = _commandTimeout
 			' The filled table outlives the adapter and command disposed at the end of the
 			' Using blocks.
 			Using adapter As New SqlCeDataAdapter(cmd)
@@ -291,9 +285,7 @@ Public Class SqlCe : Implements IDatabase, IDisposable
 			If _transaction Then
 				cmd.Transaction = Me.tran
 			End If
-			If _commandTimeout <> Integer.MinValue Then
-				cmd.CommandTimeout = _commandTimeout
-			End If
+			cmd.CommandTimeout = _commandTimeout
 			If IsArray(params) AndAlso 0 < params.Length Then
 				Dim sqlCeType As SqlDbType = SqlDbType.NVarChar
 				For Each p As Database.Parameter In params
