@@ -55,9 +55,6 @@ Friend Class CheckOnlineUpdate
 
                     Using sr As StreamReader = New StreamReader(responseStream, System.Text.Encoding.UTF8)
                         result = sr.ReadToEnd()
-                        sr.Close()
-                        responseStream.Close()
-                        httpResponse.Close()
                     End Using
                 End Using
             End Using
