@@ -157,10 +157,8 @@ Public Class ConfirmUpdate
                 fileStream.Write(buff, 0, size)
             Loop
 
-            ' The file must be closed before msiexec opens it.
-            fileStream.Close()
-
         Finally
+            ' The file must be closed before msiexec opens it.
             If fileStream IsNot Nothing Then fileStream.Close()
             If stream IsNot Nothing Then stream.Close()
             response.Close()
