@@ -166,7 +166,8 @@ Public Class Kansuji
 
         '万
         If intPos2 <= 5 And intPos2 >= 2 Then
-            man = F_Get4Keta(If(Math.Max(intPos, intPos1) < intPos2, Mid(value, Math.Max(intPos, intPos1) + 1, intPos2 - Math.Max(intPos, intPos1) - 1), Left(value, intPos2 - 1)))
+            Dim higherUnitPos As Integer = Math.Max(intPos, intPos1)
+            man = F_Get4Keta(If(higherUnitPos < intPos2, Mid(value, higherUnitPos + 1, intPos2 - higherUnitPos - 1), Left(value, intPos2 - 1)))
         ElseIf intPos2 > 5 Then
             If intPos1
                 ' The man group starts after the nearest higher unit present: 億 first, then 兆.
