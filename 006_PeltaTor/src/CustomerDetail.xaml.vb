@@ -182,6 +182,8 @@ Public Class CustomerDetail
 
         ' ->画面のクリア
         ClearScreen()
+        ' The next Update then registers a new customer instead of overwriting the one shown.
+        _no = 0
         ' <-
 
         ' ->初期フォーカス
