@@ -13,10 +13,6 @@ Partial Public Class OrderDetail
 #Region "顧客呼出処理"
 
     Private Sub btnCustSearch_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btnCustSearch.Click
-        ' The screen is cleared before the dialog opens, so cancelling the search leaves an empty
-        ' screen rather than the previous order.
-        Me.ClearScreen()
-
         Dim odsc As New OrderDetailSerachCus(_db)
         odsc.Owner = Me
         odsc.ShowDialog()
@@ -25,6 +21,10 @@ Partial Public Class OrderDetail
         If odsc.ResultData Is Nothing Then
             Exit Sub
         End If
+
+        ' The screen is cleared only once a customer is picked, so cancelling the search keeps the
+        ' order in progress.
+        Me.ClearScreen()
 
         Me.lblCustNo.Content = odsc.ResultData.No
         Me.txtCompany.Text = odsc.ResultData.Company
