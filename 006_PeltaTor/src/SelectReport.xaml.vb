@@ -65,8 +65,8 @@ Class SelectReport
 
     ''' <summary>
     ''' IsSetteingPrint writes into m_printOption, so SelectedPrintOption must be assigned before the user
-    ''' confirms. The option fields are written even when the default box is ticked; only after that
-    ''' is SelectedPrintOption cleared.
+    ''' confirms. The option fields are written only when the default box is unticked; when it is
+    ''' ticked SelectedPrintOption is cleared, and its getter then gives the defaults.
     ''' </summary>
     Private Sub btnPrintDecision_Click(sender As Object, e As RoutedEventArgs) Handles btnDecide.Click
 
@@ -222,12 +222,13 @@ ORDER BY
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the default-option box is unticked. Page numbers pass through Int, so
-    ''' "2.7" becomes 2 and non-numeric text throws.
+    ''' Returns True only when the default-option box is unticked; when it is ticked no option box is
+    ''' read. Page numbers pass through Int, so "2.7" becomes 2 and non-numeric text throws.
     ''' </summary>
     Private Function IsSetteingPrint() As Boolean
 
         Dim isSetting As Boolean = Not ckbIsDefaultOption.IsChecked
+        If isSetting = False Then Return isSetting
 
         'FROM
         m_printOption.PrintPageFrom = Int(txtPrintPageFrom.Text)
