@@ -145,8 +145,10 @@ Public Class ShipmentImportInvoiceNumber
 
     ''' <summary>
     ''' Sets every row, including unmatched rows whose ID is DBNull, to the header checkbox state.
+    ''' With no file loaded, there are no rows and nothing happens.
     ''' </summary>
     Private Sub CheckAll(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+        If Me.grdList.DataContext Is Nothing Then Exit Sub
         Dim chk As CheckBox = CType(sender, CheckBox)
         For Each r As DataRow In CType(Me.grdList.DataContext, DataTable).Rows
             If chk.IsChecked = True Then
