@@ -52,7 +52,7 @@ Public Class Kansuji
     Private Const KANSUJI_ZERO_1 As String = "〇"
     ''' <summary>
     ''' This is the full-width digit zero. Like 〇 it counts as a numeral only right after another
-    ''' numeral, and S_ReplaceZero turns it into a unit.
+    ''' numeral, and S_ReplaceZero turns it into a unit, or drops it right after a unit.
     ''' </summary>
     Private Const KANSUJI_ZERO_2 As String = "０"
 
@@ -503,6 +503,9 @@ Public Class Kansuji
             no = F_ChangeToSuji(Mid(value, MS - 1, 1))
             If no <> -1 Then
                 hyaku = no
+            Else
+                ' A unit right before, as in 千百, leaves the multiplier 1.
+                hyaku = 1
             End If
         ElseIf MS = 1 Then
             hyaku = 1
@@ -514,6 +517,8 @@ Public Class Kansuji
             no = F_ChangeToSuji(Mid(value, MS - 1, 1))
             If no <> -1 Then
                 jyu = no
+            Else
+                jyu = 1
             End If
         ElseIf MS = 1 Then
             jyu = 1
@@ -675,8 +680,12 @@ Public Class Kansuji
 
             intInStr = InStr(1, value, ZeroKBN, CompareMethod.Binary)
 
+            ' A zero right after a unit, such as the second 〇 of 二〇〇五 once the first has become
+            ' 千, is an empty place and is dropped: a unit there would read as 1, as in 千百.
+            If intInStr > 1 AndAlso F_ChangeToSuji(Mid(value, intInStr - 1, 1)) = -1 Then
+                value = Left(value, intInStr - 1) & Mid(value, intInStr + 1)
             '[〇]を検出した場合は変換処理を行なう
-            If intInStr Then
+            ElseIf intInStr Then
                 bytCount = 1
 
                 '捜した位置の次から

@@ -26,4 +26,15 @@ Public Class KansujiTests
         Assert.Equal("23400000", k.F_Kansuji2Suji("二千三百四十万"))
     End Sub
 
+    <Fact>
+    Public Sub UnitRightAfterUnitCountsOne()
+        Dim k As New Kansuji
+        ' 百十 is 110 and 千百 is 1100: a unit with no numeral before it stands for one of it.
+        Assert.Equal("110", k.F_Kansuji2Suji("百十"))
+        Assert.Equal("2150円", k.F_ReplaceKansuji("二千百五十円"))
+        ' Zeros after the first of a row still read as empty places.
+        Assert.Equal("10000", k.F_Kansuji2Suji("一〇〇〇〇"))
+        Assert.Equal("2005", k.F_Kansuji2Suji("二千〇五"))
+    End Sub
+
 End Class
