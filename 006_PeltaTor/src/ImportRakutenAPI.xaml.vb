@@ -1372,7 +1372,7 @@ Partial Public Class ImportRakutenAPI
                 Dim findIdx As Integer = 0
                 deliTemp = deliTemp.Replace(vbCrLf, vbLf)
                 deliTempArray = deliTemp.Split(vbLf)
-                If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 Then Return
+                If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 OrElse UBound(deliTempArray) < 1 Then Return
                 deliTemp = deliTempArray(1)
                 ' Text from the last "(" is cut before the date check, e.g. "X(Y)" becomes "X". A
                 ' "(" at position 0 is kept.
