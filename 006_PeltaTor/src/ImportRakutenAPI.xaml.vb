@@ -1402,7 +1402,7 @@ Partial Public Class ImportRakutenAPI
             Dim findIdx As Integer = 0
             deliTemp = deliTemp.Replace(vbCrLf, vbLf)
             deliTempArray = deliTemp.Split(vbLf)
-            If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 Then Return
+            If String.Compare(deliTempArray(0), "[配送日時指定:]", True) <> 0 OrElse UBound(deliTempArray) < 1 Then Return
             deliTemp = deliTempArray(1)
             findIdx = deliTemp.LastIndexOf("("c)
             If 0 < findIdx Then
