@@ -226,6 +226,9 @@ Partial Public Class MailRecv
 
                             ' メールデータ登録
                             Call InsertMailData(mailDataId, mp)
+                            ' Recorded at once, so that an error on a later message does not leave
+                            ' this stored mail to be fetched and stored again on the next run.
+                            Call UpdateUidl(pc, recvDtHash, i)
 
                             ' 一覧用行追加
                             Dim drow As DataRow = _data.NewRow()
@@ -603,18 +606,21 @@ NEXT_MSG_NO:
     ''' </summary>
     ''' <param name="pc">Pop3Clientオブジェクト(参照渡し)</param>
     ''' <param name="recvDtHash">前回のUIDLリストハッシュテーブル</param>
-    Private Sub UpdateUidl(ByRef pc As Pop3Client, ByRef recvDtHash As Hashtable)
+    ''' <param name="lastMsgNo">Last message number fetched so far; by default every message.</param>
+    Private Sub UpdateUidl(ByRef pc As Pop3Client, ByRef recvDtHash As Hashtable, Optional ByVal lastMsgNo As Integer = Integer.MaxValue)
         ' Every UIDL now on the server is stored as "uidl<TAB>receive date", the form
         ' SetPrevUidlList reads. A UIDL from an earlier run keeps its first receive date, so the
         ' EXPIRE_DAY age counts from then; a new one gets the current time. UIDLs no longer on the
-        ' server drop out.
+        ' server drop out, and so do new ones after message lastMsgNo, which are not fetched yet.
         Dim now As String = Date.Now.ToString("yyyy/MM/dd HH:mm:ss")
         Dim sb2 As Text.StringBuilder = New Text.StringBuilder()
+        Dim msgNo As Integer = 0
 
         For Each uidl As String In pc.UidlString.Split(vbCrLf.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
+            msgNo += 1
             If recvDtHash.ContainsKey(uidl) Then
                 sb2.AppendFormat("{0}{1}{2}{3}", uidl, Chr(&H9), CType(recvDtHash(uidl), String), vbCrLf)
-            Else
+            ElseIf msgNo <= lastMsgNo Then
                 sb2.AppendFormat("{0}{1}{2}{3}", uidl, Chr(&H9), now, vbCrLf)
             End If
         Next
