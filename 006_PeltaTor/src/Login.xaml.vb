@@ -108,18 +108,17 @@ Public Class Login
         sqlCmd.Add(vbTab & "," & "[PASSWD]" & vbLf)
         sqlCmd.Add(vbTab & "," & "[PERMISSION]" & vbLf)
         sqlCmd.Add("FROM [PERMISSION]" & vbLf)
-        sqlCmd.Add("WHERE [USER_NAME] = '" & _db.Escape(Me.txtUserName.Text) & "'" & vbLf)
-        sqlCmd.Add("AND [PASSWD] = '" & _db.Escape(Me.txtPasswd.Password) & "'" & vbLf)
+        sqlCmd.Add("WHERE [USER_NAME] = @USER_NAME" & vbLf)
         sqlCmd.Add("AND [ENABLED] = 1" & vbLf & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab)
         Dim sql = sqlCmd.Value.Trim()
 
-        Using dt = _db.Read(sql)
+        Using dt = _db.Read(sql, {New Database.Parameter("@USER_NAME", Database.ParameterTypeKind.NVarchar, Me.txtUserName.Text)})
             isError = True
 
             If 0 < dt.Rows.Count Then
                 Dim row As DataRow = dt.Rows(0)
                 If String.Compare(row("USER_NAME").ToString(), Me.txtUserName.Text) = 0 Then
-                    If String.Compare(row("PASSWD").ToString(), Me.txtPasswd.Password) = 0 Then
+                    If LoginInfo.VerifyPasswd(Me.txtPasswd.Password, row("PASSWD").ToString()) Then
                         isError = False
                     End If
                 End If

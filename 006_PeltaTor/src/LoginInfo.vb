@@ -2,6 +2,7 @@ Imports Tortevex.Tsuhan.Data
 Imports System.Xml.Serialization
 Imports System.Xml.Linq
 Imports System.Windows
+Imports System.Security.Cryptography
 
 Public Class LoginInfo
   Private _db As Database = Nothing
@@ -18,6 +19,12 @@ Public Class LoginInfo
 
   Friend Const ADMIN_USERNAME As String = "sysadmin"
   Friend Const ADMIN_PASSWD As String = "YOUR_ADMIN_PASSWORD"
+
+  ' A user's PASSWD is stored as "PBKDF2$<salt>$<hash>" (Base64, PBKDF2 with HMAC-SHA1). Rows saved
+  ' before this form hold the password as plain text and are still compared as such.
+  Private Const PASSWD_HASH_PREFIX As String = "PBKDF2$"
+  Private Const PASSWD_HASH_ITERATIONS As Integer = 100000
+  Private Const PASSWD_HASH_SIZE As Integer = 20
 
   Private _permission As LOGIN_PERMISSION = LOGIN_PERMISSION.NO_ACCESS
 
@@ -46,6 +53,19 @@ Public Class LoginInfo
       _permission = f.Permission
     End If
   End Sub
+
+  ''' <summary>
+  ''' True when passwd matches the stored PASSWD, in either the hashed or the plain-text form.
+  ''' </summary>
+  Friend Shared Function VerifyPasswd(ByVal passwd As String, ByVal stored As String) As Boolean
+    If Not stored.StartsWith(PASSWD_HASH_PREFIX, StringComparison.Ordinal) Then
+      Return String.Compare(stored, passwd) = 0
+    End If
+    Dim parts() As String = stored.Split("$"c)
+    Using kdf As New Rfc2898DeriveBytes(passwd, Convert.FromBase64String(parts(1)), PASSWD_HASH_ITERATIONS)
+      Return String.Compare(Convert.ToBase64String(kdf.GetBytes(PASSWD_HASH_SIZE)), parts(2)) = 0
+    End Using
+  End Function
 
   Private Function IsAutoLogin() As Boolean
     Dim sql As String
