@@ -55,6 +55,15 @@ Public Class LoginInfo
   End Sub
 
   ''' <summary>
+  ''' The form of passwd that is stored in PERMISSION.PASSWD, with a new random salt.
+  ''' </summary>
+  Friend Shared Function HashPasswd(ByVal passwd As String) As String
+    Using kdf As New Rfc2898DeriveBytes(passwd, 16, PASSWD_HASH_ITERATIONS)
+      Return PASSWD_HASH_PREFIX & Convert.ToBase64String(kdf.Salt) & "$" & Convert.ToBase64String(kdf.GetBytes(PASSWD_HASH_SIZE))
+    End Using
+  End Function
+
+  ''' <summary>
   ''' True when passwd matches the stored PASSWD, in either the hashed or the plain-text form.
   ''' </summary>
   Friend Shared Function VerifyPasswd(ByVal passwd As String, ByVal stored As String) As Boolean

@@ -86,7 +86,6 @@ Partial Public Class SetteiLoginDetail
                 If 0 < dt.Rows.Count Then
                     Dim dr As DataRow = dt.Rows(0)
                     txtUserName.Text = StringLib.NullToEmpty(dr("USER_NAME").ToString())
-                    txtPasswd.Password = StringLib.NullToEmpty(dr("PASSWD").ToString())
                     Select Case StringLib.EmptyToZeroI(dr("PERMISSION").ToString())
                         Case LoginInfo.LOGIN_PERMISSION.ReadWrite
                             optPermissionReadWrite.IsChecked = True
@@ -247,7 +246,7 @@ Partial Public Class SetteiLoginDetail
             sb.Append(",[ENABLED]")
             sb.Append(")VALUES(")
             sb.AppendFormat("'{0}'", _db.Escape(txtUserName.Text))
-            sb.AppendFormat(",'{0}'", _db.Escape(txtPasswd.Password))
+            sb.AppendFormat(",'{0}'", _db.Escape(LoginInfo.HashPasswd(txtPasswd.Password)))
             '管理者 = 3
             '参照および更新 = 2
             '参照のみ = 1
@@ -268,7 +267,12 @@ Partial Public Class SetteiLoginDetail
         Else
             sb.Append("UPDATE [PERMISSION] SET")
             '更新項目
-            sb.AppendFormat(" [PASSWD] = '{0}'", _db.Escape(txtPasswd.Password))
+            ' The stored password is not shown, so an empty box keeps it and a typed one replaces it.
+            If String.IsNullOrEmpty(txtPasswd.Password) Then
+                sb.Append(" [PASSWD] = [PASSWD]")
+            Else
+                sb.AppendFormat(" [PASSWD] = '{0}'", _db.Escape(LoginInfo.HashPasswd(txtPasswd.Password)))
+            End If
             '管理者 = 3
             '参照および更新 = 2
             '参照のみ = 1
