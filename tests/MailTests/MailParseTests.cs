@@ -42,4 +42,16 @@ public class MailParseTests
         p.Parse();
         Assert.Equal("logo.png;logo.png;注文.csv;注文.csv", p.AttachFile);
     }
+
+    [Fact]
+    public void LongAsciiAttachmentNameInRfcFormatParsesBackWhole()
+    {
+        string name = "order_list_2026_12_14_for_every_shop_and_every_customer_with_destinations_and_items.csv";
+        var mail = new MailMessage { From = "shop@example.com", To = "taro@example.com", Subject = "csv", Body = "body" };
+        mail.Attach.Add("C:\\export\\" + name);
+        mail.AttachRfcFormat = true;
+        var p = new MailParse { ParseMail = mail.MailData };
+        p.Parse();
+        Assert.Equal(name + ";" + name, p.AttachFile);
+    }
 }

@@ -613,11 +613,11 @@ namespace Tortevex.Mail
             if (encodeFileName.Length > HEADER_LINE_LENGTH)
             {
                int num = 0;
-               encodeFileName = FILENAME_RFC + num.ToString() + "=" + JIS_CHARSET + JAPANESE_CODE + fileName;
+               encodeFileName = FILENAME_RFC + num.ToString() + "*=" + JIS_CHARSET + JAPANESE_CODE + fileName;
                for (int i = HEADER_LINE_LENGTH; i < encodeFileName.Length; i += HEADER_LINE_LENGTH + CRLF_STRING.Length)
                {
                   num = ++num;
-                  encodeFileName = encodeFileName.Insert(i, CRLF_STRING + FILENAME_RFC + num.ToString() + "=" + JIS_CHARSET + JAPANESE_CODE);
+                  encodeFileName = encodeFileName.Insert(i, MAIL_HEADER_PARAM_SEPARATOR + CRLF_STRING + FILENAME_RFC + num.ToString() + "*=");
                }
             }
          }
