@@ -294,12 +294,13 @@ public class SmtpClient
                 this.responseMsg += recv;
             }
 
+            string body = mailMessage.MailData;
+
             WriteToNetStream(SMTP_REQUEST_DATA);
             recv = ReadFromNetStream();
             CheckForError(recv);
             this.responseMsg += recv;
 
-            string body = mailMessage.MailData;
             // Must run before sending, so that a body line starting with "." is not read as the
             // end of the data.
             this.AdjustDotByBody(ref body);

@@ -122,6 +122,28 @@ public class MailTransferTests : IDisposable
     }
 
     [Fact]
+    public void LockedAttachmentFailsTheMailInsteadOfSendingItEmpty()
+    {
+        string file = Path.Combine(servers.Dir, "注文.bin");
+        File.WriteAllBytes(file, new byte[] { 1, 2, 3 });
+        var mail = new MailMessage { From = "shop@example.com", To = MailServers.User + "@example.com", Body = Body, Subject = "添付" };
+        mail.Attach.Add(servers.Dir + "\\注文.bin");
+        mail.AttachRfcFormat = true;
+        var sc = new SmtpClient { Server = "127.0.0.1", Port = servers.SmtpPort, User = "", Pass = "", OverSsl = false, Timeout = 3000 };
+        sc.Login();
+        sc.Reset();
+        using (new FileStream(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
+        {
+            // Locked while MailSend.CreateMessageFile builds the mail, and while SendMail sends it
+            // and logs out in its Finally.
+            Assert.Throws<IOException>(() => mail.MakeMailData());
+            var ex = Assert.Throws<IOException>(() => { try { sc.Send(mail); } finally { sc.Logout(); } });
+            Assert.Contains("注文.bin", ex.Message);
+        }
+        Assert.Empty(Receive("", false, out _));
+    }
+
+    [Fact]
     public void WrongPop3PasswordFailsLoginAsLoginStep()
     {
         var pc = NewPop3Client("wrong");

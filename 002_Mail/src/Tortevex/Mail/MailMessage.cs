@@ -574,6 +574,7 @@ namespace Tortevex.Mail
          }
          catch
          {
+            throw;
          }
 
          return sbFiles.ToString();
