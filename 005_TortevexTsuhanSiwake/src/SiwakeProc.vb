@@ -236,8 +236,8 @@ Partial Public Class SiwakeProc
                     Dim results() As Result = MakeResultArray()
 
                     ' This depends only on the format, not on the mail. It is true whenever
-                    ' any item is routed to another table, and it decides whether the inserted
-                    ' row's identity is read after the insert.
+                    ' any item is routed to another table, and it decides whether the written
+                    ' row's id is read after the insert or update.
                     _isHaveIdentityField = IsHaveIdentityField(results) '仕訳先テーブルにIDENTITY項目があるかどうか
 
                     '仕訳処理実行
@@ -261,7 +261,8 @@ Partial Public Class SiwakeProc
                             Dim sql As String = String.Empty
                             ' With OVERWRITE set, an existing row with the same key values is
                             ' updated rather than inserted.
-                            If IsDuplicateData(results, colKeyInfo, If(Me.IsTsuhanDb, _db, db)) = False Then
+                            Dim isUpdate As Boolean = IsDuplicateData(results, colKeyInfo, If(Me.IsTsuhanDb, _db, db))
+                            If isUpdate = False Then
                                 sql = MakeInsertSQL(results, params, db)
                             Else
                                 sql = MakeUpdateSQL(results, params, colKeyInfo, db)
@@ -281,9 +282,16 @@ Partial Public Class SiwakeProc
                                     _db.Execute(sql, params) '仕分先に書き込む
                                     ' The identity must be read straight after the insert on
                                     ' the same connection, before InsertOtherTable writes
-                                    ' further rows. When no item has another table, identity
-                                    ' stays 0 for every mail.
-                                    If _isHaveIdentityField Then
+                                    ' further rows. An update makes no identity, so the updated
+                                    ' row's own [ID] is read by its key values. When no item has
+                                    ' another table, identity stays 0 for every mail.
+                                    If _isHaveIdentityField AndAlso isUpdate Then
+                                        Dim keyParams As New List(Of Database.Parameter)
+                                        Dim keyWhere As String = MakeKeyWhere(results, colKeyInfo, keyParams)
+                                        Using dtId As DataTable = _db.Read(String.Format("SELECT [ID] FROM [{0}] WHERE {1}", Me.TBL_NAME.Replace("]", "]]"), keyWhere), keyParams.ToArray)
+                                            identity = StringLib.EmptyToZeroI(dtId.Rows(0).Item(0).ToString)
+                                        End Using
+                                    ElseIf _isHaveIdentityField Then
                                         identity = GetKeyValue()
                                     End If
                                     InsertOtherTable(results, identity)

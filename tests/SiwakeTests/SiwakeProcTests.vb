@@ -320,6 +320,22 @@ Public Class SiwakeProcTests
         Assert.Equal({"A1", "新名", "120"}, {row("ITEM_ID").ToString(), row("ITEM_NAME").ToString(), Number(row("PRICE"))})
     End Sub
 
+    <Fact>
+    Public Sub OverwrittenOrderLinksItsItemsToItsOwnId()
+        _db.Execute("CREATE TABLE [JUCHU]([受注番号] NVARCHAR(255) NOT NULL PRIMARY KEY, [ID] INT, [氏名] NVARCHAR(255))")
+        _db.Execute("INSERT INTO [JUCHU] ([受注番号], [ID], [氏名]) VALUES ('A-1', 7, '山田')")
+        AddField(1, "受注番号", "受注番号")
+        AddField(2, "氏名", "氏名")
+        AddField(3, "商品コード", "ITEM_ID", otherTable:="CHUMON_D")
+        AddMail("ご注文", "受注番号=A-1" & vbCrLf & "氏名=山田太郎" & vbCrLf & "商品コード=B2" & vbCrLf)
+
+        Run(0, "=", tableName:="JUCHU", configure:=Sub(p) p.OVERWRITE = 1)
+
+        Assert.Equal("山田太郎", _db.Read("SELECT [氏名] FROM [JUCHU]").Rows.Cast(Of DataRow).Single()(0).ToString())
+        Dim item As DataRow = _db.Read("SELECT * FROM [CHUMON_D]").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"7", "B2"}, {item("ID").ToString(), item("ITEM_ID").ToString()})
+    End Sub
+
     <Theory>
     <InlineData(Siwake.DBorCSVKind.Tsuhan, "", "NO_SUCH_COLUMN", "仕訳設定と合致しないメールがあります。")>
     <InlineData(Siwake.DBorCSVKind.Access, "no_such_file.mdb", "氏名", "データベースが見つかりません。仕訳設定を見直して下さい。")>
