@@ -559,6 +559,8 @@ Friend Class FreeBody
             errorCount = 0
             'パターンループ
             For i As Integer = 1 To lastItemIndex
+                ' Each occurrence is judged afresh, so flags from a rejected one are cleared.
+                _item(i).NoCheck = 0
                 If String.IsNullOrEmpty(_item(i).PrevSeparator) = False Then
                     '項目が表示される終端を捜す
                     IndexOffset = _ci.IndexOf(_body, _item(i).PrevSeparator, IndexOffset - 1, compareOpt) + 1
@@ -566,8 +568,7 @@ Friend Class FreeBody
                         '項目が見つからない場合
                         errorCount += 1
                         ' A missing separator flags the item and rolls the offset back to the last
-                        ' good position. Flags are not cleared when the next occurrence is tried,
-                        ' and Execute skips flagged items.
+                        ' good position. Execute skips the items flagged for the accepted occurrence.
                         _item(i).NoCheck = 1
                         IndexOffset = checkIndex
                     Else

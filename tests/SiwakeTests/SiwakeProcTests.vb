@@ -95,6 +95,18 @@ Public Class SiwakeProcTests
     End Sub
 
     <Fact>
+    Public Sub FreeBodyLabelMentionedEarlierStillFillsEveryItem()
+        AddField(1, "氏名", "氏名")
+        AddField(2, "カナ", "氏名カナ")
+        AddMail("ご注文", "お名前：の欄をご確認ください" & vbCrLf & "お名前：山田太郎 (ヤマダタロウ)" & vbCrLf)
+
+        Run(11, "", "お名前：<@氏名@> (<@カナ@>)")
+
+        Dim row As DataRow = _db.Read("SELECT * FROM [CHUMON]").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"山田太郎", "ヤマダタロウ"}, {row("氏名").ToString(), row("氏名カナ").ToString()})
+    End Sub
+
+    <Fact>
     Public Sub RakutenMailFillsOrderDestinationAndItems()
         AddField(1, "注文者", "氏名", multiline:=1)
         AddField(2, "郵便番号", "郵便番号")
