@@ -70,8 +70,8 @@ Friend Class FreeBody
             Do While sb.ToString.EndsWith(vbLf) = True
                 sb.Length -= 1
             Loop
-            ' GetLoop fills _loop and GetBlock fills _item. Execute needs at least one complete
-            ' <@...@> pair, otherwise _item stays Nothing.
+            ' GetLoop fills _loop and GetBlock fills _item. Without a complete <@...@> pair outside
+            ' the repeat blocks, _item stays Nothing and Execute parses the blocks alone.
             _pattern = Common.EraseDoubleSpace(sb.ToString)
             'まず、ループの0番目に置き換える。
             GetLoop(_pattern)
@@ -124,6 +124,13 @@ Friend Class FreeBody
         ''-------------------------------------------------------------------
         'パターン解析
         ExecuteLoop()
+
+        ' A pattern of repeat blocks alone has no fields of its own, and ExecuteLoop has filled
+        ' the blocks' items.
+        If _item Is Nothing Then
+            Common.Adjust(_result)
+            Return True
+        End If
 
         '開始インデックスを取得
         Dim startIndex As Integer = GetParseStartIndex()
@@ -223,8 +230,9 @@ Friend Class FreeBody
     ''' For each &lt;!LOOP&gt;...&lt;!END_LOOP&gt; pair, stores the inner pattern and the literal
     ''' text just before and just after the block. ExecuteLoop uses these to cut the block out of
     ''' the body. A start tag without an end tag stops the scan. Tags are matched case-sensitively.
+    ''' Each block is replaced in ptrn by &lt;!LOOP!&gt;, which GetBlock then reads.
     ''' </summary>
-    Private Sub GetLoop(ByVal ptrn As String)
+    Private Sub GetLoop(ByRef ptrn As String)
         Dim ItemStartIndex As Integer
         Dim LoopStartCurrent As Integer
         Dim LoopEndCurrent As Integer

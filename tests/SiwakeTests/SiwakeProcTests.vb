@@ -106,6 +106,36 @@ Public Class SiwakeProcTests
         Assert.Equal({"山田太郎", "ヤマダタロウ"}, {row("氏名").ToString(), row("氏名カナ").ToString()})
     End Sub
 
+    <Theory>
+    <InlineData("ご注文ありがとうございます。" & vbCrLf & "ご注文商品" & vbCrLf)>
+    Public Sub FreeBodyRepeatBlockBecomesNumberedItems(linesBeforeBlock As String)
+        AddField(1, "氏名", "氏名")
+        AddField(2, "商品", "ITEM_ID", otherTable:="CHUMON_D")
+        AddField(3, "数", "ITEM_QTY", itemType:=2, otherTable:="CHUMON_D")
+        AddMail("ご注文", linesBeforeBlock & "A1 x 2" & vbCrLf & "B2 x 3" & vbCrLf & "お名前：山田太郎" & vbCrLf)
+
+        Run(11, "", linesBeforeBlock & "<!LOOP>" & vbCrLf & "<@商品@> x <@数@>" & vbCrLf & "<!END_LOOP>" & vbCrLf & "お名前：<@氏名@>")
+
+        Assert.Equal("山田太郎", _db.Read("SELECT [氏名] FROM [CHUMON]").Rows.Cast(Of DataRow).Single()(0).ToString())
+        Dim items As DataRowCollection = _db.Read("SELECT * FROM [CHUMON_D] ORDER BY [ITEM_NO]").Rows
+        Assert.Equal(2, items.Count)
+        Assert.Equal({"1", "A1", "2"}, {items(0)("ITEM_NO").ToString(), items(0)("ITEM_ID").ToString(), Number(items(0)("ITEM_QTY"))})
+        Assert.Equal({"2", "B2", "3"}, {items(1)("ITEM_NO").ToString(), items(1)("ITEM_ID").ToString(), Number(items(1)("ITEM_QTY"))})
+    End Sub
+
+    <Fact>
+    Public Sub FreeBodyPatternOfARepeatBlockAloneFillsItsItems()
+        AddField(1, "商品", "ITEM_ID", otherTable:="CHUMON_D")
+        AddField(2, "数", "ITEM_QTY", itemType:=2, otherTable:="CHUMON_D")
+        AddField(3, "#SUBJECT", "意見")
+        AddMail("ご注文", "ご注文ありがとうございます。" & vbCrLf & "ご注文商品" & vbCrLf & "A1 x 2" & vbCrLf & "B2 x 3" & vbCrLf)
+
+        Run(11, "", "ご注文ありがとうございます。" & vbCrLf & "ご注文商品" & vbCrLf & "<!LOOP>" & vbCrLf & "<@商品@> x <@数@>" & vbCrLf & "<!END_LOOP>")
+
+        Dim items As DataRowCollection = _db.Read("SELECT * FROM [CHUMON_D] ORDER BY [ITEM_NO]").Rows
+        Assert.Equal({"A1", "2", "B2", "3"}, {items(0)("ITEM_ID").ToString(), Number(items(0)("ITEM_QTY")), items(1)("ITEM_ID").ToString(), Number(items(1)("ITEM_QTY"))})
+    End Sub
+
     <Fact>
     Public Sub RakutenMailFillsOrderDestinationAndItems()
         AddField(1, "注文者", "氏名", multiline:=1)
