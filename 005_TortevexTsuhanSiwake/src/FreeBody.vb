@@ -142,8 +142,8 @@ Friend Class FreeBody
         Dim lastItemIndex As Integer
         Dim wItem As Item
 
-        ' A negative start means the layout was not found. No values are written, but the method
-        ' still returns True after Adjust.
+        ' A negative start means the layout was not found. No values are written, and the method
+        ' returns False after Adjust.
         If startIndex >= 0 Then
             result = True
 
@@ -222,7 +222,7 @@ Friend Class FreeBody
         End If
 
         Common.Adjust(_result)
-        Return True
+        Return result
     End Function
 
 #Region "  private mothod  "

@@ -137,6 +137,25 @@ Public Class SiwakeProcTests
     End Sub
 
     <Fact>
+    Public Sub FreeBodyMailMissingItsLastFieldsIsReportedAndStaysUnsorted()
+        AddField(1, "氏名", "氏名")
+        AddField(2, "住所", "住所")
+        AddField(3, "電話", "電話番号")
+        AddField(4, "メール", "メールアドレス")
+        AddField(5, "会社", "会社名")
+        Dim mailId As String = AddMail("ご注文", "お名前：山田太郎" & vbCrLf & "ご住所：東京都" & vbCrLf & "お電話：03-1111-2222" & vbCrLf)
+
+        _db.Transaction = True
+        Dim ex As Exception = Record.Exception(Sub() NewProc(FMT, 11, "", "お名前：<@氏名@>" & vbCrLf & "ご住所：<@住所@>" & vbCrLf & "お電話：<@電話@>" & vbCrLf &
+                                                                 "メール：<@メール@>" & vbCrLf & "会社名：<@会社@>", Siwake.DBorCSVKind.Tsuhan, "CHUMON", Nothing).Execute())
+        _db.RollBack()
+
+        Assert.Equal("仕訳エラー", ex?.Message)
+        Assert.Equal(0, _db.Read("SELECT * FROM [CHUMON]").Rows.Count)
+        Assert.Equal("0", _db.Read("SELECT [JRNL_FLG] FROM [MAILDATA] WHERE [ID] = '" & mailId & "'").Rows(0)(0).ToString())
+    End Sub
+
+    <Fact>
     Public Sub RakutenMailFillsOrderDestinationAndItems()
         AddField(1, "注文者", "氏名", multiline:=1)
         AddField(2, "郵便番号", "郵便番号")
