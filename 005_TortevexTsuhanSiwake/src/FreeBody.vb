@@ -262,14 +262,16 @@ Friend Class FreeBody
             '<!LOOP>以降で一番最後の改行を見つける処理(PrevSeparator)。
             ItemStartIndex = InStrRev(ptrn, vbLf, LoopStartCurrent, CompareMethod.Binary)
             'もし、一つ前の文字が改行ならば２つ前の改行位置をみつける。
-            If ItemStartIndex = LoopStartCurrent - 1 Then
+            If ItemStartIndex > 1 AndAlso ItemStartIndex = LoopStartCurrent - 1 Then
                 ' When the tag starts a line, the separator begins one line earlier, so it
                 ' includes the whole preceding line.
                 ItemStartIndex = InStrRev(ptrn, vbLf, ItemStartIndex - 1, CompareMethod.Binary)
             End If
 
             'もし、改行があれば、改行までの文字列をPrevSeparatorに格納する。
-            If ItemStartIndex > 1 Then
+            ' With no earlier break, the separator runs from the start of the pattern.
+            If ItemStartIndex = 0 Then ItemStartIndex = 1
+            If ItemStartIndex > 0 Then
                 _loop(LoopCount).PrevSeparator = Mid(ptrn, ItemStartIndex, LoopStartCurrent - ItemStartIndex)
                 Do
                     TagStartIndex = InStr(1, _loop(LoopCount).PrevSeparator, KARTITEM_TAG_START, CompareMethod.Binary)

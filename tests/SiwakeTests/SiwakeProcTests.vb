@@ -108,6 +108,8 @@ Public Class SiwakeProcTests
 
     <Theory>
     <InlineData("ご注文ありがとうございます。" & vbCrLf & "ご注文商品" & vbCrLf)>
+    <InlineData("ご注文商品" & vbCrLf)>
+    <InlineData("")>
     Public Sub FreeBodyRepeatBlockBecomesNumberedItems(linesBeforeBlock As String)
         AddField(1, "氏名", "氏名")
         AddField(2, "商品", "ITEM_ID", otherTable:="CHUMON_D")
